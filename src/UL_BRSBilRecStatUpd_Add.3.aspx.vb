@@ -1,0 +1,542 @@
+Imports System.Resources
+Imports TTSharedData
+Imports System.Web.UI.WebControls
+Imports System.Web.UI.HtmlControls
+Imports WELNONOFRW
+Imports WELNONOFRW.FRW
+Imports WELNONOFRW.FIN
+Imports System.Xml
+Imports System.Data
+Imports TTDataAccess
+Imports WELNONOFRW.FRW.TTErrorHandler
+Imports System.Web.UI.Page
+Imports OM_BRS
+Imports System.Data.SqlClient
+Partial Class UL_BRSBilRecStatUpd_Add
+    Inherits System.Web.UI.Page
+    Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
+
+        Try
+            ActionTag = Nothing
+
+            objErr = Nothing
+
+            objTdll = Nothing
+
+            objUIFunctions = Nothing
+
+            StrSeperator = Nothing
+            strlang = Nothing
+            dsXML = Nothing
+            StrErrMsg = Nothing
+            blnAllowOverride = Nothing
+            StrRtnErrMsg = Nothing
+            StrXmlCaption = Nothing
+            StrDetXmlSchema = Nothing
+            dsFlds = Nothing
+            objAudTrl = Nothing
+            objSecurity = Nothing
+            ObjWELNONO = Nothing
+            objXmlMsg = Nothing
+            ObjOmMgr = Nothing
+            ColnEntVar = Nothing
+            objOMan = Nothing
+            IsChildPage = Nothing
+            blnHasChildPage = Nothing
+            StrOpenPageName = Nothing
+            StrAddPageName = Nothing
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+#Region "Procedure For Initialising the enterprise variable value"
+    Private Sub procInitEntVar()
+        Try
+            ReDim ColnEntVar(23)
+            ColnEntVar(0) = New Collection
+            ColnEntVar(0).Add(Session("evUsrId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(0).Add("evUsrId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(1) = New Collection
+            ColnEntVar(1).Add(Session("evJobRole"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(1).Add("evJobRole", "NAME", Nothing, Nothing)
+
+            ColnEntVar(2) = New Collection
+            ColnEntVar(2).Add(Session("evLogDt"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(2).Add("evLogDt", "NAME", Nothing, Nothing)
+
+            ColnEntVar(3) = New Collection
+            ColnEntVar(3).Add(Session("evLogTime"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(3).Add("evLogTime", "NAME", Nothing, Nothing)
+
+            ColnEntVar(4) = New Collection
+            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(4).Add("evMnuId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(5) = New Collection
+            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(5).Add("evScrId", "NAME", Nothing, Nothing)
+
+
+            ColnEntVar(6) = New Collection
+            ColnEntVar(6).Add("Z", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(6).Add("evOprtnTag", "NAME", Nothing, Nothing)
+
+            ColnEntVar(7) = New Collection
+            ColnEntVar(7).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(7).Add("evRecStatus", "NAME", Nothing, Nothing)
+
+            ColnEntVar(8) = New Collection
+            ColnEntVar(8).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(8).Add("evTaskName", "NAME", Nothing, Nothing)
+
+            ColnEntVar(9) = New Collection
+            ColnEntVar(9).Add(Session("evBrId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(9).Add("evBrId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(10) = New Collection
+            ColnEntVar(10).Add(Session("evBrName"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(10).Add("evBrName", "NAME", Nothing, Nothing)
+
+            ColnEntVar(11) = New Collection
+            ColnEntVar(11).Add(Session("evBusnsDt"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(11).Add("evBusnsDt", "NAME", Nothing, Nothing)
+
+            ColnEntVar(12) = New Collection
+            ColnEntVar(12).Add(Session("evBrCyId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(12).Add("evBrCyId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(13) = New Collection
+            ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(13).Add("evBrDefLangId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(14) = New Collection
+            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(14).Add("evAccessRights", "NAME", Nothing, Nothing)
+
+            ColnEntVar(15) = New Collection
+            ColnEntVar(15).Add(Session("evDateTime"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(15).Add("evDateTime", "NAME", Nothing, Nothing)
+
+            ColnEntVar(16) = New Collection
+            ColnEntVar(16).Add(Session("evUsrBrwLang"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(16).Add("evUsrBrwLang", "NAME", Nothing, Nothing)
+
+            ColnEntVar(17) = New Collection
+            ColnEntVar(17).Add(Session.SessionID, "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(17).Add("evGenUniqueID", "NAME", Nothing, Nothing)
+
+
+            ColnEntVar(18) = New Collection
+            ColnEntVar(18).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(18).Add("evOMSplValue", "NAME", Nothing, Nothing)
+
+            ColnEntVar(19) = New Collection
+            ColnEntVar(19).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(19).Add("evOMSessionValue", "NAME", Nothing, Nothing)
+
+            ColnEntVar(20) = New Collection
+            ColnEntVar(20).Add(Session("evCmpName"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(20).Add("evCmpName", "NAME", Nothing, Nothing)
+
+            ColnEntVar(21) = New Collection
+            ColnEntVar(21).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(21).Add("evRecModifiedStatus", "NAME", Nothing, Nothing)
+
+            ColnEntVar(22) = New Collection
+            ColnEntVar(22).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(22).Add("evModifiedBy", "NAME", Nothing, Nothing)
+
+            ColnEntVar(23) = New Collection
+            ColnEntVar(23).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(23).Add("evModifiedDate", "NAME", Nothing, Nothing)
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+
+#Region "Up Button Visible and Disable Procedure"
+    Private Sub ProcBtnUp()
+        Dim dsGetMnu As DataSet
+        Dim drGetMnu As DataRow
+        Dim StrUpMn As String
+        Dim StrLnkStr As String
+        Dim StrMnusTyp As String
+        Dim StrUpCode As String
+        Dim StrOutput As String
+
+        Try
+
+            dsGetMnu = New DataSet
+            dsGetMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            If (dsGetMnu.Tables.Count > 0) Then
+                drGetMnu = dsGetMnu.Tables(0).Rows(0)
+                StrOutput = HdnPageQryStrVal.Value
+                HdnPageQryStrVal.Value = FnChkDBNull(drGetMnu("MId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("MenuPath").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("AccessRights").Trim, "String")
+                StrLnkStr = FnChkDBNull(drGetMnu("link").Trim, "String")
+                StrMnusTyp = FnChkDBNull(drGetMnu("MnuType").Trim, "String")
+                If StrMnusTyp = "M" Then
+                    StrUpCode = StrLnkStr
+                Else
+                    StrUpCode = StrLnkStr & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                End If
+                HdnPageQryStrVal.Value = StrOutput
+                drGetMnu = Nothing
+                StrUpMn = "<SCRIPT language='javascript'>FnLinkUp('" + StrUpCode + "')</SCRIPT>"
+                RegisterStartupScript("UpMenu", StrUpMn)
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Close Button Visible and Disable Procedure"
+
+    Private Sub ProcBtnClose()
+        Dim dsGetMnu As DataSet
+        Dim drGetMnu As DataRow
+        Dim StrUpMn As String
+        Dim StrLnkStr As String
+        Dim StrMnusTyp As String
+        Dim StrUpCode As String
+        Dim strOutput As String
+
+        Try
+            dsGetMnu = New DataSet
+            dsGetMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            If (dsGetMnu.Tables.Count > 0) Then
+                drGetMnu = dsGetMnu.Tables(0).Rows(0)
+                strOutput = HdnPageQryStrVal.Value
+                HdnPageQryStrVal.Value = FnChkDBNull(drGetMnu("MId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("MenuPath").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("AccessRights").Trim, "String")
+                StrLnkStr = FnChkDBNull(drGetMnu("link").Trim, "String")
+                StrMnusTyp = FnChkDBNull(drGetMnu("MnuType").Trim, "String")
+                If StrMnusTyp = "M" Then
+                    StrUpCode = StrLnkStr
+                Else
+                    StrUpCode = StrLnkStr & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                End If
+                HdnPageQryStrVal.Value = strOutput
+                drGetMnu = Nothing
+                StrUpMn = "<SCRIPT language='javascript'>FnLinkUp('" + StrUpCode + "')</SCRIPT>"
+                RegisterStartupScript("CloseMenu", StrUpMn)
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Assigning entire value collection "
+    Private Sub AsgnEntColintoStorage()
+        Dim strMId As String
+
+        Try
+            strMId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Session(strMId + "EntColl") Is Nothing Then
+                Session.Add(strMId + "EntColl", ColnEntVar)
+            Else
+                Session(strMId + "EntColl") = ColnEntVar
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Get entire value collection "
+    ''This procedure is deliberately introduced to avoid the existing of more '
+    '' number of dataset. In default condition, value collection is holding all
+    '' the values (if so single dataset) related to all the controls in the page
+    '' unless rebinded. This check is made in pageload, by changing the active 
+    '' view index.  In this case even on clicking update or error there is no need to get 
+    '' any values from the xml file again if value is store in the value 
+    '' collection the same is loaded here on post back.
+    Private Sub GetEntColFrmStorage()
+        Dim strScrId As String
+
+        Try
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not Session(strScrId + "EntColl") Is Nothing Then
+                ColnEntVar = Session(strScrId + "EntColl")
+            Else
+                procInitEntVar() 'Lets initialise
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Assigning value collection "
+    Private Sub AsgnDsfldsintoSession()
+        Dim strScrId As String
+
+        Try
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Session(strScrId + "Dsflds") Is Nothing Then
+                Session.Add(strScrId + "Dsflds", dsFlds)
+            Else
+                Session(strScrId + "Dsflds") = dsFlds
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Get entire value collection "
+    Private Sub GetDsfldsFrmSession()
+        Dim strScrId As String
+
+        Try
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not Session(strScrId + "Dsflds") Is Nothing Then
+                dsFlds = Session(strScrId + "Dsflds")
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Procedure To Refresh Session Value"
+    Private Sub ProcRefreshSessions()
+        Try
+            If Not IsNothing(Session("evUsrBrwLang")) Then
+                strlang = Session("evUsrBrwLang")
+            Else
+                strlang = Session("evBrDefLangId")
+            End If
+
+            tdBusDt.InnerText = Session("evBusnsDt")
+            sbDatePnl.InnerText = Now.Date
+            FnRecModifyStatus(False)
+            StrScrType = Request.QueryString("SCRTYP")
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Assigning entervalues to control"
+    Private Sub ProcAsgnEntValues()
+        Try
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
+            LBLCmpName.Text = Session("evCmpName")
+            tdPrdDesc.InnerText = Session("evPrdDesc")
+            sbUsrPnl.InnerText = Session("evUsrId") & "[" & Session("evJobRole") & "]"
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Save values to Data source "
+    Private Sub ProcDraftAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnSaveValues()
+
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+            Else
+                FnRetriveFromDs()
+                HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = True
+                ViewState("ClrNonKeyFlds") = True
+                HdnErrMsgTxt.Value = "-1"
+                FnShowMsgPage("F", True)
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Get values to Data source as History"
+    Private Sub ProcGetHistoryAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnGetHistoryValues()
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+            FnRetriveFromDs()
+            HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+
+            ViewState("ClrKeyFlds") = False
+            ViewState("ClrNonKeyFlds") = False
+            FnShowNonKeyFlds(False, True)
+            FnEnableBtnCtls(True)
+            SetFocus("txtGetIt")
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Get values to Data source as Draft"
+    Private Sub ProcGetDraftAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnGetDraftValues()
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+            FnRetriveFromDs()
+
+            HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+            ViewState("ClrKeyFlds") = False
+            ViewState("ClrNonKeyFlds") = False
+            FnShowNonKeyFlds(True, True)
+
+            FnEnableBtnCtls(True)
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Get values to Data source as Unauthoried"
+    Private Sub ProcGetUnauthorised()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnGetUnauthorised()
+            If lnstatus = Nothing Then
+                Exit Sub
+            ElseIf lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+            FnRetriveFromDs()
+
+            HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+            ViewState("ClrKeyFlds") = False
+            ViewState("ClrNonKeyFlds") = False
+            FnShowNonKeyFlds(False, False)
+            FnEnableKeyCtls(False)
+            FnEnableSubKeyCtls(False)
+            FnEnableBtnCtls(True)
+            SetFocus("txtGetIt")
+        Catch ex As Exception
+            Throw
+        End Try
+
+    End Sub
+#End Region
+
+#Region "Save values to Data source "
+    Private Sub ProcApprovalAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnSaveValues()
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+            FnRetriveFromDs()
+
+            HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+
+            ViewState("ClrKeyFlds") = True
+            ViewState("ClrNonKeyFlds") = True
+            HdnErrMsgTxt.Value = "-1"
+            FnShowMsgPage("AP", True)
+        Catch ex As Exception
+            Throw
+        End Try
+
+    End Sub
+#End Region
+
+#Region "Save values to Data source "
+    Private Sub ProcRejectAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnSaveValues()
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+            FnRetriveFromDs()
+
+            HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+
+            ViewState("ClrKeyFlds") = True
+            ViewState("ClrNonKeyFlds") = True
+            HdnErrMsgTxt.Value = "-1"
+            FnShowMsgPage("R", True)
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Save values to Data source "
+    Private Sub ProcConfirmAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnSaveValues()
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+            FnRetriveFromDs()
+
+            HDNDynTlBrChange.Value = ToolTxt.Value + "#" + HDNDynTlBrChange.Value
+
+            ViewState("ClrKeyFlds") = True
+            ViewState("ClrNonKeyFlds") = True
+            HdnErrMsgTxt.Value = "-1"
+            FnShowMsgPage("CN", True)
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+#Region "Execute Values to Data source "
+    Private Sub ProcExecuteAction()
+        Dim lnstatus As Object
+
+        Try
+            lnstatus = FnExecuteValues()
+            If lnstatus <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim, False)
+                Exit Sub
+            End If
+
+            HdnErrMsgTxt.Value = "-1"
+            FnShowMsgPage("E", True)
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,494 @@
+#Region "Namespace"
+
+Imports System.Data
+Imports TTDateWeb
+Imports TTtext
+Imports System.Data.SqlClient
+Imports System.Web.UI
+Imports WELNONOFRW.FRW
+Imports TTDataAccess.DatabaseAccess
+Imports DAL_BRS.DAL.BRS
+Imports OM_BRS.BRS
+#End Region
+
+Partial Public Class UL_clrRetnMark_Add
+    Inherits System.Web.UI.Page
+
+#Region "Events"
+
+    Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
+        Try
+            'Clean up variables
+            ActionTag = Nothing
+            objErr = Nothing
+            objTdll = Nothing
+            objUIFunctions = Nothing
+            StrSeperator = Nothing
+            strlang = Nothing
+            dsXML = Nothing
+            StrErrMsg = Nothing
+            blnAllowOverride = Nothing
+            StrRtnErrMsg = Nothing
+            StrXmlCaption = Nothing
+            StrDetXmlSchema = Nothing
+            dsFlds = Nothing
+            objAudTrl = Nothing
+            objSecurity = Nothing
+            ObjWELNONO = Nothing
+            objXmlMsg = Nothing
+            ObjOmMgr = Nothing
+            ColnEntVar = Nothing
+            objOMan = Nothing
+            IsChildPage = False
+            blnHasChildPage = Nothing
+            StrOpenPageName = Nothing
+            StrAddPageName = Nothing
+        Catch Excp As Exception
+            TTErrorHandler.ExceptionManager.Publish(Excp)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, Excp)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Procedures"
+
+    Private Sub procInitEntVar()
+        Try
+            ReDim ColnEntVar(23)
+            ColnEntVar(0) = New Collection
+            ColnEntVar(0).Add(Session("evUsrId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(0).Add("evUsrId", "NAME", Nothing, Nothing)
+            ColnEntVar(1) = New Collection
+            ColnEntVar(1).Add(Session("evJobRole"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(1).Add("evJobRole", "NAME", Nothing, Nothing)
+            ColnEntVar(2) = New Collection
+            ColnEntVar(2).Add(Session("evLogDt"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(2).Add("evLogDt", "NAME", Nothing, Nothing)
+            ColnEntVar(3) = New Collection
+            ColnEntVar(3).Add(Session("evLogTime"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(3).Add("evLogTime", "NAME", Nothing, Nothing)
+            ColnEntVar(4) = New Collection
+            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(4).Add("evMnuId", "NAME", Nothing, Nothing)
+            ColnEntVar(5) = New Collection
+            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(5).Add("evScrId", "NAME", Nothing, Nothing)
+            ColnEntVar(6) = New Collection
+            ColnEntVar(6).Add("Z", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(6).Add("evOprtnTag", "NAME", Nothing, Nothing)
+            ColnEntVar(7) = New Collection
+            ColnEntVar(7).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(7).Add("evRecStatus", "NAME", Nothing, Nothing)
+            ColnEntVar(8) = New Collection
+            ColnEntVar(8).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(8).Add("evTaskName", "NAME", Nothing, Nothing)
+            ColnEntVar(9) = New Collection
+            ColnEntVar(9).Add(Session("evBrId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(9).Add("evBrId", "NAME", Nothing, Nothing)
+            ColnEntVar(10) = New Collection
+            ColnEntVar(10).Add(Session("evBrName"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(10).Add("evBrName", "NAME", Nothing, Nothing)
+            ColnEntVar(11) = New Collection
+            ColnEntVar(11).Add(Session("evBusnsDt"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(11).Add("evBusnsDt", "NAME", Nothing, Nothing)
+            ColnEntVar(12) = New Collection
+            ColnEntVar(12).Add(Session("evBrCyId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(12).Add("evBrCyId", "NAME", Nothing, Nothing)
+            ColnEntVar(13) = New Collection
+            ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(13).Add("evBrDefLangId", "NAME", Nothing, Nothing)
+            ColnEntVar(14) = New Collection
+            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(14).Add("evAccessRights", "NAME", Nothing, Nothing)
+            ColnEntVar(15) = New Collection
+            ColnEntVar(15).Add(Session("evDateTime"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(15).Add("evDateTime", "NAME", Nothing, Nothing)
+            ColnEntVar(16) = New Collection
+            ColnEntVar(16).Add(Session("evUsrBrwLang"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(16).Add("evUsrBrwLang", "NAME", Nothing, Nothing)
+            ColnEntVar(17) = New Collection
+            ColnEntVar(17).Add(Session.SessionID, "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(17).Add("evGenUniqueID", "NAME", Nothing, Nothing)
+            ColnEntVar(18) = New Collection
+            ColnEntVar(18).Add("", "INNERTEXT")
+            ColnEntVar(18).Add("evOMSplValue", "NAME")
+            ColnEntVar(19) = New Collection
+            ColnEntVar(19).Add("", "INNERTEXT")
+            ColnEntVar(19).Add("evOMSessionValue", "NAME")
+            ColnEntVar(20) = New Collection
+            ColnEntVar(20).Add(Session("evCmpName"), "INNERTEXT")
+            ColnEntVar(20).Add("evCmpName", "NAME")
+            ColnEntVar(21) = New Collection
+            ColnEntVar(21).Add("", "INNERTEXT")
+            ColnEntVar(21).Add("evRecModifiedStatus", "NAME")
+            ColnEntVar(22) = New Collection
+            ColnEntVar(22).Add("", "INNERTEXT")
+            ColnEntVar(22).Add("evModifiedBy", "NAME")
+            ColnEntVar(23) = New Collection
+            ColnEntVar(23).Add("", "INNERTEXT")
+            ColnEntVar(23).Add("evModifiedDate", "NAME")
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''''''''''''''''''''''''''''''''''''
+    ' Program for Up Menu Button Click
+    '''''''''''''''''''''''''''''''''''''
+    Private Sub ProcBtnUp()
+        Try
+            Dim UpMenudetl As New DataSet
+            Dim drMenu As DataRow
+            Dim strUpMenu As String
+            Dim strNextMenu As String
+            Dim strMenuType As String
+            Dim strMenuScript As String
+            Dim strPageQueryString As String
+            UpMenudetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            If UpMenudetl.Tables.Count > 0 Then
+                drMenu = UpMenudetl.Tables(0).Rows(0)
+                strPageQueryString = HdnPageQryStrVal.Value
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
+                strUpMenu = FnChkDBNull(drMenu("link").Trim, "String")
+                strMenuType = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                If strMenuType = "M" Then
+                    strNextMenu = strUpMenu
+                Else
+                    strNextMenu = strUpMenu & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) &
+                                "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) &
+                                "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) &
+                                "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                End If
+                HdnPageQryStrVal.Value = strPageQueryString
+                drMenu = Nothing
+                strMenuScript = "<SCRIPT language='javascript'>FnLinkUp('" & strNextMenu & "')</SCRIPT>"
+                RegisterStartupScript("UpMenu", strMenuScript)
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''''''''''''''''''''''''''''
+    '' Click Actions on Close
+    ''''''''''''''''''''''''''''
+    Private Sub ProcBtnClose()
+        Try
+            Dim Menudetl As New DataSet
+            Dim drMenu As DataRow
+            Dim strUpMenu As String
+            Dim strNextMenu As String
+            Dim strMenuType As String
+            Dim strMenuScript As String
+            Dim strPageQueryString As String
+            Menudetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            If Menudetl.Tables.Count > 0 Then
+                drMenu = Menudetl.Tables(0).Rows(0)
+                strPageQueryString = HdnPageQryStrVal.Value
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
+                strUpMenu = FnChkDBNull(drMenu("link").Trim, "String")
+                strMenuType = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                If strMenuType = "M" Then
+                    strNextMenu = strUpMenu
+                Else
+                    strNextMenu = strUpMenu & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) &
+                                "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) &
+                                "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) &
+                                "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                End If
+                HdnPageQryStrVal.Value = strPageQueryString
+                drMenu = Nothing
+                strMenuScript = "<SCRIPT language='javascript'>FnLinkUp('" & strNextMenu & "')</SCRIPT>"
+                RegisterStartupScript("CloseMenu", strMenuScript)
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    Private Sub AsgnEntColintoStorage()
+        Try
+            Dim strScrID As String
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Session(strScrID & "EntColl") Is Nothing Then
+                Session.Add(strScrID & "EntColl", ColnEntVar)
+            Else
+                Session(strScrID & "EntColl") = ColnEntVar
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    Private Sub GetEntColFrmStorage()
+        Try
+            Dim strScrID As String
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not Session(strScrID & "EntColl") Is Nothing Then
+                ColnEntVar = Session(strScrID & "EntColl")
+            Else
+                procInitEntVar()
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    Private Sub AsgnDsfldsintoSession()
+        Try
+            Dim strScrID As String
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Session(strScrID & "Dsflds") Is Nothing Then
+                Session.Add(strScrID & "Dsflds", dsFlds)
+            Else
+                Session(strScrID & "Dsflds") = dsFlds
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+
+    End Sub
+
+    Private Sub GetDsfldsFrmSession()
+        Try
+            Dim strScrID As String
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not Session(strScrID & "Dsflds") Is Nothing Then
+                dsFlds = Session(strScrID & "Dsflds")
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''''''''''''''''''''
+    'Refresh Web Form
+    ''''''''''''''''''''
+    Private Sub ProcRefreshSessions()
+        Try
+            '''''''''''''''''''''
+            'Get data from Session
+            '''''''''''''''''''''
+            'Recreating Languge code to bind Error Msg
+            If Not IsNothing(Session("evUsrBrwLang")) Then
+                strlang = Session("evUsrBrwLang")
+            Else
+                strlang = Session("evBrDefLangId")
+            End If
+            tdBusDt.InnerText = Session("evBusnsDt")
+            sbDatePnl.InnerText = Now.Date
+            FnRecModifyStatus(False)
+            StrScrType = Request.QueryString("SCRTYP")
+
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''''''''''''''''''''''''''''''''''''''''''''''
+    'Procedure for get value from session and pass
+    ''''''''''''''''''''''''''''''''''''''''''''''
+    Private Sub ProcAsgnEntValues()
+        Try
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
+            LBLCmpName.Text = Session("evCmpName")
+            tdPrdDesc.InnerText = Session("evPrdDesc")
+            sbUsrPnl.InnerText = Session("evUsrId") & "[" & Session("evJobRole") & "]"
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''''
+    'Procedure to capture draft action
+    '''''''''''''''''''''''''''''''''''
+    Private Sub ProcDraftAction()
+        Try
+            Dim strRes
+            strRes = FnSaveValues()
+            If strRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim)
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = True
+                ViewState("ClrNonKeyFlds") = True
+                HdnErrMsgTxt.Value = "-1"
+                FnShowMsgPage("F", True)
+
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''''
+    'Procedure to get history Action
+    '''''''''''''''''''''''''''''''''''
+    Private Sub ProcGetHistoryAction()
+        Try
+            Dim StrRes
+            StrRes = FnGetHistoryValues()
+            If StrRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim) 'session error message
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = False
+                ViewState("ClrNonKeyFlds") = False
+                FnShowNonKeyFlds(False, True)
+                FnEnableBtnCtls(True)
+                SetFocus("txtGetIt")
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''''
+    'Procedure to get Draft Action
+    '''''''''''''''''''''''''''''''''''
+    Private Sub ProcGetDraftAction()
+        Try
+            Dim StrRes
+            StrRes = FnGetDraftValues()
+            If StrRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim) 'session error message
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = False
+                ViewState("ClrNonKeyFlds") = False
+                FnShowNonKeyFlds(True, True)
+                FnEnableBtnCtls(True)
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''
+    'Procedure for UnAuthorise record
+    '''''''''''''''''''''''''''''''''
+    Private Sub ProcGetUnauthorised()
+        Try
+            Dim StrRes
+            StrRes = FnGetUnauthorised()
+            If StrRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim) 'session error message
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = False
+                ViewState("ClrNonKeyFlds") = False
+                FnShowNonKeyFlds(False, False)
+                FnEnableKeyCtls(False)
+                FnEnableSubKeyCtls(False)
+                FnEnableBtnCtls(False)
+                datagrid1.Enabled = False
+                SetFocus("txtGetIt")
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''''''''''''''''''''''''''''''''''''
+    'Procedure to capture approval action
+    ''''''''''''''''''''''''''''''''''''''
+    Private Sub ProcApprovalAction()
+        Try
+            Dim strRes
+            strRes = FnSaveValues()
+            If strRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim)
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = True
+                ViewState("ClrNonKeyFlds") = True
+                HdnErrMsgTxt.Value = "-1"
+                FnShowMsgPage("AP", True)
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''''''
+    'Procedure to capture reject action
+    '''''''''''''''''''''''''''''''''''''
+    Private Sub ProcRejectAction()
+        Try
+            Dim strRes
+            strRes = FnSaveValues()
+            If strRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim)
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = True
+                ViewState("ClrNonKeyFlds") = True
+                HdnErrMsgTxt.Value = "-1"
+                FnShowMsgPage("R", True)
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''''''''
+    'Procedure to capture confirmation
+    '''''''''''''''''''''''''''''''''''''''
+    Private Sub ProcConfirmAction()
+        Try
+            Dim strRes
+            strRes = FnSaveValues()
+            If strRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim)
+            Else
+                FnRetriveFromDs()
+                HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
+                ViewState("ClrKeyFlds") = True
+                ViewState("ClrNonKeyFlds") = True
+                HdnErrMsgTxt.Value = "-1"
+                FnShowMsgPage("CN", True)
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+    '''''''''''''''''''''''''''''''''
+    'Procedure to capture Execute
+    '''''''''''''''''''''''''''''''''
+    Private Sub ProcExecuteAction()
+        Try
+            Dim strRes
+            strRes = FnExecuteValues()
+            If strRes <> "-1" Then
+                FnShowMsgPage(ToolTxt.Value.Trim)
+            Else
+                HdnErrMsgTxt.Value = "-1"
+                FnShowMsgPage("E", True)
+
+            End If
+        Catch Excp As Exception
+            Throw
+        End Try
+    End Sub
+
+#End Region
+
+End Class
