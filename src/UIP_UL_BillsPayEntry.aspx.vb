@@ -21,7 +21,6 @@ Partial Public Class UL_BillsPayEntry_View
 
     Private StrRtnErrMsg As String
     Dim ColnEntVar() As Collection
-    Private StrAddPageName As String
 
     ''============== TOOLBAR ACTION TRIGGER FUNCTION ============ IT CALLS VARIOUS PROCEDURE AS PER THE DEFINED TOOLBAR ACTION ===============
 
@@ -212,7 +211,7 @@ Partial Public Class UL_BillsPayEntry_View
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
         Try
             Dim RtnMessage As XmlDocument
-            Dim eleErr As Xml.XmlNode
+            Dim eleErr As System.Xml.XmlNode
             Dim CNodeCol As Integer
             RtnMessage = New XmlDocument
             Call RtnMessage.LoadXml(StrXML)
@@ -228,7 +227,7 @@ Partial Public Class UL_BillsPayEntry_View
 
     Private Function FnMsgBoxSettings(ByVal XDoc As XmlDocument, ByRef StrBtnType As String, ByRef StrDefFocus As String, ByRef StrDefEvent As String)
         Try
-            Dim eleErr As Xml.XmlElement
+            Dim eleErr As System.Xml.XmlElement
             eleErr = XDoc.SelectSingleNode("ERRMSG")("MSGBOXSET")
             StrBtnType = eleErr("BTNTYPE").InnerText
             StrDefFocus = eleErr("DEFFOCUS").InnerText
@@ -329,8 +328,8 @@ Partial Public Class UL_BillsPayEntry_View
 
     Private Function FnSetTagValue(ByVal XMLStr As String, ByVal TagName As String, ByVal value As String) As String
         Try
-            Dim XDoc As Xml.XmlDocument
-            XDoc = New Xml.XmlDocument
+            Dim XDoc As System.Xml.XmlDocument
+            XDoc = New System.Xml.XmlDocument
             XDoc.LoadXml(XMLStr)
             Dim eleW As XmlElement = XDoc.GetElementsByTagName(TagName).Item(0)
             eleW.InnerXml = FnGetTagValue(XMLStr, "MSGVALUE") + value
@@ -343,8 +342,8 @@ Partial Public Class UL_BillsPayEntry_View
 
     Private Function FnGetTagValue(ByVal Str As String, ByVal TagName As String) As String
         Try
-            Dim XDoc As Xml.XmlDocument
-            XDoc = New Xml.XmlDocument
+            Dim XDoc As System.Xml.XmlDocument
+            XDoc = New System.Xml.XmlDocument
             XDoc.LoadXml(Str)
             Dim eltNodelist As XmlNodeList = XDoc.GetElementsByTagName(TagName)
             If eltNodelist.Count > 0 Then

@@ -243,7 +243,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
         End Try
     End Function
 
-    Private Function FnAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
+    Private Function FnAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
         Try
             Dim StrQuery As String
             Dim StrSelectList As XmlNodeList

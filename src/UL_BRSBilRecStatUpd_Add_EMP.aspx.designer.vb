@@ -480,7 +480,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDGrdActDet As Global.Grid
+    Protected WithEvents GRDGrdActDet As Global.WELNONO.Grid
 
     '''<summary>
     '''GRDGrdStatUpd control.
@@ -489,7 +489,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDGrdStatUpd As Global.Grid
+    Protected WithEvents GRDGrdStatUpd As Global.WELNONO.Grid
 
     '''<summary>
     '''HDNBRDID_BRS_tInstrAcctLink control.

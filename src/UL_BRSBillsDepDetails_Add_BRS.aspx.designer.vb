@@ -485,7 +485,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDGrdActDet As Global.Grid
+    Protected WithEvents GRDGrdActDet As Global.WELNONO.Grid
 
     '''<summary>
     '''GRDGrdStatUpd control.
@@ -494,7 +494,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDGrdStatUpd As Global.Grid
+    Protected WithEvents GRDGrdStatUpd As Global.WELNONO.Grid
 
     '''<summary>
     '''HDNBRDID_BRS_tInstrAcctLink control.

@@ -6,6 +6,7 @@ Imports TT.DO
 Imports System.Web.UI.Page
 Imports WELNONOFRW.FRW
 Imports WELNONO.DB_BRS
+Imports WELNONO.Global_asax
 
 Partial Public Class UL_BillsPayEntry_View
     Inherits System.Web.UI.Page

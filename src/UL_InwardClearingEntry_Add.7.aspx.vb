@@ -407,7 +407,7 @@ Partial Class UL_InwardClearingEntry_Add
     ''' Returns "" when the tag is absent.
     ''' </summary>
     Private Function FnGetTagValue(ByVal Str As String, ByVal TagName As String) As String
-        Dim xmlNodeList As Xml.XmlNodeList
+        Dim xmlNodeList As System.Xml.XmlNodeList
         Try
             Dim Dom As New XmlDocument()
             Dom.LoadXml(Str)

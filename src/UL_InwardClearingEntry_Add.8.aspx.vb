@@ -10,7 +10,6 @@ Imports System.Web.HttpServerUtility
 Imports System.Data.SqlClient
 Imports System.Web.HttpApplication
 Imports Microsoft.VisualBasic
-Imports System.Enum
 Imports System.Collections
 
 Partial Public Class UL_InwardClearingEntry_Add
@@ -216,11 +215,11 @@ Partial Public Class UL_InwardClearingEntry_Add
     ''' PageCtlName has a PageCtlCaption. Otherwise the document is untouched and strCaptn is
     ''' returned.
     ''' </summary>
-    Private Function FnAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
+    Private Function FnAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
         Try
             Dim StrXPath As String
-            Dim XmlNodL As Xml.XmlNodeList
-            Dim XmlNod As Xml.XmlNode
+            Dim XmlNodL As System.Xml.XmlNodeList
+            Dim XmlNod As System.Xml.XmlNode
             Dim blnValSetFrmResDoc As Boolean
             blnValSetFrmResDoc = False
             If Not ResValue = Nothing Then

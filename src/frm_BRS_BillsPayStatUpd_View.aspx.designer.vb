@@ -305,7 +305,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDGrdAccDet As Global.Grid
+    Protected WithEvents GRDGrdAccDet As Global.WELNONO.Grid
 
     '''<summary>
     '''GRDGrdPayDet control.
@@ -314,7 +314,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDGrdPayDet As Global.Grid
+    Protected WithEvents GRDGrdPayDet As Global.WELNONO.Grid
 
     '''<summary>
     '''HDNBRDID_BRS_tInstrAcctLink control.

@@ -1,0 +1,359 @@
+Imports System.Xml
+Imports WELNONOFRW.FRW.TTXMLMessage
+Imports WELNONOFRW.FRW.TTDeveloper
+
+''' <summary>
+''' The record life cycle that every object manager (OM) shares. A page sends the request XML
+''' (entity variables, the DETAIL dataset, ERRMSG); the OM answers String(): (0) "-1" on success,
+''' (1) the reply XML with the ERRMSG the page shows.
+''' A record is one row of the screen's header table (and its grid rows in the detail tables),
+''' keyed by the key columns and by its status: A authorised, U unauthorised, F draft,
+''' H a previous authorised version.
+''' </summary>
+Public MustInherit Class OM_Record
+    Public Property ScrXmlCaption As String
+    Public Property ScrXmlSchema As String
+
+    Protected ObjWELNONO As New DAL_WELNONO.clsWELNONO
+    Protected objXmlMsg As New clsXMLMessage
+    Protected objTdll As New StrManip
+    Protected ColnEntVar() As Collection
+    Protected dsFlds As DataSet
+    Protected blnAllowOverride As Boolean
+    Private StrRtnErrMsg As Object
+
+    Private Shared ReadOnly ArrEntNames() As String = [Enum].GetNames(GetType(enumColnEntVar)).Where(Function(s) s <> "Cnt").ToArray
+
+#Region "What each OM declares"
+    ''' <summary>The table of the record, in the database and in dsFlds.</summary>
+    Protected MustOverride ReadOnly Property StrHdrTable As String
+    ''' <summary>The key columns of the header table.</summary>
+    Protected MustOverride ReadOnly Property ArrKeyCols As String()
+    ''' <summary>Grid rows kept with the record: dsFlds table, its column with the grid XML, database table.</summary>
+    Protected Overridable ReadOnly Property ArrGrids As String()()
+        Get
+            Return New String()() {}
+        End Get
+    End Property
+
+    ''' <summary>Rules checked before a record is confirmed; a message refuses it.</summary>
+    Protected Overridable Function FnValidate() As String
+        Return ""
+    End Function
+
+    ''' <summary>A UI event of the screen; a message refuses it.</summary>
+    Protected Overridable Function FnUIEvent(ByVal StrCtlName As String) As String
+        Return ""
+    End Function
+
+    ''' <summary>The screen's processing (E); a message refuses it.</summary>
+    Protected Overridable Function FnExecute() As String
+        Return "Nothing to process on this screen."
+    End Function
+#End Region
+
+#Region "Entry points called by the pages"
+    Public Function FnInitPage(ByVal StrXml As String, ByVal blnOverride As Boolean) As String()
+        Try
+            FnReadRequest(StrXml, blnOverride)
+            Return FnReply(True, "")
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnFetchFrmDB(ByVal StrXml As String, ByVal blnOverride As Boolean) As String()
+        Try
+            FnReadRequest(StrXml, blnOverride)
+            Dim StrTag As String = Right(FnEnt("evOprtnTag"), 1)
+            Select Case StrTag
+                Case "N"
+                    If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, "A record with these keys already exists.")
+                    Return FnReply(True, "")
+                Case "M", "V"
+                    If Not FnLoad("A") Then Return FnReply(False, "No authorised record with these keys.")
+                    FnSetEnt("evRecModifiedStatus", IIf(FnExists("U"), "Y", ""))
+                Case "U"
+                    If Not FnLoad("U") Then Return FnReply(False, "No record with these keys is waiting for authorisation.")
+                Case "G"
+                    If Not FnLoad("F") Then Return FnReply(False, "No draft with these keys.")
+                Case "H"
+                    If Not FnLoad("H") Then Return FnReply(False, "No previous version of this record.")
+                Case Else
+                    Return FnReply(False, "Unknown action " & StrTag & ".")
+            End Select
+            Return FnReply(True, "")
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnSetToDB(ByVal StrXml As String, ByVal blnOverride As Boolean) As String()
+        Try
+            FnReadRequest(StrXml, blnOverride)
+            Dim StrTag As String = FnEnt("evOprtnTag")
+            Dim StrMsg As String
+            Select Case Right(StrTag, 1)
+                Case "C"
+                    If Left(StrTag, 1) = "N" AndAlso (FnExists("A") OrElse FnExists("U")) Then Return FnReply(False, "A record with these keys already exists.")
+                    If Left(StrTag, 1) = "M" AndAlso Not FnExists("A") Then Return FnReply(False, "No authorised record with these keys.")
+                    StrMsg = FnValidate()
+                    If StrMsg <> "" Then Return FnReply(False, StrMsg)
+                    FnDelete("F")
+                    FnSave("U")
+                    Return FnReply(True, "Record saved; it waits for authorisation.", "Process")
+                Case "F"
+                    FnSave("F")
+                    Return FnReply(True, "Draft saved.", "Process")
+                Case "A"
+                    If Not FnExists("U") Then Return FnReply(False, "No record with these keys is waiting for authorisation.")
+                    FnSetStatus("A", "H")
+                    FnSetStatus("U", "A")
+                    Return FnReply(True, "Record authorised.", "Process")
+                Case "R"
+                    If Not FnExists("U") Then Return FnReply(False, "No record with these keys is waiting for authorisation.")
+                    FnDelete("U")
+                    Return FnReply(True, "Record rejected.", "Process")
+                Case "E"
+                    StrMsg = FnExecute()
+                    If StrMsg <> "" Then Return FnReply(False, StrMsg)
+                    Return FnReply(True, "Processing done.", "Process")
+                Case "P"
+                    If Not FnExists("A") AndAlso Not FnExists("U") Then Return FnReply(False, "No record with these keys to print.")
+                    dsFlds.Tables("TBLCONTROLDEF").Rows(0)("URL") = "/Includes/TTReport.aspx?TBL=" & StrHdrTable & "&KEY=" & System.Web.HttpUtility.UrlEncode(FnKeyFields())
+                    Return FnReply(True, "")
+            End Select
+            Return FnReply(False, "Unknown action " & StrTag & ".")
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnDeleteFrmDB(ByVal StrXml As String, ByVal blnOverride As Boolean) As String()
+        Try
+            FnReadRequest(StrXml, blnOverride)
+            If Not FnExists("A") Then Return FnReply(False, "No authorised record with these keys.")
+            FnDelete("A")
+            FnDelete("U")
+            FnDelete("F")
+            Return FnReply(True, "Record deleted.", "Process")
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnCallFrmUIEvent(ByVal StrXml As String, ByVal StrCtlName As String, ByVal StrEventName As String, ByVal blnOverride As Boolean) As String()
+        Try
+            FnReadRequest(StrXml, blnOverride)
+            Dim StrMsg As String = FnUIEvent(StrCtlName)
+            Return FnReply(StrMsg = "", StrMsg)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    ''' <summary>The list items of a purpose (text, value) as DataSet XML.</summary>
+    Public Function FnRtnListItem(ByVal StrPurpose As String, ByVal StrXml As String, Optional ByVal blnOverride As Boolean = False) As String
+        Try
+            Dim dsList As New DataSet
+            dsList.Tables.Add(ObjWELNONO.FnGetDataTable("SELECT Descr, Value FROM SAM_tGeneral WHERE Purpose = @Purpose ORDER BY SortOrder", "@Purpose", StrPurpose))
+            Return dsList.GetXml
+        Catch
+            Throw
+        End Try
+    End Function
+#End Region
+
+#Region "Request and reply"
+    Private Sub FnReadRequest(ByVal StrXml As String, ByVal blnOverride As Boolean)
+        blnAllowOverride = blnOverride
+        ReDim ColnEntVar(ArrEntNames.Length - 1)
+        For IntIdx As Integer = 0 To ArrEntNames.Length - 1
+            ColnEntVar(IntIdx) = New Collection
+            ColnEntVar(IntIdx).Add("", "INNERTEXT")
+            ColnEntVar(IntIdx).Add(ArrEntNames(IntIdx), "NAME")
+        Next
+        dsFlds = Nothing
+        objXmlMsg.FnGetEntityXML(StrXml, ColnEntVar, dsFlds, StrRtnErrMsg)
+        FnSetEnt("evOMSplValue", "")
+        FnSetEnt("evOMSessionValue", "")
+    End Sub
+
+    ''' <summary>The reply: status, and the message of the given type (Validations when refused).</summary>
+    Protected Function FnReply(ByVal blnSuccess As Boolean, ByVal StrMsg As String, Optional ByVal StrType As String = "Validations") As String()
+        Dim StrErr As String = "<ERRMSG></ERRMSG>"
+        If StrMsg <> "" Then
+            If Not blnSuccess Then StrType = "Validations"
+            StrErr = objXmlMsg.FuncAppendMessage(StrErr, "", StrType, StrMsg, "")
+        End If
+        Return New String() {IIf(blnSuccess, "-1", "0"), objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErr)}
+    End Function
+
+    Protected Function FnEnt(ByVal StrName As String) As String
+        For Each ColEnt As Collection In ColnEntVar
+            If ColEnt("NAME") = StrName Then Return Convert.ToString(ColEnt("INNERTEXT"))
+        Next
+        Return ""
+    End Function
+
+    Protected Sub FnSetEnt(ByVal StrName As String, ByVal StrValue As String)
+        For Each ColEnt As Collection In ColnEntVar
+            If ColEnt("NAME") = StrName Then
+                ColEnt.Remove("INNERTEXT")
+                ColEnt.Add(StrValue, "INNERTEXT")
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Row 0 of a dsFlds table.</summary>
+    Protected Function FnDsRow(ByVal StrTable As String) As DataRow
+        Dim dtRow As DataTable = dsFlds.Tables(StrTable)
+        If dtRow.Rows.Count = 0 Then dtRow.Rows.Add(dtRow.NewRow)
+        Return dtRow.Rows(0)
+    End Function
+
+    ''' <summary>A value of row 0 of a dsFlds table, "" when null.</summary>
+    Protected Function FnDsVal(ByVal StrTable As String, ByVal StrCol As String) As String
+        Return Trim(Convert.ToString(FnDsRow(StrTable)(StrCol)))
+    End Function
+#End Region
+
+#Region "Record storage"
+    Private Function FnKeyWhere(ByVal LstParams As List(Of Object)) As String
+        Dim StrWhere As String = ""
+        For Each StrKey As String In ArrKeyCols
+            StrWhere &= " AND " & StrKey & " = @k" & StrKey
+            LstParams.Add("@k" & StrKey)
+            LstParams.Add(FnDsVal(StrHdrTable, StrKey))
+        Next
+        Return StrWhere
+    End Function
+
+    ''' <summary>The key values joined by the GetIt delimiter.</summary>
+    Protected Function FnKeyFields() As String
+        Return String.Join("/", ArrKeyCols.Select(Function(k) FnDsVal(StrHdrTable, k)).ToArray)
+    End Function
+
+    Protected Function FnExists(ByVal StrStatus As String) As Boolean
+        Dim LstParams As New List(Of Object)({"@Status", StrStatus})
+        Return CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM " & StrHdrTable & " WHERE RecStatus = @Status" & FnKeyWhere(LstParams), LstParams.ToArray)) > 0
+    End Function
+
+    Private Function FnColumns(ByVal StrTable As String) As List(Of String)
+        Dim LstCols As New List(Of String)
+        For Each rowCol As DataRow In ObjWELNONO.FnGetDataTable("PRAGMA table_info(" & StrTable & ")").Rows
+            LstCols.Add(CStr(rowCol("name")))
+        Next
+        Return LstCols
+    End Function
+
+    ''' <summary>Writes the record from dsFlds with the given status, replacing the one it had.</summary>
+    Private Sub FnSave(ByVal StrStatus As String)
+        FnDelete(StrStatus)
+        Dim LstKeys As New List(Of Object)
+        Dim IntVersion As Integer = CInt(ObjWELNONO.FnExecuteScalar("SELECT IFNULL(MAX(Version), 0) + 1 FROM " & StrHdrTable & " WHERE 1 = 1" & FnKeyWhere(LstKeys), LstKeys.ToArray))
+        Dim dicStatus As New Dictionary(Of String, Object) From {
+            {"RecStatus", StrStatus}, {"Version", IntVersion}, {"KeyFields", FnKeyFields()},
+            {"ModifiedBy", FnEnt("evUsrId")}, {"ModifiedDate", FnEnt("evDateTime")}}
+        FnInsertRow(StrHdrTable, FnDsRow(StrHdrTable), dicStatus)
+        For Each ArrGrid As String() In ArrGrids
+            Dim dsGrid As DataSet = objTdll.FnXMLToDS(FnDsVal(ArrGrid(0), ArrGrid(1)), "")
+            If dsGrid.Tables.Count = 0 Then Continue For
+            For Each StrKey As String In ArrKeyCols
+                dicStatus(StrKey) = FnDsVal(StrHdrTable, StrKey)
+            Next
+            For Each rowGrid As DataRow In dsGrid.Tables(0).Rows
+                FnInsertRow(ArrGrid(2), rowGrid, dicStatus)
+            Next
+        Next
+        FnSetEnt("evRecStatus", FnStatusName(StrStatus))
+    End Sub
+
+    Private Sub FnInsertRow(ByVal StrTable As String, ByVal rowData As DataRow, ByVal dicFixed As Dictionary(Of String, Object))
+        Dim LstCols As New List(Of String)
+        Dim LstParams As New List(Of Object)
+        For Each StrCol As String In FnColumns(StrTable)
+            If dicFixed.ContainsKey(StrCol) Then
+                LstParams.AddRange({"@" & StrCol, dicFixed(StrCol)})
+            ElseIf rowData.Table.Columns.Contains(StrCol) Then
+                LstParams.AddRange({"@" & StrCol, Convert.ToString(rowData(StrCol))})
+            Else
+                Continue For
+            End If
+            LstCols.Add(StrCol)
+        Next
+        ObjWELNONO.FnExecuteNonQuery("INSERT INTO " & StrTable & " (" & String.Join(", ", LstCols) & ") VALUES (@" & String.Join(", @", LstCols) & ")", LstParams.ToArray)
+    End Sub
+
+    Private Sub FnDelete(ByVal StrStatus As String)
+        For Each StrTable As String In FnRecordTables()
+            Dim LstParams As New List(Of Object)({"@Status", StrStatus})
+            ObjWELNONO.FnExecuteNonQuery("DELETE FROM " & StrTable & " WHERE RecStatus = @Status" & FnKeyWhere(LstParams), LstParams.ToArray)
+        Next
+    End Sub
+
+    Private Sub FnSetStatus(ByVal StrFrom As String, ByVal StrTo As String)
+        For Each StrTable As String In FnRecordTables()
+            Dim LstParams As New List(Of Object)({"@From", StrFrom, "@To", StrTo, "@By", FnEnt("evUsrId"), "@Date", FnEnt("evDateTime")})
+            Dim StrSet As String = IIf(StrTable = StrHdrTable, ", ModifiedBy = @By, ModifiedDate = @Date", "")
+            ObjWELNONO.FnExecuteNonQuery("UPDATE " & StrTable & " SET RecStatus = @To" & StrSet & " WHERE RecStatus = @From" & FnKeyWhere(LstParams), LstParams.ToArray)
+        Next
+        If StrTo <> "H" Then FnSetEnt("evRecStatus", FnStatusName(StrTo))
+    End Sub
+
+    Private Function FnRecordTables() As List(Of String)
+        Dim LstTables As New List(Of String) From {StrHdrTable}
+        For Each ArrGrid As String() In ArrGrids
+            LstTables.Add(ArrGrid(2))
+        Next
+        Return LstTables
+    End Function
+
+    ''' <summary>Reads the record with the given status (the latest version) into dsFlds.</summary>
+    Protected Function FnLoad(ByVal StrStatus As String) As Boolean
+        Dim LstParams As New List(Of Object)({"@Status", StrStatus})
+        Dim dtHdr As DataTable = ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrHdrTable & " WHERE RecStatus = @Status" & FnKeyWhere(LstParams) & " ORDER BY Version DESC LIMIT 1", LstParams.ToArray)
+        If dtHdr.Rows.Count = 0 Then Return False
+        Dim rowHdr As DataRow = dtHdr.Rows(0)
+        FnCopyRow(rowHdr, FnDsRow(StrHdrTable))
+        For Each ArrGrid As String() In ArrGrids
+            LstParams = New List(Of Object)({"@Status", StrStatus, "@Version", rowHdr("Version")})
+            Dim dtGrid As DataTable = ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE RecStatus = @Status AND Version = @Version" & FnKeyWhere(LstParams) & " ORDER BY rowid", LstParams.ToArray)
+            FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(dtGrid)
+        Next
+        FnSetEnt("evRecStatus", FnStatusName(StrStatus))
+        FnSetEnt("evModifiedBy", Convert.ToString(rowHdr("ModifiedBy")))
+        FnSetEnt("evModifiedDate", Convert.ToString(rowHdr("ModifiedDate")))
+        Return True
+    End Function
+
+    ''' <summary>Grid rows as the grid XML the pages bind (the record's own columns only).</summary>
+    Protected Function FnGridXml(ByVal dtGrid As DataTable) As String
+        For Each StrCol As String In {"RecStatus", "Version", "KeyFields"}.Concat(ArrKeyCols)
+            If dtGrid.Columns.Contains(StrCol) Then dtGrid.Columns.Remove(StrCol)
+        Next
+        If dtGrid.Rows.Count = 0 Then Return ""
+        Dim dsGrid As New DataSet
+        dtGrid.TableName = "Table"
+        dsGrid.Tables.Add(dtGrid)
+        Return dsGrid.GetXml
+    End Function
+
+    Private Sub FnCopyRow(ByVal rowFrom As DataRow, ByVal rowTo As DataRow)
+        For Each colTo As DataColumn In rowTo.Table.Columns
+            If rowFrom.Table.Columns.Contains(colTo.ColumnName) AndAlso Not IsDBNull(rowFrom(colTo.ColumnName)) Then
+                rowTo(colTo) = rowFrom(colTo.ColumnName)
+            End If
+        Next
+    End Sub
+
+    Private Function FnStatusName(ByVal StrStatus As String) As String
+        Select Case StrStatus
+            Case "A" : Return "Authorised"
+            Case "U" : Return "Unauthorised"
+            Case "F" : Return "Draft"
+            Case Else : Return "History"
+        End Select
+    End Function
+#End Region
+End Class

@@ -1,0 +1,97 @@
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+Imports System.Web
+
+''' <summary>
+''' A browser for the tests: keeps the cookie, reads the form fields of the last page (inputs,
+''' selected options, text areas) and posts them back with the changed fields and the
+''' __EVENTTARGET of a server button, as the page's script does.
+''' </summary>
+Public Class WebSession
+    Public Shared ReadOnly BaseUrl As String = If(Environment.GetEnvironmentVariable("WELNONO_URL"), "http://127.0.0.1:8180")
+    Private ReadOnly objClient As HttpClient
+    Public Property Html As String = ""
+    Public Property Url As String = ""
+    Public ReadOnly Fields As New Dictionary(Of String, String)
+
+    Public Sub New()
+        objClient = New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer, .AllowAutoRedirect = True})
+        objClient.Timeout = TimeSpan.FromSeconds(60)
+    End Sub
+
+    Public Function GetPage(ByVal StrPath As String) As String
+        Return FnRead(objClient.GetAsync(FnAbs(StrPath)).Result)
+    End Function
+
+    ''' <summary>Posts the form back: its fields, the given changes, and the event target (a server button's name).</summary>
+    Public Function Post(ByVal StrTarget As String, Optional ByVal DicChanges As Dictionary(Of String, String) = Nothing, Optional ByVal StrSubmit As String = Nothing) As String
+        Dim DicPost As New Dictionary(Of String, String)(Fields)
+        If DicChanges IsNot Nothing Then
+            For Each kv In DicChanges
+                DicPost(kv.Key) = kv.Value
+            Next
+        End If
+        DicPost("__EVENTTARGET") = If(StrTarget, "")
+        DicPost("__EVENTARGUMENT") = ""
+        If StrSubmit IsNot Nothing Then DicPost(StrSubmit) = "x"
+        Dim StrAction As String = Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value
+        Dim StrTo As String = New Uri(New Uri(Url), HttpUtility.HtmlDecode(StrAction)).ToString
+        Return FnRead(objClient.PostAsync(StrTo, New FormUrlEncodedContent(DicPost)).Result)
+    End Function
+
+    ''' <summary>Signs in through the sign-in page.</summary>
+    Public Function SignIn(ByVal StrUser As String) As String
+        GetPage("/UI_login.aspx")
+        Return Post("", New Dictionary(Of String, String) From {{"TXTUsrId", StrUser}}, "BTNLogin")
+    End Function
+
+    ''' <summary>The message the page registered with FnDispMsg, "" when none.</summary>
+    Public Function Message() As String
+        Dim m = Regex.Match(Html, "FnDispMsg\('(.*?)','")
+        Return If(m.Success, HttpUtility.HtmlDecode(m.Groups(1).Value), "")
+    End Function
+
+    Public Function Field(ByVal StrName As String) As String
+        Dim StrValue As String = Nothing
+        Return If(Fields.TryGetValue(StrName, StrValue), StrValue, Nothing)
+    End Function
+
+    Private Function FnAbs(ByVal StrPath As String) As String
+        Return If(StrPath.StartsWith("http"), StrPath, BaseUrl & If(StrPath.StartsWith("/"), "", "/") & StrPath)
+    End Function
+
+    Private Function FnRead(ByVal objResp As HttpResponseMessage) As String
+        Html = objResp.Content.ReadAsStringAsync().Result
+        Url = objResp.RequestMessage.RequestUri.ToString
+        FnParseFields()
+        Return Html
+    End Function
+
+    Private Sub FnParseFields()
+        Fields.Clear()
+        For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>", RegexOptions.IgnoreCase)
+            Dim StrTag As String = m.Value
+            Dim StrName As String = FnAttr(StrTag, "name")
+            Dim StrType As String = LCase(FnAttr(StrTag, "type"))
+            If StrName = "" OrElse StrType = "submit" OrElse StrType = "button" OrElse StrType = "image" Then Continue For
+            If (StrType = "checkbox" OrElse StrType = "radio") AndAlso Not Regex.IsMatch(StrTag, "\bchecked\b", RegexOptions.IgnoreCase) Then Continue For
+            Fields(StrName) = If(StrType = "checkbox" AndAlso FnAttr(StrTag, "value") = "", "on", FnAttr(StrTag, "value"))
+        Next
+        For Each m As Match In Regex.Matches(Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            Dim StrName As String = FnAttr(m.Groups(1).Value, "name")
+            Dim sel = Regex.Match(m.Groups(2).Value, "<option[^>]*selected[^>]*>", RegexOptions.IgnoreCase)
+            If Not sel.Success Then sel = Regex.Match(m.Groups(2).Value, "<option[^>]*>", RegexOptions.IgnoreCase)
+            If StrName <> "" AndAlso sel.Success Then Fields(StrName) = FnAttr(sel.Value, "value")
+        Next
+        For Each m As Match In Regex.Matches(Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            Dim StrName As String = FnAttr(m.Groups(1).Value, "name")
+            If StrName <> "" AndAlso Not Regex.IsMatch(m.Groups(1).Value, "disabled", RegexOptions.IgnoreCase) Then Fields(StrName) = HttpUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+    End Sub
+
+    Private Shared Function FnAttr(ByVal StrTag As String, ByVal StrAttr As String) As String
+        Dim m = Regex.Match(StrTag, "\b" & StrAttr & "=""([^""]*)""", RegexOptions.IgnoreCase)
+        Return If(m.Success, HttpUtility.HtmlDecode(m.Groups(1).Value), "")
+    End Function
+End Class
