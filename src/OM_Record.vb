@@ -69,6 +69,9 @@ Public MustInherit Class OM_Record
             Select Case StrTag
                 Case "N"
                     If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, "A record with these keys already exists.")
+                    For Each ArrGrid As String() In ArrGrids
+                        FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE 0 = 1"))
+                    Next
                     Return FnReply(True, "")
                 Case "M", "V"
                     If Not FnLoad("A") Then Return FnReply(False, "No authorised record with these keys.")
@@ -315,7 +318,10 @@ Public MustInherit Class OM_Record
         Dim dtHdr As DataTable = ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrHdrTable & " WHERE RecStatus = @Status" & FnKeyWhere(LstParams) & " ORDER BY Version DESC LIMIT 1", LstParams.ToArray)
         If dtHdr.Rows.Count = 0 Then Return False
         Dim rowHdr As DataRow = dtHdr.Rows(0)
-        FnCopyRow(rowHdr, FnDsRow(StrHdrTable))
+        ' The record's values go to every dsFlds table that shows them (an entry row repeats some).
+        For Each dtFlds As DataTable In dsFlds.Tables
+            FnCopyRow(rowHdr, FnDsRow(dtFlds.TableName))
+        Next
         For Each ArrGrid As String() In ArrGrids
             LstParams = New List(Of Object)({"@Status", StrStatus, "@Version", rowHdr("Version")})
             Dim dtGrid As DataTable = ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE RecStatus = @Status AND Version = @Version" & FnKeyWhere(LstParams) & " ORDER BY rowid", LstParams.ToArray)
@@ -327,16 +333,18 @@ Public MustInherit Class OM_Record
         Return True
     End Function
 
-    ''' <summary>Grid rows as the grid XML the pages bind (the record's own columns only).</summary>
+    ''' <summary>Grid rows as the grid XML the pages bind, with its schema (without the life cycle columns).</summary>
     Protected Function FnGridXml(ByVal dtGrid As DataTable) As String
-        For Each StrCol As String In {"RecStatus", "Version", "KeyFields"}.Concat(ArrKeyCols)
+        For Each StrCol As String In {"RecStatus", "Version", "KeyFields"}
             If dtGrid.Columns.Contains(StrCol) Then dtGrid.Columns.Remove(StrCol)
         Next
-        If dtGrid.Rows.Count = 0 Then Return ""
         Dim dsGrid As New DataSet
+        Dim swGrid As New IO.StringWriter
         dtGrid.TableName = "Table"
+        If dtGrid.DataSet IsNot Nothing Then dtGrid.DataSet.Tables.Remove(dtGrid)
         dsGrid.Tables.Add(dtGrid)
-        Return dsGrid.GetXml
+        dsGrid.WriteXml(swGrid, XmlWriteMode.WriteSchema)
+        Return swGrid.ToString
     End Function
 
     Private Sub FnCopyRow(ByVal rowFrom As DataRow, ByVal rowTo As DataRow)

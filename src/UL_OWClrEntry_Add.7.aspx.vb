@@ -442,7 +442,7 @@ Partial Public Class UL_OWClrEntry_Add
                     Case 1                                   'Second Key field Value
                         ' CBOType must already be filled and must hold this value, because the
                         ' item found is selected directly.
-                        CBOType.Items.FindByValue(ArrKeyWrds(4).ToString).Selected = True
+                        CBOType.SelectedValue = ArrKeyWrds(4).ToString
                     Case 2
                         CType(TXTBrID, TextBox). _
                             Text = ArrKeyWrds(5).ToString 'field

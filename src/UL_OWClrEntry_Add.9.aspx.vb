@@ -525,7 +525,7 @@ Partial Public Class UL_OWClrEntry_Add
         End Try
     End Sub
 
-    Private Sub BTNUpdGrd_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTNUpdGrd.ServerClick
+    Private Sub BTNUpdGrd_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTNUpdGrd.ServerClick, BTNAddToGrid.ServerClick
         Try
             Dim StrEditRowID As String = Session("btnedit")
             Dim Rowval As DataRow
@@ -539,11 +539,11 @@ Partial Public Class UL_OWClrEntry_Add
                     Exit For
                 End If
             Next
-            Dim FnRet As Object = FnUIEventRtnFuncs("BTNUpdGrd", "ServerClick")
+            Dim FnRet As Object = FnUIEventRtnFuncs(sender.ID, "ServerClick")
             ' Any result other than "-1" shows the message page and runs the returned task group.
             ' Only "-1" clears the entry fields and puts the buttons back into add mode.
             If FnRet <> "-1" Then
-                ViewState("IsFromEvent") = "True#BTNUpdGrd"
+                ViewState("IsFromEvent") = "True#" & sender.ID
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
                 ' Call the tasks defined for OnChange Event...
                 FnGetOMTaskGroup(dsFlds)

@@ -24,5 +24,12 @@ Namespace TTDateWeb.TTControl
     ''' <summary>Date box of the framework: a text box that holds the date as text.</summary>
     Public Class TTDateWeb
         Inherits System.Web.UI.WebControls.TextBox
+
+        ''' <summary>The date input renders as "ID_TEXT", the id the scripts of the pages address.</summary>
+        Public Overrides ReadOnly Property ClientID() As String
+            Get
+                Return MyBase.ClientID & "_TEXT"
+            End Get
+        End Property
     End Class
 End Namespace

@@ -14,6 +14,7 @@ Public Class WebSession
     Public Property Html As String = ""
     Public Property Url As String = ""
     Public ReadOnly Fields As New Dictionary(Of String, String)
+    Public ReadOnly Values As New Dictionary(Of String, String)
 
     Public Sub New()
         objClient = New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer, .AllowAutoRedirect = True})
@@ -54,7 +55,7 @@ Public Class WebSession
 
     Public Function Field(ByVal StrName As String) As String
         Dim StrValue As String = Nothing
-        Return If(Fields.TryGetValue(StrName, StrValue), StrValue, Nothing)
+        Return If(Values.TryGetValue(StrName, StrValue), StrValue, Nothing)
     End Function
 
     Private Function FnAbs(ByVal StrPath As String) As String
@@ -70,24 +71,31 @@ Public Class WebSession
 
     Private Sub FnParseFields()
         Fields.Clear()
-        For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>", RegexOptions.IgnoreCase)
+        Values.Clear()
+        For Each m As Match In Regex.Matches(Html, "<input\b(?:[^>""]|""[^""]*"")*>", RegexOptions.IgnoreCase)
             Dim StrTag As String = m.Value
             Dim StrName As String = FnAttr(StrTag, "name")
             Dim StrType As String = LCase(FnAttr(StrTag, "type"))
             If StrName = "" OrElse StrType = "submit" OrElse StrType = "button" OrElse StrType = "image" Then Continue For
             If (StrType = "checkbox" OrElse StrType = "radio") AndAlso Not Regex.IsMatch(StrTag, "\bchecked\b", RegexOptions.IgnoreCase) Then Continue For
-            Fields(StrName) = If(StrType = "checkbox" AndAlso FnAttr(StrTag, "value") = "", "on", FnAttr(StrTag, "value"))
+            FnSetField(StrName, If(StrType = "checkbox" AndAlso FnAttr(StrTag, "value") = "", "on", FnAttr(StrTag, "value")), StrTag)
         Next
         For Each m As Match In Regex.Matches(Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Dim StrName As String = FnAttr(m.Groups(1).Value, "name")
             Dim sel = Regex.Match(m.Groups(2).Value, "<option[^>]*selected[^>]*>", RegexOptions.IgnoreCase)
             If Not sel.Success Then sel = Regex.Match(m.Groups(2).Value, "<option[^>]*>", RegexOptions.IgnoreCase)
-            If StrName <> "" AndAlso sel.Success Then Fields(StrName) = FnAttr(sel.Value, "value")
+            If StrName <> "" AndAlso sel.Success Then FnSetField(StrName, FnAttr(sel.Value, "value"), m.Groups(1).Value)
         Next
         For Each m As Match In Regex.Matches(Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Dim StrName As String = FnAttr(m.Groups(1).Value, "name")
-            If StrName <> "" AndAlso Not Regex.IsMatch(m.Groups(1).Value, "disabled", RegexOptions.IgnoreCase) Then Fields(StrName) = HttpUtility.HtmlDecode(m.Groups(2).Value)
+            If StrName <> "" Then FnSetField(StrName, HttpUtility.HtmlDecode(m.Groups(2).Value), m.Groups(1).Value)
         Next
+    End Sub
+
+    ''' <summary>Every value goes to Values; a browser posts only the fields that are not disabled.</summary>
+    Private Sub FnSetField(ByVal StrName As String, ByVal StrValue As String, ByVal StrTag As String)
+        Values(StrName) = StrValue
+        If Not Regex.IsMatch(StrTag, "\bdisabled\b", RegexOptions.IgnoreCase) Then Fields(StrName) = StrValue
     End Sub
 
     Private Shared Function FnAttr(ByVal StrTag As String, ByVal StrAttr As String) As String

@@ -31,8 +31,8 @@ INSERT INTO SAM_tUsers VALUES ('OPR2', 'Operator Two', 'BR02', 'OPR', 'EN', 'Wel
 INSERT INTO SAM_tUsers VALUES ('AUD1', 'Auditor One', 'BR01', 'AUD', 'EN', 'Welnono Bank Ltd');
 
 INSERT INTO SAM_tMenu VALUES ('M000', NULL, 'Main Menu', '', '', '', 'Main', '', '/UI_login.aspx', 'M', 'OPR,MGR,AUD', '', 0);
-INSERT INTO SAM_tMenu VALUES ('M100', 'M000', 'Clearing', '', '', '', 'Main>Clearing', '', '/UI_login.aspx', 'M', 'OPR,MGR', '', 1);
-INSERT INTO SAM_tMenu VALUES ('M101', 'M100', 'Outward Clearing Entry', 'OWC', 'OWC', 'E', 'Main>Clearing>OutwardClearingEntry',
+INSERT INTO SAM_tMenu VALUES ('M100', 'M000', 'Clearing', '', '', '', 'Main/Clearing', '', '/UI_login.aspx', 'M', 'OPR,MGR', '', 1);
+INSERT INTO SAM_tMenu VALUES ('M101', 'M100', 'Outward Clearing Entry', 'OWC', 'OWC', 'E', 'Main/Clearing/OutwardClearingEntry',
     'NMCFGUVHDARLZP', '/UL_OWClrEntry_Add.aspx', 'S', 'OPR,MGR', 'BRS_tOWClrEntryHdr', 2);
 
 INSERT INTO SAM_tPrdMst VALUES ('SB', 'Savings Bank');

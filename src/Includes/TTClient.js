@@ -1,0 +1,90 @@
+// Client script of the screens: the plainest form of the framework's client library.
+// A toolbar of plain buttons per access right (sets ToolTxt and posts btnToolHidden, or
+// btnGHUHidden for G/H/U), a message box that posts the answer through HdnErrMsgvalue and
+// btnHdnErrMsg, the task-group properties the object managers send, and navigation.
+function FnEl(id) { return document.getElementById(id); }
+
+function FnPost(id) {
+    if (typeof __doPostBack == 'function') { __doPostBack(id, ''); return; }
+    var el = FnEl(id);
+    if (el) el.click();
+}
+
+function FnLinkUp(url) { window.location.href = url; }
+function fnOnProcessStart() { document.body.style.cursor = 'wait'; }
+function fnOnProcessEnd() { document.body.style.cursor = 'default'; }
+function FnSessionEnded() { alert('Your session has ended. Please sign in again.'); FnLinkUp('/UI_login.aspx'); }
+
+// Task groups name client-side tasks of a screen; none is defined beyond the OM's control properties.
+function FnExecuteTasks(group) { }
+
+function FnTaskGroupsProp(ctl, enable, visible, readonly, rowhide, clearctl) {
+    var el = FnEl(ctl);
+    if (!el) return;
+    if (enable != '') el.disabled = (enable == 'false');
+    if (visible != '') el.style.display = (visible == 'false') ? 'none' : '';
+    if (readonly != '') el.readOnly = (readonly == 'true');
+    if (rowhide == 'true' && el.parentNode && el.parentNode.parentNode) el.parentNode.parentNode.style.display = 'none';
+    if (clearctl == 'true') el.value = '';
+}
+
+function FnMsgText(errXml) {
+    var doc = new DOMParser().parseFromString(errXml, 'text/xml');
+    var val = doc.getElementsByTagName('MSGVALUE');
+    return (val.length > 0) ? val[0].textContent : doc.documentElement.textContent;
+}
+
+// The message box: "yesno" asks, "ok" tells; the answer is posted back to the page.
+function FnDispMsg(errXml, a, b, btnType, title, modal, defFocus, defEvent, extra) {
+    var text = FnMsgText(errXml) + (extra ? ' ' + extra : '');
+    var answer = 'Y';
+    if (btnType == 'yesno') answer = confirm(text) ? 'Y' : 'N'; else alert(text);
+    var hdn = FnEl('HdnErrMsgvalue');
+    if (hdn) hdn.value = answer;
+    FnPost('btnHdnErrMsg');
+}
+
+// The toolbar: one button per access right of the screen (HdnStrTag).
+var objTB = {
+    names: { N: 'Add', M: 'Modify', C: 'Confirm', F: 'Draft', G: 'Get Draft', U: 'Unauthorised', V: 'View',
+             H: 'History', D: 'Delete', A: 'Authorise', R: 'Reject', L: 'Clear', Z: 'Cancel', P: 'Print', E: 'Execute' },
+    Build: function (scrType) {
+        var div = FnEl('divToolbar'), rights = FnEl('HdnStrTag');
+        if (!div || !rights) return;
+        div.innerHTML = '';
+        var codes = rights.value.split('');
+        for (var i = 0; i < codes.length; i++) {
+            if (!this.names[codes[i]]) continue;
+            var btn = document.createElement('input');
+            btn.type = 'button'; btn.id = 'TB_' + codes[i]; btn.value = this.names[codes[i]];
+            btn.onclick = (function (code) { return function () { objTB.Action(code); }; })(codes[i]);
+            div.appendChild(btn);
+        }
+        this.fnChangeTBBtn(scrType);
+    },
+    Action: function (code) {
+        var prev = FnEl('PrevToolTxt'), tool = FnEl('ToolTxt');
+        if (prev && tool) prev.value = tool.value;
+        tool.value = code;
+        FnPost((code == 'G' || code == 'H' || code == 'U') && FnEl('btnGHUHidden') ? 'btnGHUHidden' : 'btnToolHidden');
+    },
+    // Delete is not offered while a modification waits for authorisation (HDNDynTlBrChange "M#D|Y:...").
+    fnChangeTBBtn: function (scrType) {
+        var dyn = FnEl('HDNDynTlBrChange'), del = FnEl('TB_D');
+        if (dyn && del) del.disabled = (dyn.value.indexOf('D|Y') >= 0);
+    }
+};
+
+function FnAfterTBaction(scrType) { objTB.Build(scrType); }
+
+// The account look-up of an inward clearing row: <Data><row><brid/><accid/><prid/></row></Data>.
+function modalWin(xml) {
+    var doc = new DOMParser().parseFromString(xml, 'text/xml');
+    function v(tag) { var n = doc.getElementsByTagName(tag); return n.length ? n[0].textContent : ''; }
+    window.open('/UL_InwardAccountDetails.aspx?BrID=' + encodeURIComponent(v('brid')) + '&PrdID=' + encodeURIComponent(v('prid')) +
+        '&AcctID=' + encodeURIComponent(v('accid')), 'AccountLookup', 'width=600,height=500');
+}
+
+function RedirectToAccountDetails(url) { window.open(url, 'AccountDetails', 'width=600,height=500'); }
+
+window.addEventListener('load', function () { var t = FnEl('HdnScrType'); objTB.Build(t ? t.value : ''); });
