@@ -35,8 +35,8 @@ Namespace OM_BRS
             Try
                 Dim dtCheques As DataTable = FnCheques()
                 If dtCheques.Rows.Count = 0 Then Return "Add the cheques of the batch to the grid."
-                If FnSum(dtCheques) <> FnAmount(FnDsVal(StrHdrTable, "BatchTotalAmount")) Then
-                    Return "The cheques add up to " & FnSum(dtCheques).ToString("0.00") & ", not to the batch total " & FnAmount(FnDsVal(StrHdrTable, "BatchTotalAmount")).ToString("0.00") & "."
+                If FnSum(dtCheques) <> FnAmount(FnFldVal("BatchTotalAmount")) Then
+                    Return "The cheques add up to " & FnSum(dtCheques).ToString("0.00") & ", not to the batch total " & FnAmount(FnFldVal("BatchTotalAmount")).ToString("0.00") & "."
                 End If
                 Return ""
             Catch
@@ -66,12 +66,12 @@ Namespace OM_BRS
                     dtCheques.Rows.Add(rowCheque)
                 End If
                 For Each StrCol As String In ArrGridCols
-                    If StrCol <> "Rownum" Then rowCheque(StrCol) = FnDsVal(IIf(Array.IndexOf(ArrKeyCols, StrCol) >= 0, StrHdrTable, "BRS_tOWClrEntrydtl"), StrCol)
+                    If StrCol <> "Rownum" Then rowCheque(StrCol) = FnDsVal(IIf(Array.IndexOf(ArrKeyCols, StrCol) >= 0, "BRS_tOWClrEntryHdr", "BRS_tOWClrEntrydtl"), StrCol)
                 Next
-                If FnSum(dtCheques) > FnAmount(FnDsVal(StrHdrTable, "BatchTotalAmount")) Then
-                    Return "The cheques would exceed the batch total " & FnAmount(FnDsVal(StrHdrTable, "BatchTotalAmount")).ToString("0.00") & "."
+                If FnSum(dtCheques) > FnAmount(FnFldVal("BatchTotalAmount")) Then
+                    Return "The cheques would exceed the batch total " & FnAmount(FnFldVal("BatchTotalAmount")).ToString("0.00") & "."
                 End If
-                FnDsRow("TBLCONTROL")("DataGrid1") = FnGridXml(dtCheques)
+                FnDsRow("TBLCONTROL")("DataGrid1") = FnGridXml(dtCheques, ArrGrids(0))
                 Return ""
             Catch
                 Throw

@@ -25,11 +25,13 @@ Public MustInherit Class OM_Record
     Private Shared ReadOnly ArrEntNames() As String = [Enum].GetNames(GetType(enumColnEntVar)).Where(Function(s) s <> "Cnt").ToArray
 
 #Region "What each OM declares"
-    ''' <summary>The table of the record, in the database and in dsFlds.</summary>
+    ''' <summary>The table of the record; its columns take the dsFlds values of the same name.</summary>
     Protected MustOverride ReadOnly Property StrHdrTable As String
-    ''' <summary>The key columns of the header table.</summary>
+    ''' <summary>The key columns of the record (their values come from dsFlds by name).</summary>
+
     Protected MustOverride ReadOnly Property ArrKeyCols As String()
-    ''' <summary>Grid rows kept with the record: dsFlds table, its column with the grid XML, database table.</summary>
+    ''' <summary>Grid rows kept with the record: dsFlds table, its column with the grid XML, database table[, grid XML table].</summary>
+
     Protected Overridable ReadOnly Property ArrGrids As String()()
         Get
             Return New String()() {}
@@ -45,6 +47,10 @@ Public MustInherit Class OM_Record
     Protected Overridable Function FnUIEvent(ByVal StrCtlName As String) As String
         Return ""
     End Function
+
+    ''' <summary>What a screen does to its other tables before its record is authorised (A), rejected (R) or deleted (D).</summary>
+    Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
+    End Sub
 
     ''' <summary>The screen's processing (E); a message refuses it.</summary>
     Protected Overridable Function FnExecute() As String
@@ -70,7 +76,7 @@ Public MustInherit Class OM_Record
                 Case "N"
                     If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, "A record with these keys already exists.")
                     For Each ArrGrid As String() In ArrGrids
-                        FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE 0 = 1"))
+                        FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE 0 = 1"), ArrGrid)
                     Next
                     Return FnReply(True, "")
                 Case "M", "V"
@@ -110,11 +116,13 @@ Public MustInherit Class OM_Record
                     Return FnReply(True, "Draft saved.", "Process")
                 Case "A"
                     If Not FnExists("U") Then Return FnReply(False, "No record with these keys is waiting for authorisation.")
+                    FnBeforeStatus("A")
                     FnSetStatus("A", "H")
                     FnSetStatus("U", "A")
                     Return FnReply(True, "Record authorised.", "Process")
                 Case "R"
                     If Not FnExists("U") Then Return FnReply(False, "No record with these keys is waiting for authorisation.")
+                    FnBeforeStatus("R")
                     FnDelete("U")
                     Return FnReply(True, "Record rejected.", "Process")
                 Case "E"
@@ -136,6 +144,7 @@ Public MustInherit Class OM_Record
         Try
             FnReadRequest(StrXml, blnOverride)
             If Not FnExists("A") Then Return FnReply(False, "No authorised record with these keys.")
+            FnBeforeStatus("D")
             FnDelete("A")
             FnDelete("U")
             FnDelete("F")
@@ -215,6 +224,14 @@ Public MustInherit Class OM_Record
         Return dtRow.Rows(0)
     End Function
 
+    ''' <summary>The value of a column in the first dsFlds table that has it; Nothing when none has.</summary>
+    Protected Function FnFldVal(ByVal StrCol As String) As String
+        For Each dtFlds As DataTable In dsFlds.Tables
+            If dtFlds.Columns.Contains(StrCol) Then Return FnDsVal(dtFlds.TableName, StrCol)
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>A value of row 0 of a dsFlds table, "" when null.</summary>
     Protected Function FnDsVal(ByVal StrTable As String, ByVal StrCol As String) As String
         Return Trim(Convert.ToString(FnDsRow(StrTable)(StrCol)))
@@ -227,14 +244,14 @@ Public MustInherit Class OM_Record
         For Each StrKey As String In ArrKeyCols
             StrWhere &= " AND " & StrKey & " = @k" & StrKey
             LstParams.Add("@k" & StrKey)
-            LstParams.Add(FnDsVal(StrHdrTable, StrKey))
+            LstParams.Add(FnFldVal(StrKey))
         Next
         Return StrWhere
     End Function
 
     ''' <summary>The key values joined by the GetIt delimiter.</summary>
     Protected Function FnKeyFields() As String
-        Return String.Join("/", ArrKeyCols.Select(Function(k) FnDsVal(StrHdrTable, k)).ToArray)
+        Return String.Join("/", ArrKeyCols.Select(Function(k) FnFldVal(k)).ToArray)
     End Function
 
     Protected Function FnExists(ByVal StrStatus As String) As Boolean
@@ -258,12 +275,12 @@ Public MustInherit Class OM_Record
         Dim dicStatus As New Dictionary(Of String, Object) From {
             {"RecStatus", StrStatus}, {"Version", IntVersion}, {"KeyFields", FnKeyFields()},
             {"ModifiedBy", FnEnt("evUsrId")}, {"ModifiedDate", FnEnt("evDateTime")}}
-        FnInsertRow(StrHdrTable, FnDsRow(StrHdrTable), dicStatus)
+        FnInsertRow(StrHdrTable, Nothing, dicStatus)
         For Each ArrGrid As String() In ArrGrids
             Dim dsGrid As DataSet = objTdll.FnXMLToDS(FnDsVal(ArrGrid(0), ArrGrid(1)), "")
             If dsGrid.Tables.Count = 0 Then Continue For
             For Each StrKey As String In ArrKeyCols
-                dicStatus(StrKey) = FnDsVal(StrHdrTable, StrKey)
+                dicStatus(StrKey) = FnFldVal(StrKey)
             Next
             For Each rowGrid As DataRow In dsGrid.Tables(0).Rows
                 FnInsertRow(ArrGrid(2), rowGrid, dicStatus)
@@ -278,7 +295,9 @@ Public MustInherit Class OM_Record
         For Each StrCol As String In FnColumns(StrTable)
             If dicFixed.ContainsKey(StrCol) Then
                 LstParams.AddRange({"@" & StrCol, dicFixed(StrCol)})
-            ElseIf rowData.Table.Columns.Contains(StrCol) Then
+            ElseIf rowData Is Nothing AndAlso FnFldVal(StrCol) IsNot Nothing Then
+                LstParams.AddRange({"@" & StrCol, FnFldVal(StrCol)})
+            ElseIf rowData IsNot Nothing AndAlso rowData.Table.Columns.Contains(StrCol) Then
                 LstParams.AddRange({"@" & StrCol, Convert.ToString(rowData(StrCol))})
             Else
                 Continue For
@@ -325,7 +344,7 @@ Public MustInherit Class OM_Record
         For Each ArrGrid As String() In ArrGrids
             LstParams = New List(Of Object)({"@Status", StrStatus, "@Version", rowHdr("Version")})
             Dim dtGrid As DataTable = ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE RecStatus = @Status AND Version = @Version" & FnKeyWhere(LstParams) & " ORDER BY rowid", LstParams.ToArray)
-            FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(dtGrid)
+            FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(dtGrid, ArrGrid)
         Next
         FnSetEnt("evRecStatus", FnStatusName(StrStatus))
         FnSetEnt("evModifiedBy", Convert.ToString(rowHdr("ModifiedBy")))
@@ -333,14 +352,17 @@ Public MustInherit Class OM_Record
         Return True
     End Function
 
-    ''' <summary>Grid rows as the grid XML the pages bind, with its schema (without the life cycle columns).</summary>
-    Protected Function FnGridXml(ByVal dtGrid As DataTable) As String
+    ''' <summary>
+    ''' Grid rows as the grid XML the pages bind, with its schema (without the life cycle columns);
+    ''' the table is named by the grid's fourth entry, else "Table".
+    ''' </summary>
+    Protected Function FnGridXml(ByVal dtGrid As DataTable, Optional ByVal ArrGrid As String() = Nothing) As String
         For Each StrCol As String In {"RecStatus", "Version", "KeyFields"}
             If dtGrid.Columns.Contains(StrCol) Then dtGrid.Columns.Remove(StrCol)
         Next
         Dim dsGrid As New DataSet
         Dim swGrid As New IO.StringWriter
-        dtGrid.TableName = "Table"
+        dtGrid.TableName = If(ArrGrid IsNot Nothing AndAlso ArrGrid.Length > 3, ArrGrid(3), "Table")
         If dtGrid.DataSet IsNot Nothing Then dtGrid.DataSet.Tables.Remove(dtGrid)
         dsGrid.Tables.Add(dtGrid)
         dsGrid.WriteXml(swGrid, XmlWriteMode.WriteSchema)

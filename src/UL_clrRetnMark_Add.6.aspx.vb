@@ -445,7 +445,7 @@ Partial Public Class UL_clrRetnMark_Add
                     Case 4
                         ' The clearing type value must already be an item of CBODescr, so the
                         ' combo has to be filled before this runs.
-                        Me.CBODescr.Items.FindByValue(arrStr(4)).Selected = True
+                        Me.CBODescr.SelectedValue = arrStr(4)
                     Case 5
                         Me.TXTInstrNo.Text = arrStr(5)
                     Case 6

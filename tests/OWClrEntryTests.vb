@@ -1,18 +1,18 @@
 ''' <summary>Outward Clearing Entry (UL_OWClrEntry_Add) from the start, through its object manager.</summary>
 Public Class OWClrEntryTests
-    Private Function Keys(ByVal StrBatch As String) As Dictionary(Of String, String)
-        Return Fields("TTDLodgementdate", "2026-12-14", "CBOType", "LOCAL", "TXTBrID", "BR01", "TXTBatchID", StrBatch)
+    Private Shared Function Keys(ByVal StrBatch As String, Optional ByVal StrDate As String = "2026-12-14") As Dictionary(Of String, String)
+        Return Fields("TTDLodgementdate", StrDate, "CBOType", "LOCAL", "TXTBrID", "BR01", "TXTBatchID", StrBatch)
     End Function
 
-    Private Function Cheque(ByVal StrNo As String, ByVal StrAmount As String) As Dictionary(Of String, String)
+    Private Shared Function Cheque(ByVal StrNo As String, ByVal StrAmount As String) As Dictionary(Of String, String)
         Return Fields("CBOInstrType", "CHQ", "TXTInstrNo", StrNo, "TTDIssueDate", "2026-12-10", "TXTTxnAmount", StrAmount,
                       "TXTDrawBankCode", "SBK", "TXTDrawBankBranchCode", "S01", "TXTDrawername", "Drawer " & StrNo)
     End Function
 
     ''' <summary>Keys, N, credit account and batch total, two cheques added to the grid, C.</summary>
-    Private Function AddBatch(ByVal StrBatch As String) As WebSession
+    Friend Shared Function AddBatch(ByVal StrBatch As String, Optional ByVal StrDate As String = "2026-12-14") As WebSession
         Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
-        Assert.Equal("", Action(objWeb, "N", Keys(StrBatch)))
+        Assert.Equal("", Action(objWeb, "N", Keys(StrBatch, StrDate)))
         Dim DicFirst = Cheque("000001", "100")
         DicFirst("TXTPrdID") = "SB" : DicFirst("TXTAcctID") = "SB001" : DicFirst("TXTBatchTotalAmount") = "300"
         objWeb.Post("BTNAddToGrid", DicFirst)
@@ -22,9 +22,9 @@ Public Class OWClrEntryTests
         Return objWeb
     End Function
 
-    Private Function Authorise(ByVal StrBatch As String) As String
+    Friend Shared Function Authorise(ByVal StrBatch As String, Optional ByVal StrDate As String = "2026-12-14") As String
         Dim objWeb As WebSession = OpenScreen("MGR1", "M101")
-        Action(objWeb, "U", Keys(StrBatch))
+        Action(objWeb, "U", Keys(StrBatch, StrDate))
         Return Action(objWeb, "A")
     End Function
 

@@ -49,3 +49,14 @@ INSERT INTO SAM_tGeneral VALUES ('CLRTYPE', 'Local Clearing', 'LOCAL', 1);
 INSERT INTO SAM_tGeneral VALUES ('CLRTYPE', 'High Value Clearing', 'HIGHVAL', 2);
 INSERT INTO SAM_tGeneral VALUES ('INTTYP', 'Cheque', 'CHQ', 1);
 INSERT INTO SAM_tGeneral VALUES ('INTTYP', 'Demand Draft', 'DD', 2);
+
+CREATE TABLE BRS_tOWRetnMark (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    Lodgementdate TEXT, Descr TEXT, ReturnDate TEXT, ReturnReason TEXT, returncharge TEXT, remarks TEXT);
+CREATE TABLE BRS_tOWRetnMarkDtl (RecStatus TEXT, Version INTEGER, Lodgementdate TEXT, Descr TEXT, Rownum TEXT, Type TEXT,
+    BrID TEXT, BatchID TEXT, InstrType TEXT, InstrNo TEXT, IssueDate TEXT, TxnAmount TEXT, DrawBankCode TEXT,
+    DrawBankBranchCode TEXT, Drawername TEXT, Returned TEXT, ReturnDate TEXT, ReturnReason TEXT, ReturnCharge TEXT, Remarks TEXT);
+INSERT INTO SAM_tMenu VALUES ('M102', 'M100', 'Return Marking', 'RTM', 'RTM', 'E', 'Main/Clearing/ReturnMarking',
+    'NMCFGUVHDARLZP', '/UL_clrRetnMark_Add.aspx', 'S', 'OPR,MGR', 'BRS_tOWRetnMark', 3);
+INSERT INTO SAM_tGeneral VALUES ('RETRES', 'Funds insufficient', 'FUNDS', 1);
+INSERT INTO SAM_tGeneral VALUES ('RETRES', 'Signature differs', 'SIGN', 2);
+INSERT INTO SAM_tGeneral VALUES ('RETRES', 'Account closed', 'CLOSED', 3);
