@@ -52,6 +52,14 @@ Public MustInherit Class OM_Record
     Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
     End Sub
 
+    ''' <summary>A new record (N) starts with empty grids; a message refuses it.</summary>
+    Protected Overridable Function FnOnNew() As String
+        For Each ArrGrid As String() In ArrGrids
+            FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(FnEmptyGrid(ArrGrid), ArrGrid)
+        Next
+        Return ""
+    End Function
+
     ''' <summary>The screen's processing (E); a message refuses it.</summary>
     Protected Overridable Function FnExecute() As String
         Return "Nothing to process on this screen."
@@ -75,10 +83,8 @@ Public MustInherit Class OM_Record
             Select Case StrTag
                 Case "N"
                     If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, "A record with these keys already exists.")
-                    For Each ArrGrid As String() In ArrGrids
-                        FnDsRow(ArrGrid(0))(ArrGrid(1)) = FnGridXml(ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE 0 = 1"), ArrGrid)
-                    Next
-                    Return FnReply(True, "")
+                    Dim StrMsg As String = FnOnNew()
+                    Return FnReply(StrMsg = "", StrMsg)
                 Case "M", "V"
                     If Not FnLoad("A") Then Return FnReply(False, "No authorised record with these keys.")
                     FnSetEnt("evRecModifiedStatus", IIf(FnExists("U"), "Y", ""))
@@ -298,7 +304,8 @@ Public MustInherit Class OM_Record
             ElseIf rowData Is Nothing AndAlso FnFldVal(StrCol) IsNot Nothing Then
                 LstParams.AddRange({"@" & StrCol, FnFldVal(StrCol)})
             ElseIf rowData IsNot Nothing AndAlso rowData.Table.Columns.Contains(StrCol) Then
-                LstParams.AddRange({"@" & StrCol, Convert.ToString(rowData(StrCol))})
+                ' A grid cell read back from the page holds "&nbsp;" when it was empty.
+                LstParams.AddRange({"@" & StrCol, Replace(Convert.ToString(rowData(StrCol)), "&nbsp;", "")})
             Else
                 Continue For
             End If
@@ -369,7 +376,46 @@ Public MustInherit Class OM_Record
         Return swGrid.ToString
     End Function
 
+    ''' <summary>A grid with the columns of its database table and no rows.</summary>
+    Protected Function FnEmptyGrid(ByVal ArrGrid As String()) As DataTable
+        Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrid(2) & " WHERE 0 = 1")
+    End Function
+
+    ''' <summary>The rows of a grid's XML; an empty grid when it holds none.</summary>
+    Protected Function FnGridRows(ByVal ArrGrid As String()) As DataTable
+        Dim dsGrid As DataSet = objTdll.FnXMLToDS(FnDsVal(ArrGrid(0), ArrGrid(1)), "")
+        Return IIf(dsGrid.Tables.Count > 0, dsGrid.Tables(0), FnEmptyGrid(ArrGrid))
+    End Function
+
+    ''' <summary>
+    ''' Puts the entry row (row 0 of a dsFlds table) into a grid: as a new row numbered after the
+    ''' others, or in place of the row with the entry's Rownum. Columns the entry row lacks take
+    ''' the record's values of that name. Nothing when the row to replace is not in the grid.
+    ''' </summary>
+    Protected Function FnPutGridRow(ByVal ArrGrid As String(), ByVal StrEntryTable As String, ByVal blnReplace As Boolean) As DataTable
+        Dim dtRows As DataTable = FnGridRows(ArrGrid)
+        Dim rowGrid As DataRow
+        If blnReplace Then
+            rowGrid = dtRows.Select("Rownum = '" & FnDsVal(StrEntryTable, "Rownum").Replace("'", "") & "'").FirstOrDefault
+            If rowGrid Is Nothing Then Return Nothing
+        Else
+            rowGrid = dtRows.NewRow
+            rowGrid("Rownum") = CStr(dtRows.Rows.Count + 1)
+            dtRows.Rows.Add(rowGrid)
+        End If
+        For Each colGrid As DataColumn In dtRows.Columns
+            If colGrid.ColumnName = "Rownum" Then Continue For
+            If dsFlds.Tables(StrEntryTable).Columns.Contains(colGrid.ColumnName) Then
+                rowGrid(colGrid) = FnDsVal(StrEntryTable, colGrid.ColumnName)
+            ElseIf FnFldVal(colGrid.ColumnName) IsNot Nothing Then
+                rowGrid(colGrid) = FnFldVal(colGrid.ColumnName)
+            End If
+        Next
+        Return dtRows
+    End Function
+
     Private Sub FnCopyRow(ByVal rowFrom As DataRow, ByVal rowTo As DataRow)
+
         For Each colTo As DataColumn In rowTo.Table.Columns
             If rowFrom.Table.Columns.Contains(colTo.ColumnName) AndAlso Not IsDBNull(rowFrom(colTo.ColumnName)) Then
                 rowTo(colTo) = rowFrom(colTo.ColumnName)

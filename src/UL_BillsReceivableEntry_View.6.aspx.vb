@@ -4,7 +4,6 @@ Imports System.Web.UI
 Partial Public Class UL_BillsReceivableEntry_View
     Inherits System.Web.UI.Page
 
-    Protected WithEvents TXTBRDetID As Global.TTtext.FRW.TTtext
 
     Private Function FnInitScrSessions() As Object
         Try
@@ -294,7 +293,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                     Case 3
                         TXTBrID.Text = StrMyElementArr(3).ToString
                     Case 4
-                        TXTBRDetID.Text = StrMyElementArr(4).ToString
+                        TXTBRDID.Text = StrMyElementArr(4).ToString
                 End Select
             Next
             If StrMyElementArr.Length > 1 Then

@@ -38,6 +38,7 @@ Namespace WELNONOFRW.FRW.TTXMLMessage
         ''' <summary>
         ''' Reads a reply back: the entity variables by NAME, the DataSet into the page's schema
         ''' (StrDetXmlSchema, else the schema dsFlds has) and the ERRMSG, which is always well formed.
+        ''' The results come back through the ByRef arguments; the function itself returns Nothing.
         ''' </summary>
         Public Function FuncGetXMLString(ByVal StrXml As Object, ByRef ColnEntVar() As Collection, ByRef dsFlds As DataSet, ByRef StrRtnErrMsg As Object, Optional ByVal StrDetXmlSchema As Object = Nothing) As Object
             Dim xmlDoc As New XmlDocument
@@ -45,7 +46,7 @@ Namespace WELNONOFRW.FRW.TTXMLMessage
                 xmlDoc.LoadXml(Convert.ToString(StrXml))
             Catch ex As XmlException
                 StrRtnErrMsg = EmptyErrMsg
-                Return dsFlds
+                Return Nothing
             End Try
             If ColnEntVar IsNot Nothing Then
                 For Each colEnt As Collection In ColnEntVar
@@ -74,7 +75,7 @@ Namespace WELNONOFRW.FRW.TTXMLMessage
             Dim xmlErr As XmlNode = xmlDoc.SelectSingleNode("/XMLMSG/ERRMSG")
             If xmlErr Is Nothing Then xmlErr = xmlDoc.SelectSingleNode("/ERRMSG")
             StrRtnErrMsg = If(xmlErr Is Nothing, EmptyErrMsg, xmlErr.OuterXml)
-            Return dsFlds
+            Return Nothing
         End Function
 
         Public Function FnGetEntityXML(ByVal StrXml As Object, ByRef ColnEntVar() As Collection, ByRef dsFlds As DataSet, ByRef StrRtnErrMsg As Object) As Object

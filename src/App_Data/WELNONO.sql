@@ -60,3 +60,56 @@ INSERT INTO SAM_tMenu VALUES ('M102', 'M100', 'Return Marking', 'RTM', 'RTM', 'E
 INSERT INTO SAM_tGeneral VALUES ('RETRES', 'Funds insufficient', 'FUNDS', 1);
 INSERT INTO SAM_tGeneral VALUES ('RETRES', 'Signature differs', 'SIGN', 2);
 INSERT INTO SAM_tGeneral VALUES ('RETRES', 'Account closed', 'CLOSED', 3);
+
+CREATE TABLE BRS_tIWBatch (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    LodgementDate TEXT, DBrID TEXT, BrID TEXT, BatchID TEXT);
+CREATE TABLE BRS_tIWClrEntry (RecStatus TEXT, Version INTEGER, LodgementDate TEXT, BrID TEXT, BatchID TEXT, Rownum TEXT,
+    InstrNo TEXT, InstrDate TEXT, TxnAmount TEXT, DDrawBankCode TEXT, DrawBankCode TEXT, DDrawBankBranchCode TEXT,
+    DrawBankBranchCode TEXT, DAcctBrID TEXT, AcctBrID TEXT, DAcctPrID TEXT, AcctPrID TEXT, DAcctID TEXT, AcctID TEXT,
+    ApplntLName TEXT, FileSNo TEXT, FileBatchNo TEXT, FileSortCode TEXT, FileTC TEXT, Favouring TEXT, InstrStat TEXT);
+CREATE TABLE BRS_tIWClrBatch (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, BusnsDt TEXT, BatchID TEXT);
+CREATE TABLE BRS_tIWClrBatchDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, BusnsDt TEXT, BatchID TEXT, RowID TEXT,
+    AcctBrID TEXT, AcctPrID TEXT, AcctID TEXT, ApplntLName TEXT, TxnAmount TEXT, InstrNo TEXT, InstrDate TEXT,
+    DrawBankCode TEXT, Favouring TEXT, DrawBankBranchCode TEXT, InstrStat TEXT);
+INSERT INTO SAM_tMenu VALUES ('M103', 'M100', 'Inward Entry Screen', 'IWE', 'IWE', 'E', 'Main/Clearing/InwardEntry',
+    'NMCFGUVHDARLZP', '/UL_IW_EntryScreen_Add.aspx', 'S', 'OPR,MGR', 'BRS_tIWBatch', 4);
+INSERT INTO SAM_tMenu VALUES ('M104', 'M100', 'Inward Clearing', 'IWC', 'IWC', 'E', 'Main/Clearing/InwardClearing',
+    'NMCFGUVHDARLZP', '/UL_InwardClearingEntry_Add.aspx', 'S', 'OPR,MGR', 'BRS_tIWClrBatch', 5);
+
+-- Receivable bills: entered by the larger program (seeded here); deposited, status-updated and posted by the BRS screens.
+CREATE TABLE BRS_tBillsReceivDet (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, DBrID TEXT, BRDID TEXT, BRSPrdId TEXT, DBRSPrdId TEXT, BRSAcctID TEXT, DBRSAcctID TEXT, CMPID TEXT, DCMPID TEXT,
+    InstrTypCd TEXT, InstrNo TEXT, InstrDt TEXT, InstrAmt TEXT, DrawnBnk TEXT, DDrawnBnk TEXT, DrawnBr TEXT,
+    InstrDepDt TEXT, Deposited TEXT, InstrStat TEXT, InstrStatDt TEXT, Reason TEXT, CommAmt TEXT, OthBnkChrg TEXT,
+    WaiveOthBnkChrg TEXT, InstrRealzAmt TEXT, NetTransAmt TEXT, JVNo TEXT, Processed TEXT);
+CREATE TABLE BRS_tInstrAcctLink (RecStatus TEXT, Version INTEGER, BrID TEXT, BRDID TEXT, BRID_BRS_tInstrAcctLink TEXT,
+    BRDID_BRS_tInstrAcctLink TEXT, PRDID TEXT, AcctID TEXT, DAcctID TEXT, AMT TEXT, OprtnID TEXT, DOprtnID TEXT,
+    AcctRealzAmt TEXT, Remarks TEXT);
+INSERT INTO SAM_tMenu VALUES ('M200', 'M000', 'Bills', '', '', '', 'Main/Bills', '', '/UI_login.aspx', 'M', 'OPR,MGR', '', 10);
+INSERT INTO SAM_tMenu VALUES ('M201', 'M200', 'Bills Receivable Entry', 'BRE', 'BRE', 'E', 'Main/Bills/ReceivableEntry',
+    'VUARHDLZP', '/UL_BillsReceivableEntry_View.aspx', 'S', 'OPR,MGR', 'BRS_tBillsReceivDet', 11);
+INSERT INTO SAM_tPrdMst VALUES ('BRS', 'Bills Receivable and Settlement');
+INSERT INTO SAM_tAcctMst VALUES ('BR01', 'BRS', 'BRS001', 'Bills collection account');
+INSERT INTO SAM_tAcctMst VALUES ('BR02', 'BRS', 'BRS101', 'Bills collection account');
+INSERT INTO BRS_tBillsReceivDet (KeyFields, RecStatus, Version, ModifiedBy, ModifiedDate, BrID, BRDID, BRSPrdId, BRSAcctID, CMPID,
+    InstrTypCd, InstrNo, InstrDt, InstrAmt, DrawnBnk, DrawnBr, Deposited, InstrStat) VALUES
+    ('BR01/R001', 'A', 2, 'SEED', '2026-12-01', 'BR01', 'R001', 'BRS', 'BRS001', 'C01', 'CHQ', '500001', '2026-12-01', '1000', 'SBK', 'S01', 'N', 'Pending'),
+    ('BR01/R001', 'H', 1, 'SEED', '2026-11-30', 'BR01', 'R001', 'BRS', 'BRS001', 'C01', 'CHQ', '500001', '2026-12-01', '900', 'SBK', 'S01', 'N', 'Pending'),
+    ('BR01/R002', 'A', 1, 'SEED', '2026-12-01', 'BR01', 'R002', 'BRS', 'BRS001', 'C01', 'CHQ', '500002', '2026-12-02', '2000', 'CBK', 'C01', 'N', 'Pending'),
+    ('BR01/R003', 'A', 1, 'SEED', '2026-12-01', 'BR01', 'R003', 'BRS', 'BRS001', 'C02', 'CHQ', '500003', '2026-12-03', '3000', 'SBK', 'S01', 'N', 'Pending'),
+    ('BR01/R004', 'A', 1, 'SEED', '2026-12-01', 'BR01', 'R004', 'BRS', 'BRS001', 'C01', 'PDC', '500004', '2026-12-14', '4000', 'SBK', 'S01', 'N', 'Pending'),
+    ('BR01/R005', 'A', 1, 'SEED', '2026-12-01', 'BR01', 'R005', 'BRS', 'BRS001', 'C01', 'ECS', '500005', '2026-12-14', '5000', 'CBK', 'C01', 'N', 'Pending'),
+    ('BR02/R101', 'A', 1, 'SEED', '2026-12-01', 'BR02', 'R101', 'BRS', 'BRS101', 'C02', 'CHQ', '510001', '2026-12-04', '1500', 'SBK', 'S01', 'N', 'Pending'),
+    ('BR01/R006', 'U', 2, 'SEED', '2026-12-01', 'BR01', 'R006', 'BRS', 'BRS001', 'C01', 'CHQ', '500006', '2026-12-05', '600', 'SBK', 'S01', 'N', 'Pending'),
+    ('BR01/R007', 'U', 2, 'SEED', '2026-12-01', 'BR01', 'R007', 'BRS', 'BRS001', 'C01', 'CHQ', '500007', '2026-12-05', '700', 'SBK', 'S01', 'N', 'Pending');
+INSERT INTO BRS_tInstrAcctLink (RecStatus, Version, BrID, BRDID, BRID_BRS_tInstrAcctLink, BRDID_BRS_tInstrAcctLink, PRDID, AcctID, AMT, OprtnID, AcctRealzAmt, Remarks) VALUES
+    ('A', 2, 'BR01', 'R001', 'BR01', 'R001', 'SB', 'SB001', '600', 'CR', '', ''), ('A', 2, 'BR01', 'R001', 'BR01', 'R001', 'CA', 'CA001', '400', 'CR', '', ''),
+    ('H', 1, 'BR01', 'R001', 'BR01', 'R001', 'SB', 'SB001', '900', 'CR', '', ''),
+    ('A', 1, 'BR01', 'R002', 'BR01', 'R002', 'SB', 'SB001', '2000', 'CR', '', ''), ('A', 1, 'BR01', 'R003', 'BR01', 'R003', 'CA', 'CA001', '3000', 'CR', '', ''),
+    ('A', 1, 'BR01', 'R004', 'BR01', 'R004', 'SB', 'SB001', '4000', 'CR', '', ''), ('A', 1, 'BR01', 'R005', 'BR01', 'R005', 'CA', 'CA001', '5000', 'CR', '', ''),
+    ('A', 1, 'BR02', 'R101', 'BR02', 'R101', 'SB', 'SB101', '1500', 'CR', '', ''),
+    ('U', 2, 'BR01', 'R006', 'BR01', 'R006', 'SB', 'SB001', '600', 'CR', '', ''), ('U', 2, 'BR01', 'R007', 'BR01', 'R007', 'SB', 'SB001', '700', 'CR', '', '');
+INSERT INTO SAM_tGeneral VALUES ('INSTRTYP', 'Cheque', 'CHQ', 1);
+INSERT INTO SAM_tGeneral VALUES ('INSTRTYP', 'Demand Draft', 'DD', 2);
+INSERT INTO SAM_tGeneral VALUES ('INSTRTYP', 'Pay Order', 'PO', 3);

@@ -2,7 +2,8 @@
 // A toolbar of plain buttons per access right (sets ToolTxt and posts btnToolHidden, or
 // btnGHUHidden for G/H/U), a message box that posts the answer through HdnErrMsgvalue and
 // btnHdnErrMsg, the task-group properties the object managers send, and navigation.
-function FnEl(id) { return document.getElementById(id); }
+// Ids are looked up exactly, then without regard to case (pages spell some hidden fields differently).
+function FnEl(id) { return document.getElementById(id) || document.querySelector('[id="' + id + '" i]'); }
 
 function FnPost(id) {
     if (typeof __doPostBack == 'function') { __doPostBack(id, ''); return; }
