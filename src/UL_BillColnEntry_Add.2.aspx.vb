@@ -29,7 +29,7 @@ Partial Public Class UL_BillColnEntry_Add
 
 #Region "Page Events"
 
-    Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
 
         Try
             Dim RetVal As Object

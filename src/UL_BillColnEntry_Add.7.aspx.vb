@@ -5,7 +5,6 @@ Imports TTdbtasks
 Imports TTUtils
 Imports System.Data
 Imports System.Math
-Imports System.String
 Imports DAL_BRS.BRS_DB
 #End Region
 

@@ -85,7 +85,7 @@ CREATE TABLE BRS_tBillsReceivDet (KeyFields TEXT, RecStatus TEXT, Version INTEGE
     WaiveOthBnkChrg TEXT, InstrRealzAmt TEXT, NetTransAmt TEXT, JVNo TEXT, Processed TEXT);
 CREATE TABLE BRS_tInstrAcctLink (RecStatus TEXT, Version INTEGER, BrID TEXT, BRDID TEXT, BRID_BRS_tInstrAcctLink TEXT,
     BRDID_BRS_tInstrAcctLink TEXT, PRDID TEXT, AcctID TEXT, DAcctID TEXT, AMT TEXT, OprtnID TEXT, DOprtnID TEXT,
-    AcctRealzAmt TEXT, Remarks TEXT);
+    AcctRealzAmt TEXT, Remarks TEXT, BRSPrdID TEXT, BRSAcctId TEXT, FrmDt TEXT, ToDt TEXT, Rownum TEXT);
 INSERT INTO SAM_tMenu VALUES ('M200', 'M000', 'Bills', '', '', '', 'Main/Bills', '', '/UI_login.aspx', 'M', 'OPR,MGR', '', 10);
 INSERT INTO SAM_tMenu VALUES ('M201', 'M200', 'Bills Receivable Entry', 'BRE', 'BRE', 'E', 'Main/Bills/ReceivableEntry',
     'VUARHDLZP', '/UL_BillsReceivableEntry_View.aspx', 'S', 'OPR,MGR', 'BRS_tBillsReceivDet', 11);
@@ -113,3 +113,24 @@ INSERT INTO BRS_tInstrAcctLink (RecStatus, Version, BrID, BRDID, BRID_BRS_tInstr
 INSERT INTO SAM_tGeneral VALUES ('INSTRTYP', 'Cheque', 'CHQ', 1);
 INSERT INTO SAM_tGeneral VALUES ('INSTRTYP', 'Demand Draft', 'DD', 2);
 INSERT INTO SAM_tGeneral VALUES ('INSTRTYP', 'Pay Order', 'PO', 3);
+
+CREATE TABLE BRS_tBillColnDet (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    DBrID TEXT, BrID TEXT, BCID TEXT, DPrdID TEXT, PrdID TEXT, DAcctID TEXT, AcctID TEXT, DraweeName TEXT, DraweeBnk TEXT,
+    DraweeBr TEXT, BnkAddr1 TEXT, BnkAddr2 TEXT, BnkPinCode TEXT, InstrNo TEXT, InstrDt TEXT, InstrAmt TEXT, Tenure TEXT,
+    DueDt TEXT, LRNo TEXT, LRDt TEXT, TransOprName TEXT, Condition TEXT, Narration TEXT, Purpose TEXT, RealizedAmt TEXT,
+    RealizedDt TEXT, CommissionAmt TEXT);
+INSERT INTO SAM_tMenu VALUES ('M202', 'M200', 'Outward Bill Collection', 'OBC', 'OBC', 'E', 'Main/Bills/OutwardBillCollection',
+    'NMCFGUVHDARLZP', '/UL_BillColnEntry_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBillColnDet', 12);
+INSERT INTO SAM_tGeneral VALUES ('TENURE', 'On demand', 'DEMAND', 1);
+INSERT INTO SAM_tGeneral VALUES ('TENURE', '30 days', '30D', 2);
+INSERT INTO SAM_tGeneral VALUES ('TENURE', '90 days', '90D', 3);
+
+CREATE TABLE BRS_tBillsPayableDet (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, BRSPrdID TEXT, DBRSPrdID TEXT, BRSAcctId TEXT, FrmDt TEXT, ToDt TEXT, BRDID TEXT, InstrTypCd TEXT, InstrNo TEXT,
+    InstrDt TEXT, InstrAmt TEXT, ToWhomIssued TEXT, IssuedBnk TEXT, IssuedBr TEXT, InstrStat TEXT, InstrStatDt TEXT,
+    ValueDt TEXT, JVNo TEXT);
+CREATE TABLE BRS_tBillsPayInstr (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdID TEXT, BRSAcctId TEXT, FrmDt TEXT,
+    ToDt TEXT, Rownum TEXT, BRDID TEXT, InstrTypCd TEXT, InstrNo TEXT, InstrDt TEXT, InstrAmt TEXT, ToWhomIssued TEXT,
+    IssuedBnk TEXT, IssuedBr TEXT);
+INSERT INTO SAM_tMenu VALUES ('M203', 'M200', 'Bills Payable Entry', 'BPE', 'BPE', 'E', 'Main/Bills/BillsPayableEntry',
+    'NMCFGUVHDARLZP', '/UL_BillsPayEntry_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBillsPayableDet', 13);
