@@ -367,6 +367,14 @@ Public MustInherit Class OM_Record
         For Each StrCol As String In {"RecStatus", "Version", "KeyFields"}
             If dtGrid.Columns.Contains(StrCol) Then dtGrid.Columns.Remove(StrCol)
         Next
+        ' An empty value is written as an empty element, so that a page that reads the XML back
+        ' without its schema still finds every column.
+        For Each rowGrid As DataRow In dtGrid.Rows
+            For Each colGrid As DataColumn In dtGrid.Columns
+                If IsDBNull(rowGrid(colGrid)) AndAlso colGrid.DataType Is GetType(String) Then rowGrid(colGrid) = ""
+            Next
+        Next
+
         Dim dsGrid As New DataSet
         Dim swGrid As New IO.StringWriter
         dtGrid.TableName = If(ArrGrid IsNot Nothing AndAlso ArrGrid.Length > 3, ArrGrid(3), "Table")

@@ -7,6 +7,7 @@ Imports WELNONOFRW.FRW.TTXMLMessage
 Imports WELNONOFRW.FRW.THElps
 Imports WELNONOFRW.FRW.TTErrorHandler
 Imports TTDateWeb
+Imports System.Web.UI.WebControls
 
 
 Partial Public Class UL_IW_EntryScreen_Add
@@ -467,7 +468,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
     End Function
 
-    Private Sub BTNUpdGrd_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BTNUpdGrd_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNUpdGrd.ServerClick, BTNAddToGrid.ServerClick
         Try
             Dim ds1, ds12 As DataSet
             Dim intRowCount As Integer
@@ -475,9 +476,9 @@ Partial Public Class UL_IW_EntryScreen_Add
             Dim strLoan_RowCount As String
             Dim RtnVal As Object
 
-            RtnVal = FnUIEventRtnFuncs("BTNUpdGrd", "ServerClick")
+            RtnVal = FnUIEventRtnFuncs(sender.ID, "ServerClick")
             If RtnVal <> "-1" Then
-                ViewState("IsFromEvent") = "True#BTNUpdGrd"
+                ViewState("IsFromEvent") = "True#" & sender.ID
                 FnShowMsgPage(Me.ToolTxt.Value.Trim, False)
                 FnGetOMTaskGroup(dsFlds)
                 Exit Sub

@@ -28,8 +28,8 @@ Public Class clsUIFunctions
             ColRtn.Add(CStr(rowMenu("AccessRights")), "AccessRights")
             ColRtn.Add(CStr(rowMenu("ScrAcronym")), "ScrAcronym")
             ColRtn.Add(CStr(rowMenu("ScrType")), "ScrType")
-            ColRtn.Add(IIf(ArrParts.Length > 1, ArrParts(1), ""), "Mode")
-            ColRtn.Add(IIf(ArrParts.Length > 2, Join(ArrParts.Skip(2).ToArray, StrSep), ""), "KeyFields")
+            ColRtn.Add(If(ArrParts.Length > 1, ArrParts(1), ""), "Mode")
+            ColRtn.Add(If(ArrParts.Length > 2, Join(ArrParts.Skip(2).ToArray, StrSep), ""), "KeyFields")
             ColRtn.Add(ArrParts.Length, "SplitLength")
             ColRtn.Add(CStr(rowMenu("link")) & "?ACR=" & CStr(rowMenu("AccessRights")) & "&MID=" & CStr(rowMenu("MId")) & "&SCR=" & CStr(rowMenu("ScrId")) & "&MPT=" & System.Web.HttpUtility.UrlEncode(CStr(rowMenu("MenuPath"))), "PageType")
             Return ColRtn

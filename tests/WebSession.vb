@@ -21,6 +21,16 @@ Public Class WebSession
         objClient.Timeout = TimeSpan.FromSeconds(60)
     End Sub
 
+    Private Sub New(ByVal objShared As HttpClient)
+        objClient = objShared
+    End Sub
+
+    ''' <summary>A second window of the same browser session (a popup).</summary>
+    Public Function NewWindow() As WebSession
+        Return New WebSession(objClient)
+    End Function
+
+
     Public Function GetPage(ByVal StrPath As String) As String
         Return FnRead(objClient.GetAsync(FnAbs(StrPath)).Result)
     End Function
