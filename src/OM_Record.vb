@@ -48,7 +48,12 @@ Public MustInherit Class OM_Record
         Return ""
     End Function
 
+    ''' <summary>What a screen does to its other tables once its record is confirmed (C).</summary>
+    Protected Overridable Sub FnAfterConfirm()
+    End Sub
+
     ''' <summary>What a screen does to its other tables before its record is authorised (A), rejected (R) or deleted (D).</summary>
+
     Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
     End Sub
 
@@ -116,6 +121,7 @@ Public MustInherit Class OM_Record
                     If StrMsg <> "" Then Return FnReply(False, StrMsg)
                     FnDelete("F")
                     FnSave("U")
+                    FnAfterConfirm()
                     Return FnReply(True, "Record saved; it waits for authorisation.", "Process")
                 Case "F"
                     FnSave("F")

@@ -1,5 +1,4 @@
 Imports System.Data
-Imports System.String
 Imports System.Web.UI.WebControls
 Imports Microsoft.VisualBasic
 Imports WELNONOFRW.FRW.TTXMLMessage.clsXMLMessage
@@ -263,7 +262,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
         End Try
     End Function
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         Dim xmldata As DataSet
         Try
@@ -296,7 +295,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
         End Try
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim xmldata As DataSet
 
         Try
@@ -370,7 +369,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
     End Function
 
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Call FnGridUpdate()
     End Sub
 

@@ -695,7 +695,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             Throw
         End Try
     End Function
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         FnGridUpdate()
     End Sub
     Public Function FnGridUpdate()

@@ -3,6 +3,9 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports System.Web
 
+' The tests share one database: they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A browser for the tests: keeps the cookie, reads the form fields of the last page (inputs,
 ''' selected options, text areas) and posts them back with the changed fields and the

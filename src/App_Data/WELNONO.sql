@@ -134,3 +134,28 @@ CREATE TABLE BRS_tBillsPayInstr (RecStatus TEXT, Version INTEGER, BrID TEXT, BRS
     IssuedBnk TEXT, IssuedBr TEXT);
 INSERT INTO SAM_tMenu VALUES ('M203', 'M200', 'Bills Payable Entry', 'BPE', 'BPE', 'E', 'Main/Bills/BillsPayableEntry',
     'NMCFGUVHDARLZP', '/UL_BillsPayEntry_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBillsPayableDet', 13);
+
+CREATE TABLE BRS_tBillsDepRun (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, DBrID TEXT, FrmBrID TEXT, ToBrID TEXT, UptoDate TEXT, DtOfDep TEXT, TotalChequeAmount TEXT, ToChequeNo TEXT);
+CREATE TABLE BRS_tBillsDepRunDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, FrmBrID TEXT, ToBrID TEXT, UptoDate TEXT,
+    DtOfDep TEXT, BRDID TEXT, InstrNo TEXT, InstrDt TEXT, DrawnBnk TEXT, InstrAmt TEXT, Deposited TEXT);
+INSERT INTO SAM_tMenu VALUES ('M204', 'M200', 'Bills Deposit Details', 'DEP', 'DEP', 'E', 'Main/Bills/DepositDetails',
+    'NMCFGUVHDARLZP', '/UL_BRSBillsDepDetails_Add_BRS.aspx', 'S', 'OPR,MGR', 'BRS_tBillsDepRun', 14);
+INSERT INTO SAM_tMenu VALUES ('M205', 'M200', 'Bills Deposit Details (branch)', 'DEB', 'DEB', 'E', 'Main/Bills/DepositDetailsBranch',
+    'NMCFGUVHDARLZP', '/UL_BRSBillsDepDetails_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBillsDepRun', 15);
+INSERT INTO SAM_tGeneral VALUES ('BRSCODE', 'State Bank', 'SBK', 1);
+INSERT INTO SAM_tGeneral VALUES ('BRSCODE', 'City Co-operative Bank', 'CBK', 2);
+
+-- Receivable cheques of the Market branch, for the deposit, status and posting screens.
+INSERT INTO SAM_tBrMst VALUES ('BR03', 'Market Branch', 'WB', '2026-12-14', 'INR', 'EN');
+INSERT INTO SAM_tAcctMst VALUES ('BR03', 'BRS', 'BRS301', 'Bills collection account');
+INSERT INTO SAM_tAcctMst VALUES ('BR03', 'SB', 'SB301', 'Lakshmi Stores');
+INSERT INTO SAM_tAcctMst VALUES ('BR03', 'CA', 'CA301', 'Harbour Exports');
+WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 24)
+INSERT INTO BRS_tBillsReceivDet (KeyFields, RecStatus, Version, ModifiedBy, ModifiedDate, BrID, BRDID, BRSPrdId, BRSAcctID, CMPID,
+    InstrTypCd, InstrNo, InstrDt, InstrAmt, DrawnBnk, DrawnBr, Deposited, InstrStat)
+SELECT 'BR03/M' || printf('%02d', i), 'A', 1, 'SEED', '2026-12-01', 'BR03', 'M' || printf('%02d', i), 'BRS', 'BRS301',
+    CASE WHEN i % 2 = 0 THEN 'C01' ELSE 'C02' END, 'CHQ', printf('%06d', 600000 + i), printf('2026-11-%02d', i), CAST(i * 100 AS TEXT),
+    CASE WHEN i % 2 = 0 THEN 'SBK' ELSE 'CBK' END, CASE WHEN i % 2 = 0 THEN 'S01' ELSE 'C01' END, 'N', 'Pending' FROM n;
+INSERT INTO BRS_tInstrAcctLink (RecStatus, Version, BrID, BRDID, BRID_BRS_tInstrAcctLink, BRDID_BRS_tInstrAcctLink, PRDID, AcctID, AMT, OprtnID, AcctRealzAmt, Remarks)
+SELECT 'A', 1, 'BR03', BRDID, 'BR03', BRDID, 'SB', 'SB301', InstrAmt, 'CR', '', '' FROM BRS_tBillsReceivDet WHERE BrID = 'BR03';
