@@ -38,7 +38,18 @@ Public MustInherit Class OM_Record
         End Get
     End Property
 
+    ''' <summary>
+    ''' True when screens with other keys keep their records in the same tables: each screen then
+    ''' finds only its own records (the tables have a ScrId column).
+    ''' </summary>
+    Protected Overridable ReadOnly Property blnByScreen As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
     ''' <summary>Rules checked before a record is confirmed; a message refuses it.</summary>
+
     Protected Overridable Function FnValidate() As String
         Return ""
     End Function
@@ -48,7 +59,12 @@ Public MustInherit Class OM_Record
         Return ""
     End Function
 
+    ''' <summary>What a screen adds to dsFlds once its record is read.</summary>
+    Protected Overridable Sub FnAfterLoad(ByVal StrStatus As String)
+    End Sub
+
     ''' <summary>What a screen does to its other tables once its record is confirmed (C).</summary>
+
     Protected Overridable Sub FnAfterConfirm()
     End Sub
 
@@ -87,6 +103,7 @@ Public MustInherit Class OM_Record
             Dim StrTag As String = Right(FnEnt("evOprtnTag"), 1)
             Select Case StrTag
                 Case "N"
+                    If FnKeyMissing() Then Return FnReply(False, "Enter all the key fields.")
                     If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, "A record with these keys already exists.")
                     Dim StrMsg As String = FnOnNew()
                     Return FnReply(StrMsg = "", StrMsg)
@@ -113,6 +130,10 @@ Public MustInherit Class OM_Record
             FnReadRequest(StrXml, blnOverride)
             Dim StrTag As String = FnEnt("evOprtnTag")
             Dim StrMsg As String
+            If "CF".Contains(Right(StrTag, 1)) Then
+                If Not "NMG".Contains(Left(StrTag, 1)) Then Return FnReply(False, "Add, modify or resume a draft before saving.")
+                If FnKeyMissing() Then Return FnReply(False, "Enter all the key fields.")
+            End If
             Select Case Right(StrTag, 1)
                 Case "C"
                     If Left(StrTag, 1) = "N" AndAlso (FnExists("A") OrElse FnExists("U")) Then Return FnReply(False, "A record with these keys already exists.")
@@ -136,6 +157,7 @@ Public MustInherit Class OM_Record
                     If Not FnExists("U") Then Return FnReply(False, "No record with these keys is waiting for authorisation.")
                     FnBeforeStatus("R")
                     FnDelete("U")
+                    FnSetEnt("evRecStatus", "Rejected")
                     Return FnReply(True, "Record rejected.", "Process")
                 Case "E"
                     StrMsg = FnExecute()
@@ -251,17 +273,26 @@ Public MustInherit Class OM_Record
 #End Region
 
 #Region "Record storage"
-    Private Function FnKeyWhere(ByVal LstParams As List(Of Object)) As String
+    Protected Function FnKeyWhere(ByVal LstParams As List(Of Object)) As String
         Dim StrWhere As String = ""
         For Each StrKey As String In ArrKeyCols
             StrWhere &= " AND " & StrKey & " = @k" & StrKey
             LstParams.Add("@k" & StrKey)
             LstParams.Add(FnFldVal(StrKey))
         Next
+        If blnByScreen Then
+            StrWhere &= " AND ScrId = @kScrId"
+            LstParams.AddRange({"@kScrId", FnEnt("evScrId")})
+        End If
         Return StrWhere
     End Function
 
+    Private Function FnKeyMissing() As Boolean
+        Return ArrKeyCols.Any(Function(k) FnFldVal(k) = "")
+    End Function
+
     ''' <summary>The key values joined by the GetIt delimiter.</summary>
+
     Protected Function FnKeyFields() As String
         Return String.Join("/", ArrKeyCols.Select(Function(k) FnFldVal(k)).ToArray)
     End Function
@@ -286,7 +317,7 @@ Public MustInherit Class OM_Record
         Dim IntVersion As Integer = CInt(ObjWELNONO.FnExecuteScalar("SELECT IFNULL(MAX(Version), 0) + 1 FROM " & StrHdrTable & " WHERE 1 = 1" & FnKeyWhere(LstKeys), LstKeys.ToArray))
         Dim dicStatus As New Dictionary(Of String, Object) From {
             {"RecStatus", StrStatus}, {"Version", IntVersion}, {"KeyFields", FnKeyFields()},
-            {"ModifiedBy", FnEnt("evUsrId")}, {"ModifiedDate", FnEnt("evDateTime")}}
+            {"ModifiedBy", FnEnt("evUsrId")}, {"ModifiedDate", FnEnt("evDateTime")}, {"ScrId", FnEnt("evScrId")}}
         FnInsertRow(StrHdrTable, Nothing, dicStatus)
         For Each ArrGrid As String() In ArrGrids
             Dim dsGrid As DataSet = objTdll.FnXMLToDS(FnDsVal(ArrGrid(0), ArrGrid(1)), "")
@@ -362,6 +393,7 @@ Public MustInherit Class OM_Record
         FnSetEnt("evRecStatus", FnStatusName(StrStatus))
         FnSetEnt("evModifiedBy", Convert.ToString(rowHdr("ModifiedBy")))
         FnSetEnt("evModifiedDate", Convert.ToString(rowHdr("ModifiedDate")))
+        FnAfterLoad(StrStatus)
         Return True
     End Function
 
@@ -429,9 +461,10 @@ Public MustInherit Class OM_Record
     End Function
 
     Private Sub FnCopyRow(ByVal rowFrom As DataRow, ByVal rowTo As DataRow)
-
         For Each colTo As DataColumn In rowTo.Table.Columns
-            If rowFrom.Table.Columns.Contains(colTo.ColumnName) AndAlso Not IsDBNull(rowFrom(colTo.ColumnName)) Then
+            If rowFrom.Table.Columns.Contains(colTo.ColumnName) AndAlso Not IsDBNull(rowFrom(colTo.ColumnName)) _
+                    AndAlso (colTo.DataType Is GetType(String) OrElse Convert.ToString(rowFrom(colTo.ColumnName)) <> "") Then
+
                 rowTo(colTo) = rowFrom(colTo.ColumnName)
             End If
         Next

@@ -567,4 +567,46 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
     Private Sub datagrid1_PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles datagrid1.PageIndexChanged
     End Sub
 
+    ''' <summary>
+    ''' The Select link of a row shows its bill (the grid XML row of table Table whose BRDID is in
+    ''' cell 1) in the instrument details. The grid is not bound again, so the row controls keep
+    ''' what the user entered.
+    ''' </summary>
+    Private Sub datagrid1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles datagrid1.SelectedIndexChanged
+        Try
+            Dim dsGrd As DataSet
+            Dim drGrd As DataRow
+            If btnHidden.Value <> "" Then
+                dsGrd = objthedll.FnXMLToDS(btnHidden.Value, "")
+                For Each drGrd In dsGrd.Tables("Table").Rows
+                    If FnChkDBNull(drGrd("BRDID"), "String") = datagrid1.SelectedItem.Cells(1).Text Then
+                        LBLBRDID.Text = FnChkDBNull(drGrd("BRDID"), "String")
+                        LBLInstrNo.Text = FnChkDBNull(drGrd("InstrNo"), "String")
+                        LBLInstrTypCd.Text = FnChkDBNull(drGrd("InstrTypCd"), "String")
+                        LBLDrawnBnk.Text = FnChkDBNull(drGrd("DrawnBnk"), "String")
+                        LBLDrawnBr.Text = FnChkDBNull(drGrd("DrawnBr"), "String")
+                        LBLInstrAmt.Text = FnChkDBNull(drGrd("InstrAmt"), "String")
+                        LBLInstrDepDt.Text = FnChkDBNull(drGrd("InstrDepDt"), "String")
+                        LBLNetTransAmt.Text = FnChkDBNull(drGrd("NetTransAmt"), "String")
+                        LBLOthBnkChrg.Text = FnChkDBNull(drGrd("BankCharges"), "String")
+                        ' A status missing from the Stat list leaves <Select> selected.
+                        CBOInstrStat.ClearSelection()
+                        If Not CBOInstrStat.Items.FindByValue(FnChkDBNull(drGrd("Instrstat"), "String")) Is Nothing Then
+                            CBOInstrStat.Items.FindByValue(FnChkDBNull(drGrd("Instrstat"), "String")).Selected = True
+                        End If
+                        TTDInstrStatDt.Text = FnChkDBNull(drGrd("InstrStatDt"), "String")
+                        CType(TTNInstrRealzAmt, TextBox).Text = FnChkDBNull(drGrd("InstrRealzAmt"), "String")
+                        CType(TTNCommAmt, TextBox).Text = FnChkDBNull(drGrd("CommAmt"), "String")
+                        FnSetBlnValue(CHKWaiveOthBnkChrg, FnChkDBNull(drGrd("WaiveOthBnkChrg"), "String"))
+                        HDNBRDID_BRS_tInstrAcctLink.Value = FnChkDBNull(drGrd("BRDID"), "String")
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = WELNONOFRW.FRW.TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
 End Class

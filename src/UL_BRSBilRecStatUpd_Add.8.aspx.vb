@@ -82,6 +82,10 @@ Partial Class UL_BRSBilRecStatUpd_Add
                 ' The only Int32 column; it is restored with the "Int32" type name.
                 .Add("GrdActDet_GridRecCnt", GetType(System.Int32))
                 .Add("DataGrid1", GetType(System.String))
+                .Add("GrdStatUpd_GrdXml", GetType(System.String))
+                .Add("GrdStatUpd_TotXml", GetType(System.String))
+                .Add("GrdStatUpd_DelRows", GetType(System.String))
+                .Add("GrdStatUpd_GridRecCnt", GetType(System.Int32))
             End With
             'Ref Table
             dsFlds.Tables.Add("BRS_tInstrAcctLink")

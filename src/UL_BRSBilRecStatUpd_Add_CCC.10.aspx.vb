@@ -117,6 +117,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 ItemStrXml2 = Replace(ItemStrXml2, "</NewDataSet><NewDataSet>", "", 1)
 
                 dsgrid123 = objthedll.FnXMLToDS(ItemStrXml2, "")
+                If Not dsgrid123.Tables.Contains("ITEMDET") Then dsgrid123.Tables.Add("ITEMDET") ' no realised bill: no account lines
                 Dim inti123, intj123 As Integer
                 For inti123 = 0 To dsgrid123.Tables("ITEMDET").Rows.Count - 1
                     For intj123 = 0 To dsgrid3.Tables("Table").Rows.Count - 1
@@ -400,5 +401,46 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
         Me.FnGridUpdate()
     End Sub
     Private Sub datagrid1_PageIndexChanged(ByVal source As Object, ByVal e As DataGridPageChangedEventArgs) Handles datagrid1.PageIndexChanged
+    End Sub
+    ' Shows the bill picked in datagrid1 (grid XML row of table Table whose BRDID is in cell 1)
+    ' in the instrument fields; the grid is not bound again, so the row controls keep their values.
+    Private Sub datagrid1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles datagrid1.SelectedIndexChanged
+        Try
+            Dim dsgridSel As DataSet
+            If (btnHidden.Value <> "") Then
+                dsgridSel = objthedll.FnXMLToDS(btnHidden.Value, "")
+                For Each drgridSel As DataRow In dsgridSel.Tables("Table").Rows
+                    If FnChkDBNull(drgridSel.Item("BRDID"), "String") = datagrid1.SelectedItem.Cells(1).Text Then
+                        LBLBRDID.Text = FnChkDBNull(drgridSel.Item("BRDID"), "String")
+                        LBLInstrNo.Text = FnChkDBNull(drgridSel.Item("InstrNo"), "String")
+                        LBLInstrTypCd.Text = FnChkDBNull(drgridSel.Item("InstrTypCd"), "String")
+                        LBLDrawnBnk.Text = FnChkDBNull(drgridSel.Item("DrawnBnk"), "String")
+                        LBLDrawnBr.Text = FnChkDBNull(drgridSel.Item("DrawnBr"), "String")
+                        LBLInstrAmt.Text = FnChkDBNull(drgridSel.Item("InstrAmt"), "String")
+                        LBLInstrDepDt.Text = FnChkDBNull(drgridSel.Item("InstrDepDt"), "String")
+                        LBLNetTransAmt.Text = FnChkDBNull(drgridSel.Item("NetTransAmt"), "String")
+                        LBLOthBnkChrg.Text = FnChkDBNull(drgridSel.Item("BankCharges"), "String")
+                        ' A status or reason missing from its list leaves <Select> selected.
+                        CBOInstrStat.ClearSelection()
+                        If Not CBOInstrStat.Items.FindByValue(FnChkDBNull(drgridSel.Item("Instrstat"), "String")) Is Nothing Then
+                            CBOInstrStat.Items.FindByValue(FnChkDBNull(drgridSel.Item("Instrstat"), "String")).Selected = True
+                        End If
+                        CBOReason.ClearSelection()
+                        If Not CBOReason.Items.FindByValue(FnChkDBNull(drgridSel.Item("Reason"), "String")) Is Nothing Then
+                            CBOReason.Items.FindByValue(FnChkDBNull(drgridSel.Item("Reason"), "String")).Selected = True
+                        End If
+                        TTDInstrStatDt.Text = FnChkDBNull(drgridSel.Item("InstrStatDt"), "String")
+                        CType(TTNInstrRealzAmt, TextBox).Text = FnChkDBNull(drgridSel.Item("InstrRealzAmt"), "String")
+                        CType(TTNCommAmt, TextBox).Text = FnChkDBNull(drgridSel.Item("CommAmt"), "String")
+                        FnSetBlnValue(CHKWaiveOthBnkChrg, FnChkDBNull(drgridSel.Item("WaiveOthBnkChrg"), "String"))
+                        HDNBRDID_BRS_tInstrAcctLink.Value = FnChkDBNull(drgridSel.Item("BRDID"), "String")
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = WELNONOFRW.FRW.TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
     End Sub
 End Class

@@ -73,6 +73,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 Dim strinstr As String = objthedll.FnXMLInAttrFrmt(dsinstr1)
                 strActSelect = Replace(strActSelect, "</NewDataSet><NewDataSet>", "")
                 Dim dsActSel As DataSet = objthedll.FnXMLToDS(strActSelect, "")
+                If Not dsActSel.Tables.Contains("ITEMDET") Then dsActSel.Tables.Add("ITEMDET") ' no realised bill: no account lines
                 For intSelRow As Integer = 0 To dsActSel.Tables("ITEMDET").Rows.Count - 1
                     For introw As Integer = 0 To dsmapdetail.Tables("Table").Rows.Count - 1
                         If dsmapdetail.Tables("Table").Rows(introw).Item("BRDID") = dsActSel.Tables("ITEMDET").Rows(intSelRow).Item("BRDID_BRS_tInstrAcctLink") Then
@@ -304,5 +305,40 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
         FnGridUpdate()
     End Sub
     Private Sub datagrid1_PageIndexChanged(ByVal source As Object, ByVal e As DataGridPageChangedEventArgs) Handles datagrid1.PageIndexChanged
+    End Sub
+    ' Shows the bill picked in datagrid1 (grid XML row of table Table whose BRDID is in cell 1)
+    ' in the instrument fields; the grid is not bound again, so the row controls keep their values.
+    Private Sub datagrid1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles datagrid1.SelectedIndexChanged
+        Try
+            If Not btnHidden.Value = "" Then
+                Dim dsSelect As DataSet = objthedll.FnXMLToDS(btnHidden.Value, "")
+                For Each drSelect As DataRow In dsSelect.Tables("Table").Rows
+                    If FnChkDBNull(drSelect.Item("BRDID"), "String") = datagrid1.SelectedItem.Cells(1).Text Then
+                        LBLBRDID.Text = FnChkDBNull(drSelect.Item("BRDID"), "String")
+                        LBLInstrNo.Text = FnChkDBNull(drSelect.Item("InstrNo"), "String")
+                        LBLInstrTypCd.Text = FnChkDBNull(drSelect.Item("InstrTypCd"), "String")
+                        LBLDrawnBnk.Text = FnChkDBNull(drSelect.Item("DrawnBnk"), "String")
+                        LBLDrawnBr.Text = FnChkDBNull(drSelect.Item("DrawnBr"), "String")
+                        LBLInstrAmt.Text = FnChkDBNull(drSelect.Item("InstrAmt"), "String")
+                        LBLInstrDepDt.Text = FnChkDBNull(drSelect.Item("InstrDepDt"), "String")
+                        LBLNetTransAmt.Text = FnChkDBNull(drSelect.Item("NetTransAmt"), "String")
+                        ' A status missing from the Stat list leaves <Select> selected.
+                        CBOInstrStat.ClearSelection()
+                        If Not CBOInstrStat.Items.FindByValue(FnChkDBNull(drSelect.Item("Instrstat"), "String")) Is Nothing Then
+                            CBOInstrStat.Items.FindByValue(FnChkDBNull(drSelect.Item("Instrstat"), "String")).Selected = True
+                        End If
+                        TTDInstrStatDt.Text = FnChkDBNull(drSelect.Item("InstrStatDt"), "String")
+                        TTNInstrRealzAmt.Text = FnChkDBNull(drSelect.Item("InstrRealzAmt"), "String")
+                        TTNCommAmt.Text = FnChkDBNull(drSelect.Item("CommAmt"), "String")
+                        FnSetBlnValue(CHKWaiveOthBnkChrg, FnChkDBNull(drSelect.Item("WaiveOthBnkChrg"), "String"))
+                        HDNBRDID_BRS_tInstrAcctLink.Value = FnChkDBNull(drSelect.Item("BRDID"), "String")
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = WELNONOFRW.FRW.TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
     End Sub
 End Class

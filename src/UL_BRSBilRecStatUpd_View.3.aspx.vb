@@ -24,7 +24,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
         End Try
     End Sub
 
-    Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
             btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim StrRtnVal As Object = Me.FnUIEventRtnFuncs("btnHidden", "ServerClick")

@@ -163,8 +163,8 @@ Inherits System.Web.UI.Page
                 .Item("BRSAcctID") = ""
                 .Item("InstrStat") = ""
                 .Item("InstrStatDt") = ""
-                .Item("InstrRealzAmt") = ""
-                .Item("CommAmt") = ""
+                .Item("InstrRealzAmt") = 0
+                .Item("CommAmt") = 0
                 .Item("WaiveOthBnkChrg") = ""
                 .Item("OthBnkChrg") = ""
                 .Item("InstrNo") = ""
@@ -212,7 +212,7 @@ Inherits System.Web.UI.Page
                 .Item("AcctID") = ""
                 .Item("AMT") = ""
                 .Item("OprtnID") = ""
-                .Item("AcctRealzAmt") = ""
+                .Item("AcctRealzAmt") = 0
                 .Item("Remarks") = ""
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then

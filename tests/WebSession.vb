@@ -51,7 +51,10 @@ Public Class WebSession
         If StrSubmit IsNot Nothing Then DicPost(StrSubmit) = "x"
         Dim StrAction As String = Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value
         Dim StrTo As String = New Uri(New Uri(Url), HttpUtility.HtmlDecode(StrAction)).ToString
-        Return FnRead(objClient.PostAsync(StrTo, New FormUrlEncodedContent(DicPost)).Result)
+        ' Encoded here: FormUrlEncodedContent refuses values as long as a grid's XML.
+        Dim StrBody As String = String.Join("&", DicPost.Select(Function(kv) HttpUtility.UrlEncode(kv.Key) & "=" & HttpUtility.UrlEncode(If(kv.Value, ""))).ToArray)
+        Return FnRead(objClient.PostAsync(StrTo, New StringContent(StrBody, System.Text.Encoding.UTF8, "application/x-www-form-urlencoded")).Result)
+
     End Function
 
     ''' <summary>Signs in through the sign-in page.</summary>

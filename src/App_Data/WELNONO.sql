@@ -151,11 +151,33 @@ INSERT INTO SAM_tBrMst VALUES ('BR03', 'Market Branch', 'WB', '2026-12-14', 'INR
 INSERT INTO SAM_tAcctMst VALUES ('BR03', 'BRS', 'BRS301', 'Bills collection account');
 INSERT INTO SAM_tAcctMst VALUES ('BR03', 'SB', 'SB301', 'Lakshmi Stores');
 INSERT INTO SAM_tAcctMst VALUES ('BR03', 'CA', 'CA301', 'Harbour Exports');
-WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 24)
+WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 60)
 INSERT INTO BRS_tBillsReceivDet (KeyFields, RecStatus, Version, ModifiedBy, ModifiedDate, BrID, BRDID, BRSPrdId, BRSAcctID, CMPID,
     InstrTypCd, InstrNo, InstrDt, InstrAmt, DrawnBnk, DrawnBr, Deposited, InstrStat)
 SELECT 'BR03/M' || printf('%02d', i), 'A', 1, 'SEED', '2026-12-01', 'BR03', 'M' || printf('%02d', i), 'BRS', 'BRS301',
-    CASE WHEN i % 2 = 0 THEN 'C01' ELSE 'C02' END, 'CHQ', printf('%06d', 600000 + i), printf('2026-11-%02d', i), CAST(i * 100 AS TEXT),
+    CASE WHEN i % 2 = 0 THEN 'C01' ELSE 'C02' END, 'CHQ', printf('%06d', 600000 + i), date('2026-10-01', '+' || i || ' days'), CAST(i * 100 AS TEXT),
     CASE WHEN i % 2 = 0 THEN 'SBK' ELSE 'CBK' END, CASE WHEN i % 2 = 0 THEN 'S01' ELSE 'C01' END, 'N', 'Pending' FROM n;
 INSERT INTO BRS_tInstrAcctLink (RecStatus, Version, BrID, BRDID, BRID_BRS_tInstrAcctLink, BRDID_BRS_tInstrAcctLink, PRDID, AcctID, AMT, OprtnID, AcctRealzAmt, Remarks)
 SELECT 'A', 1, 'BR03', BRDID, 'BR03', BRDID, 'SB', 'SB301', InstrAmt, 'CR', '', '' FROM BRS_tBillsReceivDet WHERE BrID = 'BR03';
+
+CREATE TABLE BRS_tRecStatRun (KeyFields TEXT, ScrId TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, DBrID TEXT, FrmBrID TEXT, ToBrID TEXT, BRSPrdId TEXT, DBRSPrdId TEXT, BRSAcctID TEXT, DBRSAcctID TEXT, CMPID TEXT,
+    UptoDate TEXT, FromDate TEXT, ToDate TEXT, ValueDate TEXT, TotalChequeAmount TEXT, ToChequeNo TEXT);
+CREATE TABLE BRS_tRecStatRunDtl (RecStatus TEXT, ScrId TEXT, Version INTEGER, BrID TEXT, FrmBrID TEXT, ToBrID TEXT, BRSPrdId TEXT,
+    BRSAcctID TEXT, UptoDate TEXT, FromDate TEXT, ToDate TEXT, BRDID TEXT, InstrNo TEXT, InstrTypCd TEXT, DrawnBnk TEXT,
+    DrawnBr TEXT, InstrAmt TEXT, InstrDepDt TEXT, Instrstat TEXT, InstrStatDt TEXT, CommAmt TEXT, BankCharges TEXT,
+    WaiveOthBnkChrg TEXT, InstrRealzAmt TEXT, NetTransAmt TEXT, Reason TEXT);
+CREATE TABLE BRS_tRecStatRunSplit (RecStatus TEXT, ScrId TEXT, Version INTEGER, BrID TEXT, FrmBrID TEXT, ToBrID TEXT, BRSPrdId TEXT,
+    BRSAcctID TEXT, UptoDate TEXT, FromDate TEXT, ToDate TEXT, BRDID_BRS_tInstrAcctLink TEXT, BRID_BRS_tInstrAcctLink TEXT,
+    PRDID TEXT, AcctID TEXT, AMT TEXT, OprtnID TEXT, AcctRealzAmt TEXT, Remarks TEXT);
+INSERT INTO SAM_tMenu VALUES ('M206', 'M200', 'Bills Receivable Status Updation', 'RST', 'RST', 'E', 'Main/Bills/ReceivableStatus',
+    'NMCFGUVHDARLZP', '/UL_BRSBilRecStatUpd_Add.aspx', 'S', 'OPR,MGR', 'BRS_tRecStatRun', 16);
+INSERT INTO SAM_tMenu VALUES ('M207', 'M200', 'Bills Receivable Status Updation (view)', 'RST', 'RSV', 'E', 'Main/Bills/ReceivableStatusView',
+    'VPMUAR', '/UL_BRSBilRecStatUpd_View.aspx', 'S', 'OPR,MGR', 'BRS_tRecStatRun', 17);
+INSERT INTO SAM_tMenu VALUES ('M208', 'M200', 'Status Updation by branch range', 'RSC', 'RSC', 'E', 'Main/Bills/ReceivableStatusRange',
+    'NMCFGUVHDARLZP', '/UL_BRSBilRecStatUpd_Add_CCC.aspx', 'S', 'OPR,MGR', 'BRS_tRecStatRun', 18);
+INSERT INTO SAM_tMenu VALUES ('M209', 'M200', 'Status Updation by company', 'RSE', 'RSE', 'E', 'Main/Bills/ReceivableStatusCompany',
+    'NMCFGUVHDARLZP', '/UL_BRSBilRecStatUpd_Add_EMP.aspx', 'S', 'OPR,MGR', 'BRS_tRecStatRun', 19);
+INSERT INTO SAM_tGeneral VALUES ('Stat', 'Pending', 'Pending', 1);
+INSERT INTO SAM_tGeneral VALUES ('Stat', 'Realised', 'Realised', 2);
+INSERT INTO SAM_tGeneral VALUES ('Stat', 'Returned', 'Returned', 3);
