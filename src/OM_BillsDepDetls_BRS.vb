@@ -66,11 +66,12 @@ Namespace BRS_OM
             End Try
         End Function
 
-        Protected Overrides Sub FnAfterConfirm()
+        Protected Overrides Function FnAfterConfirm() As String
             For Each rowCheque As DataRow In FnGridRows(ArrGrids(0)).Select("Deposited <> ''")
                 FnMarkCheque(rowCheque, Convert.ToString(rowCheque("Deposited")), FnFldVal("DtOfDep"))
             Next
-        End Sub
+            Return ""
+        End Function
 
         ''' <summary>A rejected deposit leaves its cheques undeposited again.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)

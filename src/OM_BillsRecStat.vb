@@ -123,7 +123,6 @@ Namespace BRS_OM
             Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrTable & " WHERE RecStatus = 'U'" & FnKeyWhere(LstParams) & StrWhere, LstParams.ToArray)
         End Function
 
-
         ''' <summary>
         ''' The grid XML of the status page: the bills (Table), their current accounts (Table1) and
         ''' their ids (Table2), as the page reads them; the View page's status grid shows the same.

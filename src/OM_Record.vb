@@ -28,10 +28,8 @@ Public MustInherit Class OM_Record
     ''' <summary>The table of the record; its columns take the dsFlds values of the same name.</summary>
     Protected MustOverride ReadOnly Property StrHdrTable As String
     ''' <summary>The key columns of the record (their values come from dsFlds by name).</summary>
-
     Protected MustOverride ReadOnly Property ArrKeyCols As String()
     ''' <summary>Grid rows kept with the record: dsFlds table, its column with the grid XML, database table[, grid XML table].</summary>
-
     Protected Overridable ReadOnly Property ArrGrids As String()()
         Get
             Return New String()() {}
@@ -49,7 +47,6 @@ Public MustInherit Class OM_Record
     End Property
 
     ''' <summary>Rules checked before a record is confirmed; a message refuses it.</summary>
-
     Protected Overridable Function FnValidate() As String
         Return ""
     End Function
@@ -63,13 +60,12 @@ Public MustInherit Class OM_Record
     Protected Overridable Sub FnAfterLoad(ByVal StrStatus As String)
     End Sub
 
-    ''' <summary>What a screen does to its other tables once its record is confirmed (C).</summary>
-
-    Protected Overridable Sub FnAfterConfirm()
-    End Sub
+    ''' <summary>What a screen does to its other tables once its record is confirmed (C); text to add to the message.</summary>
+    Protected Overridable Function FnAfterConfirm() As String
+        Return ""
+    End Function
 
     ''' <summary>What a screen does to its other tables before its record is authorised (A), rejected (R) or deleted (D).</summary>
-
     Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
     End Sub
 
@@ -142,8 +138,8 @@ Public MustInherit Class OM_Record
                     If StrMsg <> "" Then Return FnReply(False, StrMsg)
                     FnDelete("F")
                     FnSave("U")
-                    FnAfterConfirm()
-                    Return FnReply(True, "Record saved; it waits for authorisation.", "Process")
+                    StrMsg = FnAfterConfirm()
+                    Return FnReply(True, Trim("Record saved; it waits for authorisation. " & StrMsg), "Process")
                 Case "F"
                     FnSave("F")
                     Return FnReply(True, "Draft saved.", "Process")
@@ -292,7 +288,6 @@ Public MustInherit Class OM_Record
     End Function
 
     ''' <summary>The key values joined by the GetIt delimiter.</summary>
-
     Protected Function FnKeyFields() As String
         Return String.Join("/", ArrKeyCols.Select(Function(k) FnFldVal(k)).ToArray)
     End Function

@@ -33,7 +33,6 @@ Public Class WebSession
         Return New WebSession(objClient)
     End Function
 
-
     Public Function GetPage(ByVal StrPath As String) As String
         Return FnRead(objClient.GetAsync(FnAbs(StrPath)).Result)
     End Function

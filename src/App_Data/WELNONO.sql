@@ -181,3 +181,15 @@ INSERT INTO SAM_tMenu VALUES ('M209', 'M200', 'Status Updation by company', 'RSE
 INSERT INTO SAM_tGeneral VALUES ('Stat', 'Pending', 'Pending', 1);
 INSERT INTO SAM_tGeneral VALUES ('Stat', 'Realised', 'Realised', 2);
 INSERT INTO SAM_tGeneral VALUES ('Stat', 'Returned', 'Returned', 3);
+
+CREATE TABLE BRS_tBRSPosting (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, DBrID TEXT, BRSPrdId TEXT, DBRSPrdId TEXT, BRSAcctID TEXT, DBRSAcctID TEXT, InstrDepDt TEXT, JVNo TEXT,
+    OprType TEXT, OptnID TEXT, OptnName TEXT, OptnType TEXT, PrdType TEXT, OprtngBrID TEXT, OprBrID TEXT);
+CREATE TABLE BRS_tBRSPostingDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdId TEXT, BRSAcctID TEXT, InstrDepDt TEXT,
+    BRDID TEXT, InstrTypCd TEXT, InstrNo TEXT, InstrDt TEXT, InstrAmt TEXT, DrawnBnk TEXT, DrawnBr TEXT, InstrStat TEXT,
+    InstrStatDt TEXT, InstrRealzAmt TEXT, CommAmt TEXT, OthBnkChrg TEXT, WaiveOthBnkChrg TEXT, NetTransAmt TEXT, JVNo TEXT);
+CREATE TABLE BRS_tBRSPostingSplit (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdId TEXT, BRSAcctID TEXT, InstrDepDt TEXT,
+    BRDID_BRS_tInstrAcctLink TEXT, BRID_BRS_tInstrAcctLink TEXT, PRDID TEXT, AcctID TEXT, AMT TEXT, OprtnID TEXT,
+    AcctRealzAmt TEXT, Remarks TEXT);
+INSERT INTO SAM_tMenu VALUES ('M210', 'M200', 'BRS Posting', 'BPS', 'BPS', 'E', 'Main/Bills/BRSPosting',
+    'NMCFGUVHDARLZP', '/UL_BRSPosting_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBRSPosting', 20);
