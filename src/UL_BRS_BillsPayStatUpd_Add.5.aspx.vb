@@ -4,7 +4,6 @@ Imports TTUtils
 Imports System.Web.UI.WebControls
 Imports System
 Imports System.Data.SqlClient
-Imports System.Data.SqlDbType
 Imports TTDataType
 Imports System.Web.HttpContext
 Imports Microsoft.VisualBasic

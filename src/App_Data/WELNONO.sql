@@ -193,3 +193,18 @@ CREATE TABLE BRS_tBRSPostingSplit (RecStatus TEXT, Version INTEGER, BrID TEXT, B
     AcctRealzAmt TEXT, Remarks TEXT);
 INSERT INTO SAM_tMenu VALUES ('M210', 'M200', 'BRS Posting', 'BPS', 'BPS', 'E', 'Main/Bills/BRSPosting',
     'NMCFGUVHDARLZP', '/UL_BRSPosting_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBRSPosting', 20);
+
+CREATE TABLE BRS_tBillsPayStat (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, DBrID TEXT, BRSPrdID TEXT, DBRSPrdID TEXT, BRSAcctId TEXT, FromDate TEXT, ToDate TEXT);
+CREATE TABLE BRS_tBillsPayStatDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdID TEXT, BRSAcctId TEXT, FromDate TEXT,
+    ToDate TEXT, Rownum TEXT, BRDID TEXT, InstrTypCd TEXT, InstrNo TEXT, InstrDt TEXT, InstrAmt TEXT, ToWhomIssued TEXT,
+    IssuedBnk TEXT, IssuedBr TEXT, InstrStat TEXT, InstrStatDt TEXT, ValueDt TEXT, JVNo TEXT);
+CREATE TABLE BRS_tBillsPayStatAcc (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdID TEXT, BRSAcctId TEXT, FromDate TEXT,
+    ToDate TEXT, Rownum TEXT, BRDID_BRS_tInstrAcctLink TEXT, BRID_BRS_tInstrAcctLink TEXT, PRDID TEXT, AcctID TEXT, AMT TEXT,
+    AcctRealzAmt TEXT);
+INSERT INTO SAM_tMenu VALUES ('M211', 'M200', 'Bills Payable Status Updation', 'BPU', 'BPU', 'E', 'Main/Bills/PayableStatus',
+    'NMCFGUVHDARLZP', '/UL_BRS_BillsPayStatUpd_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBillsPayStat', 21);
+INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Issued', 'Issued', 1);
+INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Paid', 'Paid', 2);
+INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Cancelled', 'Cancelled', 3);
+INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Stopped', 'Stopped', 4);

@@ -1,0 +1,269 @@
+Imports System.Xml
+Imports System.Web.UI
+Imports WELNONOFRW.FRW
+
+Partial Public Class UL_BRS_BillsPayStatUpd_View
+    Inherits System.Web.UI.Page
+
+#Region " Web Form Designer Generated Code "
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Init
+        Try
+            InitializeComponent()
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+#End Region
+
+#Region " System Generated Methods "
+
+    ''' <summary>
+    ''' Opened with tag V (from the Add page's V, or its own re-query) the page shows the dataset
+    ''' handed over in Session; otherwise it starts empty and calls FnInitPage.
+    ''' </summary>
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            Dim timeout As String = "<script language=javascript> window.setTimeout('FnSessionEnded()'," & (Session.Timeout * 60 * 1000) & ")</script>"
+            RegisterStartupScript("SessionExp", timeout)
+
+            Dim strScript As String
+            Dim strchk As String()
+
+            If Session("evUsrId") = "" Then
+                strScript = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
+                RegisterStartupScript("Login", strScript)
+                Exit Sub
+            End If
+
+            If Not IsPostBack Then
+                FnVerifyChildPage()
+                FnInitScrSessions()
+            Else
+                IsChildPage = ViewState("IsChildPage")
+            End If
+
+            Session("UNQID") = Session.SessionID
+            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+
+            ' "-1" = menu allowed; a refused replay goes up a level.
+            If Not strchk(0) = "-1" Then
+                If ViewState("IsFromPostBack") = "True" Then
+                    ProcBtnUp()
+                Else
+                    ViewState("IsFromPostBack") = "True"
+                    StrRtnErrMsg = strchk(1)
+                    FnShowMsgPage("PB", False)
+                End If
+                Exit Sub
+            End If
+
+            If Session("evScrType") <> Nothing And Not Trim(Session("evScrType")) = "" Then
+                ViewState("ScrType") = Trim(Session("evScrType"))
+                Session("evScrType") = ""
+                HdnScrType.Value = Trim(ViewState("ScrType"))
+            End If
+
+            GetEntColFrmStorage()
+
+            ProcRefreshSessions()
+
+            If Not ViewState("OMTaskGroup") = Nothing Then
+                ProcRegStartOMTask(ViewState("OMTaskGroup"), False)
+            End If
+
+            If Not IsPostBack Then
+                BtnParent.Visible = False
+                BtnClose.Visible = False
+
+                If Not Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
+                    FnInitDataset()
+                    procInitEntVar()
+                Else
+                    ' View mode: the dataset the Add page (or the re-query) stored.
+                    GetDsfldsFrmSession()
+                End If
+
+                ProcAsgnEntValues()
+
+                StrXmlCaption = FnXMLforCaption()
+                Dim objDoc As New XmlDocument
+                objDoc.LoadXml(StrXmlCaption)
+                ProcAsgnValToCaptn(objDoc)
+                StrXmlCaption = objDoc.InnerXml
+                objOMan.ScrXmlCaption = StrXmlCaption
+                ViewState("StrXmlCaption") = StrXmlCaption
+
+                StrDetXmlSchema = dsFlds.GetXmlSchema()
+                objOMan.ScrXmlSchema = StrDetXmlSchema
+                ViewState("StrDetXmlSchema") = StrDetXmlSchema
+
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+
+                If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
+                    ProcViewPgOpenAction()
+                End If
+
+                If Not Session("BtnTriggered") Is Nothing Then
+                    If Session("BtnTriggered") = "btnGetIt" Then
+                        Session.Remove("BtnTriggered")
+                        FnGetItAction()
+                    ElseIf Session("BtnTriggered") = "BtnParent" Or Session("BtnTriggered") = "BtnUp" Then
+                        Session.Remove("BtnTriggered")
+                        Session.Remove("PrntIDs")
+                        ' Replay of the parent's toolbar action; none stored means nothing to do.
+                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        If SessPTBarAction = "" Then
+                            Exit Sub
+                        End If
+                        FnChangeColValues("evOprtnTag", SessPTBarAction, False)
+                        GetEntColFrmStorage()
+                        GetDsfldsFrmSession()
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        FnExecuteTask(False)
+                        FnRetriveFromDs()
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        FnToolbarActions(ToolTxt.Value, True)
+                        dsFlds = Session("Dsflds")
+                        Session.Remove("Dsflds")
+                        FnRetriveFromDs()
+                    End If
+                End If
+
+                If Not Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
+                    If Me.IsChildPage = True Then
+                        Me.BtnParent.Visible = True
+                        FnInitDataset()
+                        FnRetSessionVar()
+                    Else
+                        Me.BtnClose.Visible = True
+                        If ToolTxt.Value = "Z" Or ToolTxt.Value = "" Then
+                            ProcCancelAction()
+                        End If
+                    End If
+                    Dim PIFErr = FnPageInitFuncs()
+
+                    If Not PIFErr = "-1" Then
+                        ViewState("IsFromPostBack") = "True"
+                        FnShowMsgPage(Left(FnRtnColValue("evOprtnTag"), 1), False)
+                        Exit Sub
+                    End If
+
+                    FnRetriveFromDs()
+                    HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
+                    ViewState("DefaultOMTask") = ViewState("OMTaskGroup")
+                End If
+
+            Else
+                StrDetXmlSchema = ViewState("StrDetXmlSchema")
+                StrXmlCaption = ViewState("StrXmlCaption")
+                objOMan.ScrXmlCaption = StrXmlCaption
+                objOMan.ScrXmlSchema = StrDetXmlSchema
+                GetEntColFrmStorage()
+                GetDsfldsFrmSession()
+            End If
+            AsgnEntColintoStorage()
+            AsgnDsfldsintoSession()
+
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.PreRender
+        Dim ScriptString As String
+        Dim SessCaller As String
+        Try
+            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not IsPostBack Then
+                ' Page_Load has read these keys on the first load.
+                If Not Session(SessCaller & "PrntTlBarAXN") Is Nothing Then Session.Remove(SessCaller & "PrntTlBarAXN")
+                If Not Session(SessCaller & "CALLED") Is Nothing Then Session.Remove(SessCaller & "CALLED")
+            End If
+
+            If Not IsStartupScriptRegistered("ExecuteTask") Then
+                FnExecuteTask(True)
+            End If
+
+            ScriptString = "<script language=JavaScript>"
+            ScriptString += "fnOnProcessEnd();<"
+            ScriptString += "/script>"
+            RegisterStartupScript("OnProcessEnd", ScriptString)
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Button/Toolbar Handle Methods"
+
+    Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
+        Try
+            FnToolbarActions(ToolTxt.Value.Trim, False)
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
+        Try
+            ' "1" resets the current and previous action to Cancel.
+            If HdnErrMsgvalue.Value = "1" Then
+                ToolTxt.Value = "Z"
+                PrevToolTxt.Value = "Z"
+                FnChangeToPreTBAction()
+            Else
+                FnGHUToolBarAction(ToolTxt.Value.Trim, False)
+            End If
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
+        Try
+            ProcBtnUp()
+            ' Read by the next Page_Load to replay the parent's toolbar action.
+            Session("BtnTriggered") = "BtnParent"
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
+        Try
+            ProcBtnClose()
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
+        Try
+            FnGetIt()
+        Catch ex As Exception
+            TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,161 @@
+<%@ Page Inherits="WELNONO.UL_BRS_BillsPayStatUpd_View" EnableEventValidation="false" %>
+<%@ Register TagPrefix="uc" TagName="Grid" Src="~/Grid.ascx" %>
+<!DOCTYPE html>
+<html>
+<head>
+  <title>Bills Payable Status Updation - View</title>
+  <script type="text/javascript" src="/Includes/TTClient.js"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+  <!-- hidden state fields -->
+  <input type="hidden" id="ToolTxt" runat="server" />
+  <input type="hidden" id="PrevToolTxt" runat="server" />
+  <input type="hidden" id="HdnErrMsgvalue" runat="server" />
+  <input type="hidden" id="HdnErrMsgTxt" runat="server" />
+  <input type="hidden" id="HdnMenuID" runat="server" />
+  <input type="hidden" id="HdnScreenID" runat="server" />
+  <input type="hidden" id="HdnPageQryStrVal" runat="server" />
+  <input type="hidden" id="HdnScrType" runat="server" />
+  <input type="hidden" id="HdnStrTag" runat="server" />
+  <input type="hidden" id="HDNCommon" runat="server" />
+  <input type="hidden" id="Hdnxml" runat="server" />
+  <input type="hidden" id="hdndt" runat="server" />
+  <input type="hidden" id="HDN_HDU_PK_ID" runat="server" />
+  <input type="hidden" id="HdnDynTlBrChange" runat="server" />
+  <input type="hidden" id="HDN_URL" runat="server" />
+  <input type="hidden" id="HDNDisableAll" runat="server" />
+  <input type="hidden" id="hdnGrdRecStatus" runat="server" />
+  <input type="hidden" id="HDNOprBrId" runat="server" />
+  <input type="hidden" id="HDNhdnaccdet" runat="server" />
+  <input type="hidden" id="HDNMultiSelect" runat="server" />
+  <input type="hidden" id="HDNBRDID_BRS_tInstrAcctLink" runat="server" />
+  <!-- hidden postback buttons -->
+  <div style="display:none">
+    <input type="button" id="btnToolHidden" runat="server" value="Tool" />
+    <input type="button" id="btnHidden" runat="server" value="" />
+    <input type="button" id="btnGHUHidden" runat="server" value="GHU" />
+    <input type="button" id="btnHdnErrMsg" runat="server" value="Msg" />
+    <input type="button" id="btnChildMnu" runat="server" value="Child menu" />
+    <input type="button" id="BtnHelp" runat="server" value="Help" />
+  </div>
+
+  <!-- header -->
+  <table>
+    <tr>
+      <td><asp:Label ID="LBLCmpName" runat="server" /></td>
+      <td id="tdBankName" runat="server"></td>
+      <td id="tdBusDt" runat="server"></td>
+      <td id="tdPrdDesc" runat="server"></td>
+    </tr>
+    <tr><td id="tdMenuPath" runat="server" colspan="4"></td></tr>
+  </table>
+  <div>
+    <input type="button" id="BtnParent" runat="server" value="Up" />
+    <input type="button" id="BtnClose" runat="server" value="Close" />
+    <input type="button" id="BtnHome" runat="server" value="Home" onclick="FnLinkUp('/UI_login.aspx')" />
+    <input type="button" id="BtnLogout" runat="server" value="Logout" onclick="FnLinkUp('/UI_login.aspx')" />
+    <input type="button" id="BtnExit" runat="server" value="Exit" onclick="window.close()" />
+    Get it: <input type="text" id="txtGetIt" runat="server" size="12" />
+    <input type="button" id="btnGetIt" runat="server" value="Go" />
+  </div>
+  <div id="divToolbar"></div>
+  <asp:Xml ID="Xml1" runat="server" />
+  <asp:Xml ID="Xml2" runat="server" />
+  <h3><asp:Label ID="LTXTPGCaption" runat="server" Text="Bills Payable Status Updation" /></h3>
+  <asp:Label ID="msgvalue" runat="server" />
+
+  <!-- key fields -->
+  <div id="divKeyF" runat="server">
+    <table>
+      <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="Branch ID" /></td>
+          <td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." class="find" /> <asp:Label ID="VTXTBrID" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LTXTBRSPrdID" runat="server" Text="BRS Product ID" /></td>
+          <td><tt:TTtext ID="TXTBRSPrdID" runat="server" /> <input type="button" id="TTFTXTBRSPrdID" runat="server" value="..." class="find" /> <asp:Label ID="VTXTBRSPrdID" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LTXTBRSAcctId" runat="server" Text="BRS Account ID" /></td>
+          <td><tt:TTtext ID="TXTBRSAcctId" runat="server" /> <input type="button" id="TTFTXTBRSAcctId" runat="server" value="..." class="find" /> <asp:Label ID="VTXTBRSAcctId" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LTTDFromDate_TEXT" runat="server" Text="From Date" /></td>
+          <td><td:TTDateWeb ID="TTDFromDate" runat="server" /> <asp:Label ID="VTTDFromDate_TEXT" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LTTDToDate_TEXT" runat="server" Text="To Date" /></td>
+          <td><td:TTDateWeb ID="TTDToDate" runat="server" /> <asp:Label ID="VTTDToDate_TEXT" runat="server" /></td></tr>
+    </table>
+  </div>
+
+  <!-- detail fields -->
+  <div id="divDet" runat="server">
+    <table>
+      <tr><td><asp:Label ID="LBPASelect" runat="server" Text="Select" /></td>
+          <td><tt:TTtext ID="BPASelect" runat="server" /></td></tr>
+    </table>
+
+    <!-- payable instrument -->
+    <h4><asp:Label ID="LTXTGN_InstrumentDetails" runat="server" Text="InstrumentDetails" /></h4>
+    <table>
+      <tr><td><asp:Label ID="LVLBBRDID" runat="server" Text="BRS ID" /></td>
+          <td><asp:TextBox ID="VLBBRDID" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBInstrTypCd" runat="server" Text="Instrument Type" /></td>
+          <td><asp:TextBox ID="VLBInstrTypCd" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBInstrNo" runat="server" Text="Instrument Number" /></td>
+          <td><asp:TextBox ID="VLBInstrNo" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBToWhomIssued" runat="server" Text="Issued to Whom" /></td>
+          <td><asp:TextBox ID="VLBToWhomIssued" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBIssuedBnk" runat="server" Text="Issued Bank" /></td>
+          <td><asp:TextBox ID="VLBIssuedBnk" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBIssuedBr" runat="server" Text="Issued Branch" /></td>
+          <td><asp:TextBox ID="VLBIssuedBr" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBInstrDt" runat="server" Text="Instrument Date" /></td>
+          <td><asp:TextBox ID="VLBInstrDt" runat="server" /> <asp:Label ID="VVLBInstrDt" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBInstrAmt" runat="server" Text="Instrument Amount" /></td>
+          <td><asp:TextBox ID="VLBInstrAmt" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBInstrStat" runat="server" Text="Instrument Status" /></td>
+          <td><asp:TextBox ID="VLBInstrStat" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBInstrStatDt" runat="server" Text="Status Date" /></td>
+          <td><asp:TextBox ID="VLBInstrStatDt" runat="server" /> <asp:Label ID="VVLBInstrStatDt" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBValueDt" runat="server" Text="Value Date" /></td>
+          <td><asp:TextBox ID="VLBValueDt" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBJVNo" runat="server" Text="JV Number" /></td>
+          <td><asp:TextBox ID="VLBJVNo" runat="server" /></td></tr>
+      <tr><td></td>
+          <td><input type="button" id="btnAddToGRDGrdPayDet" runat="server" value="Add to grid" /></td></tr>
+    </table>
+    <!-- payable instruments of the range (grid XML in TBLCONTROL.GrdPayDet_GrdXml) -->
+    <uc:Grid ID="GRDGrdPayDet" runat="server" />
+    <asp:Label ID="VGRDGrdPayDet" runat="server" />
+
+    <!-- accounts -->
+    <h4><asp:Label ID="LTXTGN_AccountDetails" runat="server" Text="AccountDetails" /></h4>
+    <table>
+      <tr><td><asp:Label ID="LVLBBRID_BRS_tInstrAcctLink" runat="server" Text="Branch ID" /></td>
+          <td><asp:TextBox ID="VLBBRID_BRS_tInstrAcctLink" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBPRDID" runat="server" Text="Product ID" /></td>
+          <td><asp:TextBox ID="VLBPRDID" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBAcctID" runat="server" Text="Account ID" /></td>
+          <td><asp:TextBox ID="VLBAcctID" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBAMT" runat="server" Text="Amount" /></td>
+          <td><asp:TextBox ID="VLBAMT" runat="server" /></td></tr>
+      <tr><td><asp:Label ID="LVLBAcctRealzAmt" runat="server" Text="Realised Amount" /></td>
+          <td><asp:TextBox ID="VLBAcctRealzAmt" runat="server" /></td></tr>
+      <tr><td></td>
+          <td><input type="button" id="btnAddToGRDGrdAccDet" runat="server" value="Add to grid" /></td></tr>
+    </table>
+    <!-- accounts (grid XML in TBLCONTROL.GrdAccDet_GrdXml) -->
+    <uc:Grid ID="GRDGrdAccDet" runat="server" />
+    <asp:Label ID="VGRDGrdAccDet" runat="server" />
+  </div>
+
+  <!-- status bar -->
+  <table>
+    <tr>
+      <td id="sbRecStatus" runat="server"></td>
+      <td id="sbRecModifiedStatus" runat="server"></td>
+      <td id="sbModifiedBy" runat="server"></td>
+      <td id="sbModifiedDate" runat="server"></td>
+      <td id="sbUsrPnl" runat="server"></td>
+      <td id="sbDatePnl" runat="server"></td>
+      <td id="sbOprTag" runat="server"></td>
+      <td><asp:Label ID="sbProcess" runat="server" /></td>
+    </tr>
+  </table>
+</form>
+</body>
+</html>

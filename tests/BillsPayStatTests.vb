@@ -1,0 +1,102 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+''' <summary>Bills Payable Status Updation (UL_BRS_BillsPayStatUpd_Add, M211) and its view, on the instruments Bills Payable Entry records.</summary>
+Public Class BillsPayStatTests
+    Private Shared Function Keys(ByVal StrFrom As String, ByVal StrTo As String) As Dictionary(Of String, String)
+        Return Fields("TXTBrID", "BR01", "TXTBRSPrdID", "BRS", "TXTBRSAcctId", "BRS001", "TTDFromDate", StrFrom, "TTDToDate", StrTo)
+    End Function
+
+    ''' <summary>Two authorised payable instruments dated on the given days.</summary>
+    Private Shared Sub Issue(ByVal StrDay1 As String, ByVal StrDay2 As String)
+        For Each StrDay As String In {StrDay1, StrDay2}
+            BillsPayEntryTests.Record(StrDay, "8" & StrDay.Replace("-", "").Substring(3))
+            BillsPayEntryTests.Authorise(StrDay)
+        Next
+    End Sub
+
+    ''' <summary>The instrument grid's XML with the first two rows set to the given status.</summary>
+    Private Shared Function WithStatus(ByVal objWeb As WebSession, ByVal StrStatus As String) As Dictionary(Of String, String)
+        Dim dsGrid As New DataSet
+        dsGrid.ReadXml(New StringReader(objWeb.Field("GRDGrdPayDet")))
+        For Each rowInstr As DataRow In dsGrid.Tables(0).Rows.Cast(Of DataRow).Take(2)
+            rowInstr("InstrStat") = StrStatus
+            rowInstr("InstrStatDt") = "2026-12-14"
+            rowInstr("ValueDt") = "2026-12-15"
+        Next
+        Return Fields("GRDGrdPayDet", dsGrid.GetXml)
+    End Function
+
+    ''' <summary>Lists a period's instruments (N), sets two of them Paid and confirms.</summary>
+    Private Shared Function Update(ByVal StrFrom As String, ByVal StrTo As String) As String
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Assert.Equal("", Action(objWeb, "N", Keys(StrFrom, StrTo)))
+        Return Action(objWeb, "C", WithStatus(objWeb, "Paid"))
+    End Function
+
+    <Fact>
+    Public Sub List_SetTwoStatuses_Confirm_AndListingAgainShowsThem()
+        Assert.Contains("No payable instruments", Action(OpenScreen("OPR1", "M211"), "N", Keys("2025-01-01", "2025-01-31")))
+        Issue("2026-11-01", "2026-11-02")
+        Assert.Contains("waits for authorisation", Update("2026-11-01", "2026-11-02"))
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Action(objWeb, "N", Keys("2026-11-01", "2026-11-03"))
+        Assert.Equal(2, Regex.Matches(objWeb.Field("GRDGrdPayDet"), "<InstrStat>Paid</InstrStat>").Count)
+    End Sub
+
+    <Fact>
+    Public Sub AStatusWithoutItsDate_IsRefused_DraftAndResume()
+        Issue("2026-11-04", "2026-11-05")
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Action(objWeb, "N", Keys("2026-11-04", "2026-11-05"))
+        Dim DicGrid = WithStatus(objWeb, "Stopped")
+        Assert.Contains("Set the status of at least one instrument", Action(objWeb, "C"))
+        DicGrid("GRDGrdPayDet") = DicGrid("GRDGrdPayDet").Replace("2026-12-14", "")
+        Assert.Contains("Enter the status date", Action(objWeb, "C", DicGrid))
+        Assert.Contains("Draft saved", Action(objWeb, "F"))
+        objWeb = OpenScreen("OPR1", "M211")
+        Assert.Equal("", Action(objWeb, "G", Keys("2026-11-04", "2026-11-05")))
+        Assert.Contains("Stopped", objWeb.Field("GRDGrdPayDet"))
+    End Sub
+
+    <Fact>
+    Public Sub Authorise_Reject_View_Requery_Print_AndBackToAdd()
+        Issue("2026-11-06", "2026-11-07")
+        Update("2026-11-06", "2026-11-07")
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M211")
+        Action(objMgr, "U", Keys("2026-11-06", "2026-11-07"))
+        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Action(objWeb, "V", Keys("2026-11-06", "2026-11-07"))
+        Assert.Contains("UL_BRS_BillsPayStatUpd_View.aspx", objWeb.Url)
+        Assert.Contains("Paid", objWeb.Html)
+        Action(objWeb, "V")
+        Assert.Contains("Paid", objWeb.Html)
+        Action(objWeb, "P")
+        Assert.Contains("BR01/BRS/BRS001/2026-11-06/2026-11-07", objWeb.GetPage(System.Web.HttpUtility.HtmlDecode(Regex.Match(objWeb.Html, "window.open\('([^']*)'").Groups(1).Value)))
+        objWeb = OpenScreen("OPR1", "M211")
+        Action(objWeb, "V", Keys("2026-11-06", "2026-11-07"))
+        Action(objWeb, "M")
+        Assert.Contains("UL_BRS_BillsPayStatUpd_Add.aspx", objWeb.Url)
+        Issue("2026-11-08", "2026-11-09")
+        Update("2026-11-08", "2026-11-09")
+        objMgr = OpenScreen("MGR1", "M211")
+        Action(objMgr, "U", Keys("2026-11-08", "2026-11-09"))
+        Assert.Contains("Record rejected", Action(objMgr, "R"))
+    End Sub
+
+    <Fact>
+    Public Sub ClearCancel_GetIt_UpAndClose()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Action(objWeb, "L", Keys("2026-11-01", "2026-11-30"))
+        Action(objWeb, "Z")
+        Assert.Equal("", objWeb.Field("TTDFromDate"))
+        objWeb.Post("btnGetIt", Fields("txtGetIt", "BPU/N/BR01/BRS/BRS001/2025-01-01/2025-01-31"))
+        Assert.Equal("2025-01-01", objWeb.Field("TTDFromDate"))
+        objWeb.Post("BtnClose")
+        Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Html)
+        objWeb = OpenScreen("OPR1", "M211")
+        objWeb.Post("BtnParent")
+        Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Html)
+    End Sub
+End Class
