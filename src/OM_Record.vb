@@ -46,6 +46,13 @@ Public MustInherit Class OM_Record
         End Get
     End Property
 
+    ''' <summary>What N answers when a record with the keys exists.</summary>
+    Protected Overridable ReadOnly Property StrExistsMsg As String
+        Get
+            Return "A record with these keys already exists."
+        End Get
+    End Property
+
     ''' <summary>Rules checked before a record is confirmed; a message refuses it.</summary>
     Protected Overridable Function FnValidate() As String
         Return ""
@@ -100,7 +107,7 @@ Public MustInherit Class OM_Record
             Select Case StrTag
                 Case "N"
                     If FnKeyMissing() Then Return FnReply(False, "Enter all the key fields.")
-                    If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, "A record with these keys already exists.")
+                    If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, StrExistsMsg)
                     Dim StrMsg As String = FnOnNew()
                     Return FnReply(StrMsg = "", StrMsg)
                 Case "M", "V"

@@ -134,6 +134,7 @@ Partial Public Class UL_ECSPrcs_Add
             TXTBrID.Text = CType(FnChkDBNull(drPrimary("BrID"), "String"), String)
             TTNTotAmt.Text = CType(FnChkDBNull(drPrimary("TotAmt"), "Double"), String)
             TTNTotRecords.Text = CType(FnChkDBNull(drPrimary("TotRecords"), "String"), String)
+            CBOPurpose.ClearSelection()
             ' The stored purpose must match an item value in the list; otherwise FindByValue
             ' returns Nothing and this line throws.
             CBOPurpose.Items.FindByValue(CType(FnChkDBNull(drPrimary("CBOPurpose"), "String"), String)).Selected = True
@@ -149,6 +150,7 @@ Partial Public Class UL_ECSPrcs_Add
             If FnChkDBNull(drControl("DataGrid1"), "String") <> "" Then
                 datagrid1.Visible = True
                 dtSrcDet = objthedll.FnXMLToDS(btnHidden.Value, "")
+                datagrid1.AllowCustomPaging = False
                 datagrid1.DataSource = dtSrcDet
                 datagrid1.DataBind()
             End If

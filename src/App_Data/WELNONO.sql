@@ -208,3 +208,24 @@ INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Issued', 'Issued', 1);
 INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Paid', 'Paid', 2);
 INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Cancelled', 'Cancelled', 3);
 INSERT INTO SAM_tGeneral VALUES ('PAYSTAT', 'Stopped', 'Stopped', 4);
+
+CREATE TABLE BRS_tECSPrcs (KeyFields TEXT, RecStatus TEXT, Version INTEGER, ModifiedBy TEXT, ModifiedDate TEXT,
+    BrID TEXT, DBrID TEXT, ValueDate TEXT, CBOPurpose TEXT, TotAmt TEXT, TotRecords TEXT);
+CREATE TABLE BRS_tECSPrcsDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, ValueDate TEXT, CBOPurpose TEXT, BRDID TEXT,
+    InstrNo TEXT, InstrTypCd TEXT, InstrDt TEXT, InstrAmt TEXT, DrawnBnk TEXT, DrawnBr TEXT);
+INSERT INTO SAM_tMenu VALUES ('M212', 'M200', 'ECS / PDC Processing', 'ECS', 'ECS', 'E', 'Main/Bills/ECSProcessing',
+    'NMCFGUVHDARLZP', '/UL_ECSPrcs_Add.aspx', 'S', 'OPR,MGR', 'BRS_tECSPrcs', 22);
+INSERT INTO SAM_tGeneral VALUES ('PDCECS', 'Post-dated cheques', 'PDC', 1);
+INSERT INTO SAM_tGeneral VALUES ('PDCECS', 'ECS mandates', 'ECS', 2);
+-- Post-dated cheques and ECS mandates falling due, for the processing screen.
+WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 12)
+INSERT INTO BRS_tBillsReceivDet (KeyFields, RecStatus, Version, ModifiedBy, ModifiedDate, BrID, BRDID, BRSPrdId, BRSAcctID, CMPID,
+    InstrTypCd, InstrNo, InstrDt, InstrAmt, DrawnBnk, DrawnBr, Deposited, InstrStat)
+SELECT 'BR01/E' || printf('%02d', i), 'A', 1, 'SEED', '2026-12-01', 'BR01', 'E' || printf('%02d', i), 'BRS', 'BRS001', 'C01',
+    CASE WHEN i % 2 = 0 THEN 'ECS' ELSE 'PDC' END, printf('%06d', 520000 + i), date('2026-12-14', '+' || ((i - 1) / 4) || ' days'),
+    CAST(i * 250 AS TEXT), 'SBK', 'S01', 'N', 'Pending' FROM n;
+WITH RECURSIVE n(i) AS (SELECT 13 UNION ALL SELECT i + 1 FROM n WHERE i < 18)
+INSERT INTO BRS_tBillsReceivDet (KeyFields, RecStatus, Version, ModifiedBy, ModifiedDate, BrID, BRDID, BRSPrdId, BRSAcctID, CMPID,
+    InstrTypCd, InstrNo, InstrDt, InstrAmt, DrawnBnk, DrawnBr, Deposited, InstrStat)
+SELECT 'BR01/E' || printf('%02d', i), 'A', 1, 'SEED', '2026-12-01', 'BR01', 'E' || printf('%02d', i), 'BRS', 'BRS001', 'C01',
+    'PDC', printf('%06d', 520000 + i), '2026-12-17', '100', 'SBK', 'S01', 'N', 'Pending' FROM n;
