@@ -176,6 +176,15 @@ Public Class OWClrEntryTests
     End Sub
 
     <Fact>
+    Public Sub SaveWithoutAddOrModify_AndAddWithAKeyMissing_AreRefused()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
+        Assert.Contains("Add, modify or resume a draft", Action(objWeb, "C", Keys("K1")))
+        Dim DicKeys = Keys("K1")
+        DicKeys("TXTBatchID") = ""
+        Assert.Contains("Enter all the key fields", Action(OpenScreen("OPR1", "M101"), "N", DicKeys))
+    End Sub
+
+    <Fact>
     Public Sub Screen_WithoutSignIn_SendsTheUserToSignIn()
         Dim objWeb As New WebSession
         Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.GetPage("/UL_OWClrEntry_Add.aspx?ACR=N&MID=M101&SCR=OWC&MPT=Main"))

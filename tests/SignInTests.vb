@@ -9,6 +9,16 @@ Public Class SignInTests
     End Sub
 
     <Fact>
+    Public Sub Screen_RefusesAJobRoleOutsideItsMenuRoles()
+        Dim objWeb As New WebSession
+        objWeb.SignIn("AUD1")
+        objWeb.GetPage("/UL_OWClrEntry_Add.aspx?ACR=NMCFGUVHDARLZP&MID=M101&SCR=OWC&MPT=Main")
+        Assert.Contains("You are not allowed to open this screen", objWeb.Message())
+        Answer(objWeb, "Y")
+        Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Html)
+    End Sub
+
+    <Fact>
     Public Sub SignIn_RefusesAnUnknownUser()
         Dim objWeb As New WebSession
         Dim StrHtml As String = objWeb.SignIn("NOBODY")
