@@ -97,8 +97,7 @@ Namespace OM_BRS
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
                 If StrTag <> "R" Then Exit Sub
-                Dim LstParams As New List(Of Object)
-                For Each rowBill As DataRow In ObjWELNONO.FnGetDataTable("SELECT BRDID FROM BRS_tBRSPostingDtl WHERE RecStatus = 'U'" & FnKeyWhere(LstParams), LstParams.ToArray).Rows
+                For Each rowBill As DataRow In FnPendingRows("BRS_tBRSPostingDtl", "").Rows
                     ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsReceivDet SET JVNo = '' WHERE RecStatus = 'A' AND BRDID = @BRDID", "@BRDID", rowBill("BRDID"))
                 Next
             Catch

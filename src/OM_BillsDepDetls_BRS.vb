@@ -76,12 +76,7 @@ Namespace BRS_OM
         ''' <summary>A rejected deposit leaves its cheques undeposited again.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             If StrTag <> "R" Then Exit Sub
-            Dim LstParams As New List(Of Object)({"@Status", "U"})
-            Dim StrWhere As String = String.Join("", ArrKeyCols.Select(Function(k) " AND " & k & " = @k" & k).ToArray)
-            For Each StrKey As String In ArrKeyCols
-                LstParams.AddRange({"@k" & StrKey, FnFldVal(StrKey)})
-            Next
-            For Each rowCheque As DataRow In ObjWELNONO.FnGetDataTable("SELECT * FROM " & ArrGrids(0)(2) & " WHERE RecStatus = @Status AND Deposited <> ''" & StrWhere, LstParams.ToArray).Rows
+            For Each rowCheque As DataRow In FnPendingRows(ArrGrids(0)(2), " AND Deposited <> ''").Rows
                 FnMarkCheque(rowCheque, "N", "")
             Next
         End Sub

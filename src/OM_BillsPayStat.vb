@@ -77,8 +77,7 @@ Namespace BRS_OM
         ''' <summary>A rejected update leaves its instruments issued again.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             If StrTag <> "R" Then Exit Sub
-            Dim LstParams As New List(Of Object)
-            For Each rowInstr As DataRow In ObjWELNONO.FnGetDataTable("SELECT BRDID FROM BRS_tBillsPayStatDtl WHERE RecStatus = 'U'" & FnKeyWhere(LstParams), LstParams.ToArray).Rows
+            For Each rowInstr As DataRow In FnPendingRows("BRS_tBillsPayStatDtl", "").Rows
                 FnSetInstr(rowInstr("BRDID"), "Issued", "", "")
             Next
         End Sub

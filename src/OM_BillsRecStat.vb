@@ -93,7 +93,7 @@ Namespace BRS_OM
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
                 If StrTag <> "A" Then Exit Sub
-                For Each rowBill As DataRow In FnRunRows("BRS_tRecStatRunDtl", " AND Instrstat IN ('Realised', 'Returned')").Rows
+                For Each rowBill As DataRow In FnPendingRows("BRS_tRecStatRunDtl", " AND Instrstat IN ('Realised', 'Returned')").Rows
                     Dim blnRealised As Boolean = (CStr(rowBill("Instrstat")) = "Realised")
                     ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsReceivDet SET InstrStat = @Stat, InstrStatDt = @StatDt, CommAmt = @Comm, OthBnkChrg = @Chrg, " & _
                         "WaiveOthBnkChrg = @Waive, NetTransAmt = @Net, InstrRealzAmt = @Realz, Reason = @Reason WHERE RecStatus = 'A' AND BRDID = @BRDID", _
@@ -103,7 +103,7 @@ Namespace BRS_OM
                     If Not blnRealised Then Continue For
                     Dim rowKey As DataRow = ObjWELNONO.FnGetDataTable("SELECT BrID, Version FROM BRS_tBillsReceivDet WHERE RecStatus = 'A' AND BRDID = @BRDID", "@BRDID", rowBill("BRDID")).Rows(0)
                     ObjWELNONO.FnExecuteNonQuery("DELETE FROM BRS_tInstrAcctLink WHERE RecStatus = 'A' AND BRDID = @BRDID", "@BRDID", rowBill("BRDID"))
-                    For Each rowSplit As DataRow In FnRunRows("BRS_tRecStatRunSplit", " AND BRDID_BRS_tInstrAcctLink = @BRDID", "@BRDID", rowBill("BRDID")).Rows
+                    For Each rowSplit As DataRow In FnPendingRows("BRS_tRecStatRunSplit", " AND BRDID_BRS_tInstrAcctLink = @BRDID", "@BRDID", rowBill("BRDID")).Rows
                         ObjWELNONO.FnExecuteNonQuery("INSERT INTO BRS_tInstrAcctLink (RecStatus, Version, BrID, BRDID, BRID_BRS_tInstrAcctLink, BRDID_BRS_tInstrAcctLink, PRDID, AcctID, AMT, OprtnID, AcctRealzAmt, Remarks) " & _
                             "VALUES ('A', @Version, @BrID, @BRDID, @BrID, @BRDID, @PRDID, @AcctID, @AMT, @OprtnID, @AMT, @Remarks)", _
                             "@Version", rowKey("Version"), "@BrID", rowKey("BrID"), "@BRDID", rowBill("BRDID"), "@PRDID", rowSplit("PRDID"), "@AcctID", rowSplit("AcctID"), _
@@ -117,12 +117,6 @@ Namespace BRS_OM
 #End Region
 
 #Region "Grid"
-        ''' <summary>The unauthorised rows of this update in one of its tables.</summary>
-        Private Function FnRunRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
-            Dim LstParams As New List(Of Object)(ArrMore)
-            Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrTable & " WHERE RecStatus = 'U'" & FnKeyWhere(LstParams) & StrWhere, LstParams.ToArray)
-        End Function
-
         ''' <summary>
         ''' The grid XML of the status page: the bills (Table), their current accounts (Table1) and
         ''' their ids (Table2), as the page reads them; the View page's status grid shows the same.

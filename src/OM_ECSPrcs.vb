@@ -72,8 +72,7 @@ Namespace BRS_OM
         ''' <summary>A rejected processing leaves its records due again.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             If StrTag <> "R" Then Exit Sub
-            Dim LstParams As New List(Of Object)
-            For Each rowDue As DataRow In ObjWELNONO.FnGetDataTable("SELECT BRDID FROM BRS_tECSPrcsDtl WHERE RecStatus = 'U'" & FnKeyWhere(LstParams), LstParams.ToArray).Rows
+            For Each rowDue As DataRow In FnPendingRows("BRS_tECSPrcsDtl", "").Rows
                 FnMarkProcessed(rowDue("BRDID"), "N")
             Next
         End Sub

@@ -45,8 +45,7 @@ Namespace OM_BRS
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
                 If StrTag <> "A" Then Exit Sub
-                For Each rowDtl As DataRow In ObjWELNONO.FnGetDataTable("SELECT * FROM BRS_tIWClrBatchDtl WHERE RecStatus = 'U' AND BrID = @BrID AND BusnsDt = @Date AND BatchID = @BatchID", _
-                        "@BrID", FnFldVal("BrID"), "@Date", FnFldVal("BusnsDt"), "@BatchID", FnFldVal("BatchID")).Rows
+                For Each rowDtl As DataRow In FnPendingRows("BRS_tIWClrBatchDtl", "").Rows
                     ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tIWClrEntry SET AcctBrID = @AcctBrID, AcctPrID = @AcctPrID, AcctID = @AcctID, ApplntLName = @Name, " & _
                         "Favouring = @Favouring, InstrNo = @InstrNo, InstrDate = @InstrDate, InstrStat = 'Cleared' " & _
                         "WHERE RecStatus = 'A' AND BrID = @BrID AND LodgementDate = @Date AND BatchID = @BatchID AND Rownum = @Rownum", _

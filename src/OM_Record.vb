@@ -290,6 +290,12 @@ Public MustInherit Class OM_Record
         Return StrWhere
     End Function
 
+    ''' <summary>The rows of the record waiting for authorisation in one of its tables, with a further condition.</summary>
+    Protected Function FnPendingRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
+        Dim LstParams As New List(Of Object)(ArrMore)
+        Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrTable & " WHERE RecStatus = 'U'" & FnKeyWhere(LstParams) & StrWhere, LstParams.ToArray)
+    End Function
+
     Private Function FnKeyMissing() As Boolean
         Return ArrKeyCols.Any(Function(k) FnFldVal(k) = "")
     End Function

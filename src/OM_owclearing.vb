@@ -71,8 +71,7 @@ Namespace OM_BRS
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
                 If StrTag <> "R" Then Exit Sub
-                Dim LstParams As New List(Of Object)({"@Date", FnFldVal("Lodgementdate"), "@Type", FnFldVal("Descr")})
-                For Each rowCheque As DataRow In ObjWELNONO.FnGetDataTable("SELECT * FROM BRS_tOWRetnMarkDtl WHERE RecStatus = 'U' AND Lodgementdate = @Date AND Descr = @Type", LstParams.ToArray).Rows
+                For Each rowCheque As DataRow In FnPendingRows("BRS_tOWRetnMarkDtl", "").Rows
                     FnMarkCheque(rowCheque, "N")
                 Next
             Catch
