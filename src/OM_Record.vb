@@ -23,6 +23,7 @@ Public MustInherit Class OM_Record
     Private StrRtnErrMsg As Object
 
     Private Shared ReadOnly ArrEntNames() As String = [Enum].GetNames(GetType(enumColnEntVar)).Where(Function(s) s <> "Cnt").ToArray
+    Private Shared ReadOnly DicColumns As New System.Collections.Concurrent.ConcurrentDictionary(Of String, List(Of String))
 
 #Region "What each OM declares"
     ''' <summary>The table of the record; its columns take the dsFlds values of the same name.</summary>
@@ -107,7 +108,7 @@ Public MustInherit Class OM_Record
             Select Case StrTag
                 Case "N"
                     If FnKeyMissing() Then Return FnReply(False, "Enter all the key fields.")
-                    If FnExists("A") OrElse FnExists("U") Then Return FnReply(False, StrExistsMsg)
+                    If FnKeyTaken() Then Return FnReply(False, StrExistsMsg)
                     Dim StrMsg As String = FnOnNew()
                     Return FnReply(StrMsg = "", StrMsg)
                 Case "M", "V"
@@ -139,7 +140,7 @@ Public MustInherit Class OM_Record
             End If
             Select Case Right(StrTag, 1)
                 Case "C"
-                    If Left(StrTag, 1) = "N" AndAlso (FnExists("A") OrElse FnExists("U")) Then Return FnReply(False, "A record with these keys already exists.")
+                    If Left(StrTag, 1) = "N" AndAlso FnKeyTaken() Then Return FnReply(False, StrExistsMsg)
                     If Left(StrTag, 1) = "M" AndAlso Not FnExists("A") Then Return FnReply(False, "No authorised record with these keys.")
                     StrMsg = FnValidate()
                     If StrMsg <> "" Then Return FnReply(False, StrMsg)
@@ -310,12 +311,14 @@ Public MustInherit Class OM_Record
         Return CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM " & StrHdrTable & " WHERE RecStatus = @Status" & FnKeyWhere(LstParams), LstParams.ToArray)) > 0
     End Function
 
+    ''' <summary>An authorised or unauthorised record has the keys.</summary>
+    Private Function FnKeyTaken() As Boolean
+        Return FnExists("A") OrElse FnExists("U")
+    End Function
+
+    ''' <summary>The columns of a table, read once (the schema does not change while the site runs).</summary>
     Private Function FnColumns(ByVal StrTable As String) As List(Of String)
-        Dim LstCols As New List(Of String)
-        For Each rowCol As DataRow In ObjWELNONO.FnGetDataTable("PRAGMA table_info(" & StrTable & ")").Rows
-            LstCols.Add(CStr(rowCol("name")))
-        Next
-        Return LstCols
+        Return DicColumns.GetOrAdd(StrTable, Function(t) ObjWELNONO.FnGetDataTable("PRAGMA table_info(" & t & ")").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("name"))).ToList)
     End Function
 
     ''' <summary>Writes the record from dsFlds with the given status, replacing the one it had.</summary>
@@ -344,10 +347,11 @@ Public MustInherit Class OM_Record
         Dim LstCols As New List(Of String)
         Dim LstParams As New List(Of Object)
         For Each StrCol As String In FnColumns(StrTable)
+            Dim StrFldVal As String = If(rowData Is Nothing, FnFldVal(StrCol), Nothing)
             If dicFixed.ContainsKey(StrCol) Then
                 LstParams.AddRange({"@" & StrCol, dicFixed(StrCol)})
-            ElseIf rowData Is Nothing AndAlso FnFldVal(StrCol) IsNot Nothing Then
-                LstParams.AddRange({"@" & StrCol, FnFldVal(StrCol)})
+            ElseIf StrFldVal IsNot Nothing Then
+                LstParams.AddRange({"@" & StrCol, StrFldVal})
             ElseIf rowData IsNot Nothing AndAlso rowData.Table.Columns.Contains(StrCol) Then
                 ' A grid cell read back from the page holds "&nbsp;" when it was empty.
                 LstParams.AddRange({"@" & StrCol, Replace(Convert.ToString(rowData(StrCol)), "&nbsp;", "")})
@@ -420,7 +424,6 @@ Public MustInherit Class OM_Record
                 If IsDBNull(rowGrid(colGrid)) AndAlso colGrid.DataType Is GetType(String) Then rowGrid(colGrid) = ""
             Next
         Next
-
         Dim dsGrid As New DataSet
         Dim swGrid As New IO.StringWriter
         dtGrid.TableName = If(ArrGrid IsNot Nothing AndAlso ArrGrid.Length > 3, ArrGrid(3), "Table")
@@ -459,11 +462,8 @@ Public MustInherit Class OM_Record
         End If
         For Each colGrid As DataColumn In dtRows.Columns
             If colGrid.ColumnName = "Rownum" Then Continue For
-            If dsFlds.Tables(StrEntryTable).Columns.Contains(colGrid.ColumnName) Then
-                rowGrid(colGrid) = FnDsVal(StrEntryTable, colGrid.ColumnName)
-            ElseIf FnFldVal(colGrid.ColumnName) IsNot Nothing Then
-                rowGrid(colGrid) = FnFldVal(colGrid.ColumnName)
-            End If
+            Dim StrValue As String = If(dsFlds.Tables(StrEntryTable).Columns.Contains(colGrid.ColumnName), FnDsVal(StrEntryTable, colGrid.ColumnName), FnFldVal(colGrid.ColumnName))
+            If StrValue IsNot Nothing Then rowGrid(colGrid) = StrValue
         Next
         Return dtRows
     End Function
@@ -472,7 +472,6 @@ Public MustInherit Class OM_Record
         For Each colTo As DataColumn In rowTo.Table.Columns
             If rowFrom.Table.Columns.Contains(colTo.ColumnName) AndAlso Not IsDBNull(rowFrom(colTo.ColumnName)) _
                     AndAlso (colTo.DataType Is GetType(String) OrElse Convert.ToString(rowFrom(colTo.ColumnName)) <> "") Then
-
                 rowTo(colTo) = rowFrom(colTo.ColumnName)
             End If
         Next
