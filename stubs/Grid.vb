@@ -1,7 +1,8 @@
 ' Stand-in for the maker's grid control (TTText.FG.Grid). It keeps the grid XML, the totals
-' XML, the deleted rows and the row count across postbacks, shows the rows of the grid XML
-' as a table and takes the edited grid XML back from the post (the field named after the
-' control). The project's own Grid user control (Grid.ascx) inherits it.
+' XML, the deleted rows and the row count across postbacks, hands the grid XML to the client
+' script (which shows its rows, selects one and adds or puts back rows) and takes the edited
+' grid XML back from the post (the field named after the control). The project's own Grid user
+' control (Grid.ascx) inherits it.
 Imports System.Web.UI
 
 Namespace TTtext.FG
@@ -83,28 +84,20 @@ Namespace TTtext.FG
             Return New WELNONOFRW.FRW.TTDeveloper.StrManip().FnXMLToDS(GetGridXml, "")
         End Function
 
+        ''' <summary>
+        ''' The grid XML in a hidden field (not posted when the grid is disabled) and an empty table
+        ''' naming the first table and its columns; the client script shows the rows in it and
+        ''' offers Select and the page's btnAddTo&lt;id&gt; button (TTClient.js).
+        ''' </summary>
         Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
             Dim dsGrid As DataSet = FnGridDs()
-            writer.Write("<table id=""" & ClientID & "_tbl"" border=""1"">")
+            Dim StrTable As String = "", StrCols As String = ""
             If dsGrid.Tables.Count > 0 Then
-                Dim tblRows As DataTable = dsGrid.Tables(0)
-                writer.Write("<tr>")
-                For Each col As DataColumn In tblRows.Columns
-                    writer.Write("<th>" & System.Web.HttpUtility.HtmlEncode(col.ColumnName) & "</th>")
-                Next
-                writer.Write("</tr>")
-                For Each row As DataRow In tblRows.Rows
-                    writer.Write("<tr>")
-                    For Each col As DataColumn In tblRows.Columns
-                        writer.Write("<td>" & System.Web.HttpUtility.HtmlEncode(Convert.ToString(row(col))) & "</td>")
-                    Next
-                    writer.Write("</tr>")
-                Next
+                StrTable = dsGrid.Tables(0).TableName
+                StrCols = String.Join(",", dsGrid.Tables(0).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
             End If
-            writer.Write("</table>")
-            writer.Write("<textarea name=""" & UniqueID & """ id=""" & ClientID & """ rows=""3"" cols=""80""" & IIf(Enabled, "", " disabled=""disabled""") & ">")
-            writer.Write(System.Web.HttpUtility.HtmlEncode(GetGridXml))
-            writer.Write("</textarea>")
+            writer.Write("<table id=""" & ClientID & "_tbl"" border=""1"" data-table=""" & StrTable & """ data-cols=""" & StrCols & """></table>")
+            writer.Write("<input type=""hidden"" name=""" & UniqueID & """ id=""" & ClientID & """ value=""" & System.Web.HttpUtility.HtmlEncode(GetGridXml) & """" & IIf(Enabled, "", " disabled=""disabled""") & " />")
         End Sub
     End Class
 End Namespace

@@ -6,15 +6,20 @@ Public Class BillsPayEntryTests
         Return Fields("TXTBrID", "BR01", "TXTBRSPrdID", "BRS", "TXTBRSAcctId", "BRS001", "TTDFrmDt", StrFrom, "TTDToDt", "2026-12-31")
     End Function
 
-    Private Const StrAccounts As String = "<NewDataSet><AcctDet><Rownum>1</Rownum><PRDID>SB</PRDID><AcctID>SB001</AcctID><AMT>700</AMT><OprtnID>DR</OprtnID></AcctDet>" &
-        "<AcctDet><Rownum>2</Rownum><PRDID>CA</PRDID><AcctID>CA001</AcctID><AMT>300</AMT><OprtnID>DR</OprtnID></AcctDet></NewDataSet>"
-
-    ''' <summary>Keys, N, the instrument with two debit accounts, C.</summary>
-    Friend Shared Function Record(ByVal StrFrom As String, ByVal StrInstrNo As String) As String
+    ''' <summary>Keys, N, the instrument and two debit accounts entered through the fields and the two Add buttons.</summary>
+    Private Shared Function Entered(ByVal StrFrom As String, ByVal StrInstrNo As String) As WebSession
         Dim objWeb As WebSession = OpenScreen("OPR1", "M203")
         Assert.Equal("", Action(objWeb, "N", Keys(StrFrom)))
-        Return Action(objWeb, "C", Fields("TXTBRDID", "P" & StrInstrNo, "CBOInstrTypCd", "DD", "TTNInstrNo", StrInstrNo, "TTDInstrDt", StrFrom,
-            "TTNInstrAmt", "1000", "TXTToWhomIssued", "Asha Rao", "TXTIssuedBnk", "SBK", "TXTIssuedBr", "S01", "GRDAcctDet", StrAccounts))
+        GridAdd(objWeb, "GRDPayDet", Fields("TXTBRDID", "P" & StrInstrNo, "CBOInstrTypCd", "DD", "TTNInstrNo", StrInstrNo, "TTDInstrDt", StrFrom,
+            "TTNInstrAmt", "1000", "TXTToWhomIssued", "Asha Rao", "TXTIssuedBnk", "SBK", "TXTIssuedBr", "S01"))
+        GridAdd(objWeb, "GRDAcctDet", Fields("TXTPRDID", "SB", "TXTAcctID", "SB001", "TTNAMT", "700", "TXTOprtnID", "DR"))
+        GridAdd(objWeb, "GRDAcctDet", Fields("TXTPRDID", "CA", "TXTAcctID", "CA001", "TTNAMT", "300"))
+        Return objWeb
+    End Function
+
+    ''' <summary>The instrument with two debit accounts, confirmed (C).</summary>
+    Friend Shared Function Record(ByVal StrFrom As String, ByVal StrInstrNo As String) As String
+        Return Action(Entered(StrFrom, StrInstrNo), "C")
     End Function
 
     Friend Shared Function Authorise(ByVal StrFrom As String) As String
@@ -24,11 +29,17 @@ Public Class BillsPayEntryTests
     End Function
 
     <Fact>
-    Public Sub Record_WithTwoDebitAccounts_AndADuplicateIsRefused()
-        Assert.Contains("waits for authorisation", Record("2026-12-01", "700001"))
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M203")
-        Action(objMgr, "U", Keys("2026-12-01"))
-        Assert.Contains("CA001", objMgr.Html)
+    Public Sub Record_WithTwoDebitAccounts_CorrectOne_Authorise_AndADuplicateIsRefused()
+        Dim objWeb As WebSession = Entered("2026-12-01", "700001")
+        GridSelect(objWeb, "GRDAcctDet", 0)
+        Assert.Equal("SB001", objWeb.Field("TXTAcctID"))
+        GridAdd(objWeb, "GRDAcctDet", Fields("TTNAMT", "650"), 0)
+        Assert.Contains("waits for authorisation", Action(objWeb, "C"))
+        Assert.Contains("Record authorised", Authorise("2026-12-01"))
+        objWeb = OpenScreen("OPR1", "M203")
+        Action(objWeb, "V", Keys("2026-12-01"))
+        Dim dtAccts As DataTable = GridRows(objWeb, "GRDAcctDet")
+        Assert.Equal({"SB001:650", "CA001:300"}, dtAccts.Rows.Cast(Of DataRow).Select(Function(r) r("AcctID") & ":" & r("AMT")).ToArray)
         Assert.Contains("already exists", Action(OpenScreen("OPR1", "M203"), "N", Keys("2026-12-01")))
     End Sub
 

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Text.RegularExpressions
 
 ''' <summary>Bills Payable Status Updation (UL_BRS_BillsPayStatUpd_Add, M211) and its view, on the instruments Bills Payable Entry records.</summary>
@@ -15,23 +14,19 @@ Public Class BillsPayStatTests
         Next
     End Sub
 
-    ''' <summary>The instrument grid's XML with the first two rows set to the given status.</summary>
-    Private Shared Function WithStatus(ByVal objWeb As WebSession, ByVal StrStatus As String) As Dictionary(Of String, String)
-        Dim dsGrid As New DataSet
-        dsGrid.ReadXml(New StringReader(objWeb.Field("GRDGrdPayDet")))
-        For Each rowInstr As DataRow In dsGrid.Tables(0).Rows.Cast(Of DataRow).Take(2)
-            rowInstr("InstrStat") = StrStatus
-            rowInstr("InstrStatDt") = "2026-12-14"
-            rowInstr("ValueDt") = "2026-12-15"
-        Next
-        Return Fields("GRDGrdPayDet", dsGrid.GetXml)
-    End Function
+    ''' <summary>Selects an instrument of the grid, sets its status and status date and puts it back with Add to grid.</summary>
+    Private Shared Sub SetStatus(ByVal objWeb As WebSession, ByVal IntRow As Integer, ByVal StrStatus As String, ByVal StrStatDt As String)
+        GridSelect(objWeb, "GRDGrdPayDet", IntRow)
+        GridAdd(objWeb, "GRDGrdPayDet", Fields("CBOInstrStat", StrStatus, "TTDInstrStatDt", StrStatDt), IntRow)
+    End Sub
 
-    ''' <summary>Lists a period's instruments (N), sets two of them Paid and confirms.</summary>
+    ''' <summary>Lists a period's instruments (N), sets the first Paid and the second Stopped, and confirms.</summary>
     Private Shared Function Update(ByVal StrFrom As String, ByVal StrTo As String) As String
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
         Assert.Equal("", Action(objWeb, "N", Keys(StrFrom, StrTo)))
-        Return Action(objWeb, "C", WithStatus(objWeb, "Paid"))
+        SetStatus(objWeb, 0, "Paid", "2026-12-14")
+        SetStatus(objWeb, 1, "Stopped", "2026-12-14")
+        Return Action(objWeb, "C")
     End Function
 
     <Fact>
@@ -41,7 +36,7 @@ Public Class BillsPayStatTests
         Assert.Contains("waits for authorisation", Update("2026-11-01", "2026-11-02"))
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
         Action(objWeb, "N", Keys("2026-11-01", "2026-11-03"))
-        Assert.Equal(2, Regex.Matches(objWeb.Field("GRDGrdPayDet"), "<InstrStat>Paid</InstrStat>").Count)
+        Assert.Equal({"Paid", "Stopped"}, GridRows(objWeb, "GRDGrdPayDet").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("InstrStat"))).ToArray)
     End Sub
 
     <Fact>
@@ -49,10 +44,9 @@ Public Class BillsPayStatTests
         Issue("2026-11-04", "2026-11-05")
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
         Action(objWeb, "N", Keys("2026-11-04", "2026-11-05"))
-        Dim DicGrid = WithStatus(objWeb, "Stopped")
         Assert.Contains("Set the status of at least one instrument", Action(objWeb, "C"))
-        DicGrid("GRDGrdPayDet") = DicGrid("GRDGrdPayDet").Replace("2026-12-14", "")
-        Assert.Contains("Enter the status date", Action(objWeb, "C", DicGrid))
+        SetStatus(objWeb, 0, "Stopped", "")
+        Assert.Contains("Enter the status date", Action(objWeb, "C"))
         Assert.Contains("Draft saved", Action(objWeb, "F"))
         objWeb = OpenScreen("OPR1", "M211")
         Assert.Equal("", Action(objWeb, "G", Keys("2026-11-04", "2026-11-05")))

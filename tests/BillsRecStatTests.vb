@@ -23,23 +23,24 @@ Public Class BillsRecStatTests
     End Function
 
     ''' <summary>
-    ''' Deposits two cheques, lists the deposited bills here (N), marks the first Realised with
-    ''' commission and charges split to two accounts and the second Returned, and confirms; the
-    ''' two bill ids.
-
+    ''' Deposits two cheques, lists the deposited bills here (N), selects the first and splits its net
+    ''' amount to two accounts through the account fields and Add, marks it Realised with commission
+    ''' and charges and the second Returned, and confirms; the two bill ids.
     ''' </summary>
     Friend Shared Function Update(ByVal StrMId As String, ByVal DicKeys As Dictionary(Of String, String), ByVal StrDepDt As String) As String()
         BillsDepDetailsTests.Deposit("M205", "2026-11-24", StrDepDt)
         Dim objWeb As WebSession = OpenScreen("OPR1", StrMId)
         Assert.Equal("", Action(objWeb, "N", DicKeys))
+        Dim LstBills As List(Of String) = Rows(objWeb).Keys.Take(2).ToList
+        objWeb.Post(GridSelectTargets(objWeb, "datagrid1").First)
+        Assert.Equal(LstBills(0), objWeb.Field("HDNBRDID_BRS_tInstrAcctLink"))
         Dim DicRows = Rows(objWeb)
-        Dim LstBills As List(Of String) = DicRows.Keys.Take(2).ToList
         Dim IntComm As Integer = If(StrMId = "M209", 0, 50)
         Dim StrNet As String = CStr(Amount(LstBills(0)) - IntComm)
+        GridAdd(objWeb, "GRDGrdActDet", Fields("LBLPRDID", "SB", "LBLAcctID", "SB301", "LBLAMT", "50"))
+        GridAdd(objWeb, "GRDGrdActDet", Fields("LBLPRDID", "CA", "LBLAcctID", "CA301", "LBLAMT", CStr(CInt(StrNet) - 50)))
         Dim DicPost = Fields(DicRows(LstBills(0)) & "$Dropdownlist2", "Realised", DicRows(LstBills(0)) & "$Textbox1", CStr(IntComm),
-            DicRows(LstBills(0)) & "$Textbox12", "10", DicRows(LstBills(1)) & "$Dropdownlist2", "Returned",
-            "GRDGrdActDet", "<NewDataSet><ITEMDET><BRDID_BRS_tInstrAcctLink>" & LstBills(0) & "</BRDID_BRS_tInstrAcctLink><PRDID>SB</PRDID><AcctID>SB301</AcctID><AMT>50</AMT></ITEMDET>" &
-                "<ITEMDET><BRDID_BRS_tInstrAcctLink>" & LstBills(0) & "</BRDID_BRS_tInstrAcctLink><PRDID>CA</PRDID><AcctID>CA301</AcctID><AMT>" & CStr(CInt(StrNet) - 50) & "</AMT></ITEMDET></NewDataSet>")
+            DicRows(LstBills(0)) & "$Textbox12", "10", DicRows(LstBills(1)) & "$Dropdownlist2", "Returned")
         If DicRows.ContainsKey(LstBills(1)) AndAlso objWeb.Html.Contains(DicRows(LstBills(1)) & "$Dropdownlist3") Then DicPost(DicRows(LstBills(1)) & "$Dropdownlist3") = "CUSTREQ"
         Assert.Contains("waits for authorisation", Action(objWeb, "C", DicPost))
         Return LstBills.ToArray
@@ -73,8 +74,10 @@ Public Class BillsRecStatTests
         BillsDepDetailsTests.Deposit("M205", "2026-11-24", "2026-12-02")
         Dim objWeb As WebSession = OpenScreen("OPR1", "M206")
         Action(objWeb, "N", Keys("2026-11-23"))
+        objWeb.Post(GridSelectTargets(objWeb, "datagrid1").First)
+        GridAdd(objWeb, "GRDGrdActDet", Fields("LBLPRDID", "SB", "LBLAcctID", "SB301", "LBLAMT", "30"))
         Dim StrRow As String = Rows(objWeb).Values.First
-        Assert.Contains("add up to 0.00", Action(objWeb, "C", Fields(StrRow & "$Dropdownlist2", "Realised")))
+        Assert.Contains("add up to 30.00", Action(objWeb, "C", Fields(StrRow & "$Dropdownlist2", "Realised")))
         Assert.Contains("Set the status of at least one bill", Action(objWeb, "C", Fields(StrRow & "$Dropdownlist2", "<Select>")))
     End Sub
 
@@ -113,9 +116,9 @@ Public Class BillsRecStatTests
         Dim m = Regex.Match(objWeb.SignIn("OPR1"), "<a id=""M207"" href=""([^""]*)""")
         objView.GetPage(System.Web.HttpUtility.HtmlDecode(m.Groups(1).Value))
         Assert.Contains("UL_BRSBilRecStatUpd_View.aspx", objView.Url)
-        Assert.Contains(">Realised<", objView.Html)
+        Assert.Contains("Realised", GridRows(objView, "GRDGrdStatUpd").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Instrstat"))))
         Action(objView, "V")
-        Assert.Contains(">Realised<", objView.Html)
+        Assert.Contains("Realised", GridRows(objView, "GRDGrdStatUpd").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Instrstat"))))
         Action(objView, "P")
         Assert.Contains("BR03/BRS/BRS301/2026-11-19", objView.GetPage(System.Web.HttpUtility.HtmlDecode(Regex.Match(objView.Html, "window.open\('([^']*)'").Groups(1).Value)))
         objView.GetPage(System.Web.HttpUtility.HtmlDecode(m.Groups(1).Value))

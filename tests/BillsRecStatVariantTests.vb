@@ -11,14 +11,17 @@ Public Class BillsRecStatVariantTests
     <Theory>
     <InlineData("M208")>
     <InlineData("M209")>
-    Public Sub List_SetStatuses_Confirm_Authorise_AndViewShowsThem(ByVal StrMId As String)
-        BillsRecStatTests.Update(StrMId, Keys(StrMId, "2026-11-16"), If(StrMId = "M208", "2026-12-07", "2026-12-27"))
+    Public Sub List_SetStatusesAndSplit_Confirm_Authorise_AndViewsShowThem(ByVal StrMId As String)
+        Dim ArrBills() As String = BillsRecStatTests.Update(StrMId, Keys(StrMId, "2026-11-16"), If(StrMId = "M208", "2026-12-07", "2026-12-27"))
         Assert.Contains("Record authorised", BillsRecStatTests.Authorise(StrMId, Keys(StrMId, "2026-11-16")))
         Dim objWeb As WebSession = OpenScreen("OPR1", StrMId)
         Assert.Equal("", Action(objWeb, "V", Keys(StrMId, "2026-11-16")))
         Assert.Contains(">Realised<", objWeb.Html)
         Assert.Contains(">Returned<", objWeb.Html)
         If StrMId = "M208" Then Assert.Contains(">CUSTREQ<", objWeb.Html)
+        Dim objBill As WebSession = OpenScreen("OPR1", "M201")
+        Action(objBill, "V", Fields("TXTBrID", "BR03", "TXTBRDID", ArrBills(0)))
+        Assert.Contains("CA301", objBill.Html)
     End Sub
 
     <Theory>

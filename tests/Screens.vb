@@ -34,6 +34,58 @@ Public Module Screens
             .Select(Function(m) If(m.Groups(1).Success, m.Groups(1).Value, m.Groups(2).Value)).Distinct.ToList
     End Function
 
+    ''' <summary>The rows of a grid (Grid.ascx): the XML of its hidden field, with its schema.</summary>
+    Public Function GridRows(ByVal objWeb As WebSession, ByVal StrGrid As String) As DataTable
+        Dim dsGrid As New DataSet
+        dsGrid.ReadXml(New IO.StringReader(objWeb.Values(StrGrid)))
+        Return dsGrid.Tables(0)
+    End Function
+
+    ''' <summary>The entry field of a grid column, as the client script finds it: a prefix and the column name.</summary>
+    Private Function FnGridField(ByVal objWeb As WebSession, ByVal StrCol As String) As String
+        For Each StrPrefix As String In {"LBL", "TXT", "CBO", "TTD", "TTN", "CHK", "DTXT", "HDN"}
+            Dim StrName As String = objWeb.Values.Keys.FirstOrDefault(Function(k) String.Equals(k, StrPrefix & StrCol, StringComparison.OrdinalIgnoreCase))
+            If StrName IsNot Nothing Then Return StrName
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>A grid row's Select link, as the client script does it: the row's values go into the entry fields.</summary>
+    Public Sub GridSelect(ByVal objWeb As WebSession, ByVal StrGrid As String, ByVal IntRow As Integer)
+        Assert.True(objWeb.Fields.ContainsKey(StrGrid), "the grid " & StrGrid & " is disabled")
+        Dim rowGrid As DataRow = GridRows(objWeb, StrGrid).Rows(IntRow)
+        For Each colGrid As DataColumn In rowGrid.Table.Columns
+            Dim StrName As String = FnGridField(objWeb, colGrid.ColumnName)
+            If StrName Is Nothing Then Continue For
+            objWeb.Values(StrName) = Convert.ToString(rowGrid(colGrid))
+            If objWeb.Fields.ContainsKey(StrName) Then objWeb.Fields(StrName) = objWeb.Values(StrName)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Types the fields and presses the page's btnAddTo(grid), as the client script does it: the entry
+    ''' fields go into the row selected before (IntRow) or into a new row; the grid XML goes with the next post.
+    ''' </summary>
+    Public Sub GridAdd(ByVal objWeb As WebSession, ByVal StrGrid As String, ByVal DicTyped As Dictionary(Of String, String), Optional ByVal IntRow As Integer = -1)
+        Assert.Matches("<input[^>]*id=""btnAddTo" & StrGrid & """(?![^>]*disabled)", objWeb.Html)
+        Assert.True(objWeb.Fields.ContainsKey(StrGrid), "the grid " & StrGrid & " is disabled")
+        For Each kv In DicTyped
+            Assert.True(objWeb.Fields.ContainsKey(kv.Key), kv.Key & " cannot be typed into")
+            objWeb.Fields(kv.Key) = kv.Value
+            objWeb.Values(kv.Key) = kv.Value
+        Next
+        Dim dtGrid As DataTable = GridRows(objWeb, StrGrid)
+        Dim rowGrid As DataRow = If(IntRow < 0, dtGrid.Rows.Add(), dtGrid.Rows(IntRow))
+        For Each colGrid As DataColumn In dtGrid.Columns
+            Dim StrName As String = FnGridField(objWeb, colGrid.ColumnName)
+            If StrName IsNot Nothing Then rowGrid(colGrid) = objWeb.Values(StrName)
+        Next
+        Dim swGrid As New IO.StringWriter
+        dtGrid.DataSet.WriteXml(swGrid, XmlWriteMode.WriteSchema)
+        objWeb.Fields(StrGrid) = swGrid.ToString
+        objWeb.Values(StrGrid) = swGrid.ToString
+    End Sub
+
     Public Function Fields(ParamArray ArrPairs() As String) As Dictionary(Of String, String)
         Dim DicRtn As New Dictionary(Of String, String)
         For IntIdx As Integer = 0 To ArrPairs.Length - 2 Step 2

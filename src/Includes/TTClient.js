@@ -89,3 +89,70 @@ function modalWin(xml) {
 function RedirectToAccountDetails(url) { window.open(url, 'AccountDetails', 'width=600,height=500'); }
 
 window.addEventListener('load', function () { var t = FnEl('HdnScrType'); objTB.Build(t ? t.value : ''); });
+
+// The grid (Grid.ascx): its XML travels in the hidden field <id>, the rows of its first table show in
+// <id>_tbl. Select puts a row into the entry fields named after its columns (a prefix below and the
+// column name; a date box is <id>_TEXT); the page's btnAddTo<id> puts them back into the selected row,
+// or appends them as a new row. A disabled grid offers neither.
+var GrdPrefixes = ['LBL', 'TXT', 'CBO', 'TTD', 'TTN', 'CHK', 'DTXT', 'HDN'];
+function FnGrdField(col) {
+    for (var i = 0; i < GrdPrefixes.length; i++) {
+        var el = FnEl(GrdPrefixes[i] + col) || FnEl(GrdPrefixes[i] + col + '_TEXT');
+        if (el && 'value' in el) return el;
+    }
+    return null;
+}
+function FnGrdCols(id) { return FnEl(id + '_tbl').getAttribute('data-cols').split(','); }
+function FnGrdRows(id) {
+    var doc = new DOMParser().parseFromString(FnEl(id).value, 'text/xml'), tbl = FnEl(id + '_tbl').getAttribute('data-table');
+    return { doc: doc, rows: [].filter.call(doc.documentElement.childNodes, function (n) { return n.nodeName == tbl; }) };
+}
+function FnGrdVal(row, col) { var n = row.getElementsByTagName(col)[0]; return n ? n.textContent : ''; }
+
+function FnGrdShow(id) {
+    var fld = FnEl(id), tbl = FnEl(id + '_tbl'), cols = FnGrdCols(id);
+    tbl.innerHTML = '';
+    var tr = tbl.insertRow(-1);
+    tr.insertCell(-1);
+    cols.forEach(function (c) { tr.insertCell(-1).textContent = c; });
+    FnGrdRows(id).rows.forEach(function (row, i) {
+        tr = tbl.insertRow(-1);
+        if (i === fld.sel) tr.style.background = '#dde8ff';
+        var a = tr.insertCell(-1).appendChild(document.createElement('a'));
+        if (!fld.disabled) { a.href = '#'; a.textContent = 'Select'; a.onclick = function () { FnGrdSelect(id, i); return false; }; }
+        cols.forEach(function (c) { tr.insertCell(-1).textContent = FnGrdVal(row, c); });
+    });
+}
+
+function FnGrdSelect(id, i) {
+    var row = FnGrdRows(id).rows[i];
+    FnEl(id).sel = i;
+    FnGrdCols(id).forEach(function (c) {
+        var el = FnGrdField(c);
+        if (el && el.type == 'checkbox') el.checked = (FnGrdVal(row, c) == 'Y'); else if (el) el.value = FnGrdVal(row, c);
+    });
+    FnGrdShow(id);
+}
+
+function FnGrdAdd(id) {
+    var fld = FnEl(id), g = FnGrdRows(id), row = g.rows[fld.sel];
+    if (!row) row = g.doc.documentElement.appendChild(g.doc.createElement(FnEl(id + '_tbl').getAttribute('data-table')));
+    FnGrdCols(id).forEach(function (c) {
+        var el = FnGrdField(c), n = row.getElementsByTagName(c)[0];
+        if (!el) return;
+        if (!n) n = row.appendChild(g.doc.createElement(c));
+        n.textContent = (el.type == 'checkbox') ? (el.checked ? 'Y' : 'N') : el.value;
+    });
+    fld.value = new XMLSerializer().serializeToString(g.doc);
+    fld.sel = undefined;
+    FnGrdShow(id);
+}
+
+window.addEventListener('load', function () {
+    [].forEach.call(document.querySelectorAll('table[data-cols]'), function (tbl) {
+        var id = tbl.id.replace(/_tbl$/, ''), btn = FnEl('btnAddTo' + id);
+        if (!tbl.getAttribute('data-cols')) return;
+        FnGrdShow(id);
+        if (btn && FnEl(id).disabled) btn.disabled = true; else if (btn) btn.onclick = function () { FnGrdAdd(id); };
+    });
+});
