@@ -43,8 +43,8 @@ Namespace OM_BRS
                 FnDsRow("TBLCONTROL")("GrdStatUpd_GrdXml") = FnGridXml(dtBills, ArrGrids(0))
                 FnDsRow("TBLCONTROL")("GrdActDet_GrdXml") = FnGridXml(ObjWELNONO.FnGetDataTable("SELECT BRDID_BRS_tInstrAcctLink, BRID_BRS_tInstrAcctLink, PRDID, AcctID, AMT, " & _
                     "OprtnID, AcctRealzAmt, Remarks FROM BRS_tInstrAcctLink WHERE RecStatus = 'A' AND BRDID IN (SELECT BRDID FROM BRS_tBillsReceivDet " & _
-                    "WHERE RecStatus = 'A' AND InstrStat = 'Realised' AND IFNULL(JVNo, '') = '' AND BrID = @BrID AND BRSAcctID = @Acct)", _
-                    "@BrID", FnFldVal("BrID"), "@Acct", FnFldVal("BRSAcctID")), ArrGrids(1))
+                    "WHERE RecStatus = 'A' AND InstrStat = 'Realised' AND IFNULL(JVNo, '') = '' AND BrID = @BrID AND BRSPrdId = @Prd AND BRSAcctID = @Acct AND InstrStatDt <= @BusnsDt)", _
+                    "@BrID", FnFldVal("BrID"), "@Prd", FnFldVal("BRSPrdId"), "@Acct", FnFldVal("BRSAcctID"), "@BusnsDt", FnFldVal("InstrDepDt")), ArrGrids(1))
                 For Each ArrOpr As String() In {New String() {"OprType", "BRS"}, New String() {"OptnID", "POST"}, New String() {"OptnName", "BRS Posting"}, _
                         New String() {"OptnType", "T"}, New String() {"PrdType", "BRS"}, New String() {"OprtngBrID", FnEnt("evBrId")}, New String() {"OprBrID", FnEnt("evBrId")}}
                     FnDsRow("TBLCONTROL")(ArrOpr(0)) = ArrOpr(1)
@@ -55,7 +55,7 @@ Namespace OM_BRS
             End Try
         End Function
 
-        ''' <summary>The posting keeps only the chosen bills, which must still be realised and unposted.</summary>
+        ''' <summary>The posting keeps only the chosen bills, which must still be realised and unposted, and their accounts.</summary>
         Protected Overrides Function FnValidate() As String
             Try
                 Dim dtBills As DataTable = FnGridRows(ArrGrids(0))
@@ -68,17 +68,23 @@ Namespace OM_BRS
                         Return "Bill " & CStr(rowBill("BRDID")) & " is not a realised, unposted bill."
                     End If
                 Next
+                Dim dtAccts As DataTable = FnGridRows(ArrGrids(1))
+                For Each rowAcct As DataRow In dtAccts.Select().Where(Function(r) dtBills.Select("BRDID = '" & Convert.ToString(r("BRDID_BRS_tInstrAcctLink")).Replace("'", "") & "'").Length = 0)
+                    dtAccts.Rows.Remove(rowAcct)
+                Next
                 FnDsRow("TBLCONTROL")("GrdStatUpd_GrdXml") = FnGridXml(dtBills, ArrGrids(0))
+                FnDsRow("TBLCONTROL")("GrdActDet_GrdXml") = FnGridXml(dtAccts, ArrGrids(1))
                 Return ""
             Catch
                 Throw
             End Try
         End Function
 
-        ''' <summary>Posts the chosen bills under a new journal number.</summary>
+        ''' <summary>Posts the chosen bills under a new journal number, which BRS_tJVNo keeps so that it is never given again.</summary>
         Protected Overrides Function FnAfterConfirm() As String
             Try
-                Dim StrJVNo As String = "JV" & Format(Now.Date, "yyyyMMdd") & CStr(CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(DISTINCT JVNo) FROM BRS_tBillsReceivDet WHERE IFNULL(JVNo, '') <> ''")) + 1).PadLeft(4, "0"c)
+                Dim StrJVNo As String = "JV" & Format(Now.Date, "yyyyMMdd") & CStr(CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM BRS_tJVNo")) + 1).PadLeft(4, "0"c)
+                ObjWELNONO.FnExecuteNonQuery("INSERT INTO BRS_tJVNo (JVNo) VALUES (@JVNo)", "@JVNo", StrJVNo)
                 Dim LstKeys As New List(Of Object)({"@JVNo", StrJVNo})
                 Dim StrKeys As String = FnKeyWhere(LstKeys)
                 For Each rowBill As DataRow In FnGridRows(ArrGrids(0)).Rows

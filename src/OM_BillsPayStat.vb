@@ -4,8 +4,8 @@ Namespace BRS_OM
     ''' lists the payable instruments of a BRS account issued in a period (GRDGrdPayDet) with their
     ''' debited accounts (GRDGrdAccDet); each instrument takes a status, a status date and a value
     ''' date. The update is the record (BRS_tBillsPayStat, rows in BRS_tBillsPayStatDtl and
-    ''' BRS_tBillsPayStatAcc); confirming writes the statuses to the instruments, rejecting takes
-    ''' them back to Issued.
+    ''' BRS_tBillsPayStatAcc); confirming writes the statuses to the instruments, keeping on its rows
+    ''' what the instruments held (PrevStat, PrevStatDt, PrevValueDt), which rejecting puts back.
     ''' </summary>
     Public Class OM_BillsPayStat
         Inherits OM_Record
@@ -68,17 +68,21 @@ Namespace BRS_OM
         End Function
 
         Protected Overrides Function FnAfterConfirm() As String
+            Dim LstKeys As New List(Of Object)
+            ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsPayStatDtl SET (PrevStat, PrevStatDt, PrevValueDt) = (SELECT p.InstrStat, p.InstrStatDt, p.ValueDt FROM BRS_tBillsPayableDet p " & _
+                "WHERE p.RecStatus = 'A' AND p.BrID = BRS_tBillsPayStatDtl.BrID AND p.BRSAcctId = BRS_tBillsPayStatDtl.BRSAcctId AND p.BRDID = BRS_tBillsPayStatDtl.BRDID) " & _
+                "WHERE RecStatus = 'U'" & FnKeyWhere(LstKeys), LstKeys.ToArray)
             For Each rowInstr As DataRow In FnGridRows(ArrGrids(0)).Rows
                 FnSetInstr(rowInstr("BRDID"), rowInstr("InstrStat"), rowInstr("InstrStatDt"), rowInstr("ValueDt"))
             Next
             Return ""
         End Function
 
-        ''' <summary>A rejected update leaves its instruments issued again.</summary>
+        ''' <summary>A rejected update puts back what its instruments held before it.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             If StrTag <> "R" Then Exit Sub
             For Each rowInstr As DataRow In FnPendingRows("BRS_tBillsPayStatDtl", "").Rows
-                FnSetInstr(rowInstr("BRDID"), "Issued", "", "")
+                FnSetInstr(rowInstr("BRDID"), rowInstr("PrevStat"), rowInstr("PrevStatDt"), rowInstr("PrevValueDt"))
             Next
         End Sub
 

@@ -51,7 +51,9 @@ Namespace BRS_OM
         Protected Overrides Function FnValidate() As String
             Try
                 For Each rowDue As DataRow In FnGridRows(ArrGrids(0)).Rows
-                    If CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM BRS_tBillsReceivDet WHERE RecStatus = 'A' AND BRDID = @BRDID AND IFNULL(Processed, 'N') = 'Y'", "@BRDID", rowDue("BRDID"))) > 0 Then
+                    Dim LstParams As New List(Of Object)({"@BRDID", rowDue("BRDID")})
+                    If CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM BRS_tBillsReceivDet WHERE RecStatus = 'A' AND BRDID = @BRDID AND IFNULL(Processed, 'N') = 'Y' " & _
+                            "AND BRDID NOT IN (SELECT BRDID FROM BRS_tECSPrcsDtl WHERE RecStatus IN ('A', 'U')" & FnKeyWhere(LstParams) & ")", LstParams.ToArray)) > 0 Then
                         Return "Record " & CStr(rowDue("BRDID")) & " is already processed."
                     End If
                 Next

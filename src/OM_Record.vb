@@ -21,6 +21,7 @@ Public MustInherit Class OM_Record
     Protected dsFlds As DataSet
     Protected blnAllowOverride As Boolean
     Private StrRtnErrMsg As Object
+    Private StrRowStatus As String = "U"
 
     Private Shared ReadOnly ArrEntNames() As String = [Enum].GetNames(GetType(enumColnEntVar)).Where(Function(s) s <> "Cnt").ToArray
     Private Shared ReadOnly DicColumns As New System.Collections.Concurrent.ConcurrentDictionary(Of String, List(Of String))
@@ -73,7 +74,10 @@ Public MustInherit Class OM_Record
         Return ""
     End Function
 
-    ''' <summary>What a screen does to its other tables before its record is authorised (A), rejected (R) or deleted (D).</summary>
+    ''' <summary>
+    ''' What a screen does to its other tables before its record is authorised (A) or rejected (R).
+    ''' Deleting a record rejects (R) its pending change and then the record itself, FnPendingRows reading the rows of each.
+    ''' </summary>
     Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
     End Sub
 
@@ -182,7 +186,10 @@ Public MustInherit Class OM_Record
         Try
             FnReadRequest(StrXml, blnOverride)
             If Not FnExists("A") Then Return FnReply(False, "No authorised record with these keys.")
-            FnBeforeStatus("D")
+            For Each StrStatus As String In {"U", "A"}
+                StrRowStatus = StrStatus
+                FnBeforeStatus("R")
+            Next
             FnDelete("A")
             FnDelete("U")
             FnDelete("F")
@@ -291,10 +298,10 @@ Public MustInherit Class OM_Record
         Return StrWhere
     End Function
 
-    ''' <summary>The rows of the record waiting for authorisation in one of its tables, with a further condition.</summary>
+    ''' <summary>The rows of the record waiting for authorisation (while deleting, of the version being taken back) in one of its tables, with a further condition.</summary>
     Protected Function FnPendingRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
-        Dim LstParams As New List(Of Object)(ArrMore)
-        Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrTable & " WHERE RecStatus = 'U'" & FnKeyWhere(LstParams) & StrWhere, LstParams.ToArray)
+        Dim LstParams As New List(Of Object)(ArrMore) From {"@RowStatus", StrRowStatus}
+        Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrTable & " WHERE RecStatus = @RowStatus" & FnKeyWhere(LstParams) & StrWhere, LstParams.ToArray)
     End Function
 
     Private Function FnKeyMissing() As Boolean

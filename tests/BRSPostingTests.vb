@@ -59,6 +59,29 @@ Public Class BRSPostingTests
     End Sub
 
     <Fact>
+    Public Sub ARejectedPostingsNumber_IsNotGivenAgain()
+        Dim StrBill As String = BillsRecStatTests.Update("M206", BillsRecStatTests.Keys("2026-12-05"), "2027-01-05")(0)
+        BillsRecStatTests.Authorise("M206", BillsRecStatTests.Keys("2026-12-05"))
+        Dim StrFirst As String = Regex.Match(Post("2026-12-19", StrBill), "JV\d{12}").Value
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M210")
+        Action(objMgr, "U", Keys("2026-12-19", ""))
+        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Dim StrAgain As String = Post("2026-12-20", StrBill)
+        Assert.Matches("Journal number JV\d{12}", StrAgain)
+        Assert.DoesNotContain(StrFirst, StrAgain)
+    End Sub
+
+    <Fact>
+    Public Sub APosting_HoldsTheAccountsOfItsBillsOnly()
+        Dim ArrBills() As String = RealiseTwo("2027-01-06", "2027-01-07").Split(","c)
+        Post("2026-12-21", ArrBills(0))
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M210")
+        Assert.Equal("", Action(objMgr, "U", Keys("2026-12-21", "")))
+        Assert.Contains("<td>" & ArrBills(0) & "</td>", objMgr.Html)
+        Assert.DoesNotContain("<td>" & ArrBills(1) & "</td>", objMgr.Html)
+    End Sub
+
+    <Fact>
     Public Sub ClearCancel_GetIt_UpAndClose()
         Dim objWeb As WebSession = OpenScreen("OPR1", "M210")
         Action(objWeb, "L", Keys("2026-12-14", ""))

@@ -86,6 +86,24 @@ Public Class BillsPayStatTests
     End Sub
 
     <Fact>
+    Public Sub RejectingAChange_PutsBackTheAuthorisedStatuses()
+        Issue("2026-11-10", "2026-11-11")
+        Update("2026-11-10", "2026-11-11")
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M211")
+        Action(objMgr, "U", Keys("2026-11-10", "2026-11-11"))
+        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Assert.Equal("", Action(objWeb, "M", Keys("2026-11-10", "2026-11-11")))
+        Assert.Contains("waits for authorisation", Action(objWeb, "C", WithStatus(objWeb, "Stopped")))
+        objMgr = OpenScreen("MGR1", "M211")
+        Action(objMgr, "U", Keys("2026-11-10", "2026-11-11"))
+        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        objWeb = OpenScreen("OPR1", "M211")
+        Action(objWeb, "N", Keys("2026-11-10", "2026-11-12"))
+        Assert.Equal(2, Regex.Matches(objWeb.Field("GRDGrdPayDet"), "<InstrStat>Paid</InstrStat>").Count)
+    End Sub
+
+    <Fact>
     Public Sub ClearCancel_GetIt_UpAndClose()
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
         Action(objWeb, "L", Keys("2026-11-01", "2026-11-30"))

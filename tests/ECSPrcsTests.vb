@@ -10,6 +10,16 @@ Public Class ECSPrcsTests
         Return Regex.Matches(objWeb.Html, "<td>(E\d\d|R00\d)</td>").Count
     End Function
 
+    ''' <summary>Processes the records due (N, C) and authorises the processing.</summary>
+    Private Shared Sub ProcessAuthorised(ByVal StrDate As String, ByVal StrPurpose As String)
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M212")
+        Assert.Equal("", Action(objWeb, "N", Keys(StrDate, StrPurpose)))
+        Action(objWeb, "C")
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M212")
+        Action(objMgr, "U", Keys(StrDate, StrPurpose))
+        Assert.Contains("Record authorised", Action(objMgr, "A"))
+    End Sub
+
     <Fact>
     Public Sub Load_TheTotalsMatchTheRows_Process_AndNothingIsLeft()
         Dim objWeb As WebSession = OpenScreen("OPR1", "M212")
@@ -55,6 +65,23 @@ Public Class ECSPrcsTests
         Assert.Contains("Record rejected", Action(objMgr, "R"))
         objWeb = OpenScreen("OPR1", "M212")
         Assert.Equal("", Action(objWeb, "N", Keys("2026-12-16", "PDC")))
+        Assert.Equal(2, Listed(objWeb))
+    End Sub
+
+    <Fact>
+    Public Sub Modify_AnAuthorisedProcessing_IsConfirmed()
+        ProcessAuthorised("2026-12-15", "PDC")
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M212")
+        Assert.Equal("", Action(objWeb, "M", Keys("2026-12-15", "PDC")))
+        Assert.Contains("waits for authorisation", Action(objWeb, "C"))
+    End Sub
+
+    <Fact>
+    Public Sub Delete_LeavesItsRecordsDueAgain()
+        ProcessAuthorised("2026-12-16", "ECS")
+        Assert.Contains("Record deleted", Action(OpenScreen("OPR1", "M212"), "D", Keys("2026-12-16", "ECS")))
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M212")
+        Assert.Equal("", Action(objWeb, "N", Keys("2026-12-16", "ECS")))
         Assert.Equal(2, Listed(objWeb))
     End Sub
 

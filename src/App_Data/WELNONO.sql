@@ -191,6 +191,7 @@ CREATE TABLE BRS_tBRSPostingDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, BRS
 CREATE TABLE BRS_tBRSPostingSplit (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdId TEXT, BRSAcctID TEXT, InstrDepDt TEXT,
     BRDID_BRS_tInstrAcctLink TEXT, BRID_BRS_tInstrAcctLink TEXT, PRDID TEXT, AcctID TEXT, AMT TEXT, OprtnID TEXT,
     AcctRealzAmt TEXT, Remarks TEXT);
+CREATE TABLE BRS_tJVNo (JVNo TEXT);
 INSERT INTO SAM_tMenu VALUES ('M210', 'M200', 'BRS Posting', 'BPS', 'BPS', 'E', 'Main/Bills/BRSPosting',
     'NMCFGUVHDARLZP', '/UL_BRSPosting_Add.aspx', 'S', 'OPR,MGR', 'BRS_tBRSPosting', 20);
 
@@ -198,7 +199,8 @@ CREATE TABLE BRS_tBillsPayStat (KeyFields TEXT, RecStatus TEXT, Version INTEGER,
     BrID TEXT, DBrID TEXT, BRSPrdID TEXT, DBRSPrdID TEXT, BRSAcctId TEXT, FromDate TEXT, ToDate TEXT);
 CREATE TABLE BRS_tBillsPayStatDtl (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdID TEXT, BRSAcctId TEXT, FromDate TEXT,
     ToDate TEXT, Rownum TEXT, BRDID TEXT, InstrTypCd TEXT, InstrNo TEXT, InstrDt TEXT, InstrAmt TEXT, ToWhomIssued TEXT,
-    IssuedBnk TEXT, IssuedBr TEXT, InstrStat TEXT, InstrStatDt TEXT, ValueDt TEXT, JVNo TEXT);
+    IssuedBnk TEXT, IssuedBr TEXT, InstrStat TEXT, InstrStatDt TEXT, ValueDt TEXT, JVNo TEXT, PrevStat TEXT, PrevStatDt TEXT,
+    PrevValueDt TEXT);
 CREATE TABLE BRS_tBillsPayStatAcc (RecStatus TEXT, Version INTEGER, BrID TEXT, BRSPrdID TEXT, BRSAcctId TEXT, FromDate TEXT,
     ToDate TEXT, Rownum TEXT, BRDID_BRS_tInstrAcctLink TEXT, BRID_BRS_tInstrAcctLink TEXT, PRDID TEXT, AcctID TEXT, AMT TEXT,
     AcctRealzAmt TEXT);
