@@ -77,8 +77,7 @@ Public Class BRSPostingTests
         Post("2026-12-21", ArrBills(0))
         Dim objMgr As WebSession = OpenScreen("MGR1", "M210")
         Assert.Equal("", Action(objMgr, "U", Keys("2026-12-21", "")))
-        Assert.Contains("<td>" & ArrBills(0) & "</td>", objMgr.Html)
-        Assert.DoesNotContain("<td>" & ArrBills(1) & "</td>", objMgr.Html)
+        Assert.Equal({ArrBills(0)}, GridRows(objMgr, "GRDGrdActDet").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("BRDID_BRS_tInstrAcctLink"))).Distinct.ToArray)
     End Sub
 
     <Fact>

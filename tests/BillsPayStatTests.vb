@@ -88,13 +88,14 @@ Public Class BillsPayStatTests
         Assert.Contains("Record authorised", Action(objMgr, "A"))
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
         Assert.Equal("", Action(objWeb, "M", Keys("2026-11-10", "2026-11-11")))
-        Assert.Contains("waits for authorisation", Action(objWeb, "C", WithStatus(objWeb, "Stopped")))
+        SetStatus(objWeb, 0, "Cancelled", "2026-12-15")
+        Assert.Contains("waits for authorisation", Action(objWeb, "C"))
         objMgr = OpenScreen("MGR1", "M211")
         Action(objMgr, "U", Keys("2026-11-10", "2026-11-11"))
         Assert.Contains("Record rejected", Action(objMgr, "R"))
         objWeb = OpenScreen("OPR1", "M211")
         Action(objWeb, "N", Keys("2026-11-10", "2026-11-12"))
-        Assert.Equal(2, Regex.Matches(objWeb.Field("GRDGrdPayDet"), "<InstrStat>Paid</InstrStat>").Count)
+        Assert.Equal({"Paid", "Stopped"}, GridRows(objWeb, "GRDGrdPayDet").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("InstrStat"))).ToArray)
     End Sub
 
     <Fact>
