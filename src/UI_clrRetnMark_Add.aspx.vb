@@ -457,6 +457,7 @@ Partial Public Class UL_clrRetnMark_Add
 				End If
 			Else
 				StrRtnErrMsg = objXmlMsg.FuncAppendMessage(StrErrMsg, "V550", "Validation", objTdll.FNReadResource("V550", strlang, "MSG"), "")
+				ViewState.Item("IsFromEvent") = "True#BTNupdate"
 				Me.FnShowMsgPage("N", False)
 				FnClearCtls()
 			End If

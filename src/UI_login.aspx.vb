@@ -22,6 +22,8 @@ Partial Public Class UI_login
 #Region "Page Events"
     Private Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Try
+            ' The screens' Logout comes here with SignOut=Y and ends the session as Sign out does.
+            If Request.QueryString("SignOut") = "Y" Then Session.Clear()
             If Convert.ToString(Session("evUsrId")) <> "" Then ProcShowMenu()
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)

@@ -61,7 +61,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     ''' value must be changed to match.
     ''' </summary>
     Dim StrOpenPageName As String = "UL_BRSBilRecStatUpd_View.aspx"
-    Dim StrAddPageName As String = "UL_BRSBilRecStatUpd_Add.aspx"
+    Dim StrAddPageName As String = "UL_BRSBilRecStatUpd_Add_CCC.aspx"
     Dim objthedll As New FRW.TTDeveloper.StrManip
     Dim objTxn As New TTDataAccess.FRW.TTDataAccess.DAComCon
     Dim objBbkConfig As New FRW.CBS_Config.CBS_Config

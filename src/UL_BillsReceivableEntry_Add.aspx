@@ -52,7 +52,7 @@
     <input type="button" id="BtnParent" runat="server" value="Up" />
     <input type="button" id="BtnClose" runat="server" value="Close" />
     <input type="button" id="BtnHome" runat="server" value="Home" onclick="FnLinkUp('/UI_login.aspx')" />
-    <input type="button" id="BtnLogout" runat="server" value="Logout" onclick="FnLinkUp('/UI_login.aspx')" />
+    <input type="button" id="BtnLogout" runat="server" value="Logout" onclick="FnLinkUp('/UI_login.aspx?SignOut=Y')" />
     <input type="button" id="BtnExit" runat="server" value="Exit" onclick="window.close()" />
     Get it: <input type="text" id="txtGetIt" runat="server" size="12" />
     <input type="button" id="btnGetIt" runat="server" value="Go" />

@@ -674,9 +674,6 @@ Partial Public Class UL_InwardClearingEntry_Add
         Dim strXmlIn As String
         Dim strXmlOut() As String
         Try
-            ' Starts from FnInitDataset instead of copying the controls, then follows the same
-            ' stamp, call and merge steps.
-            FnInitDataset()
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now().TimeOfDay.ToString, False)
             strXmlOut = objOMan.FnInitPage(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
             objXmlMsg.FuncGetXMLString(strXmlOut(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)

@@ -585,7 +585,17 @@ Partial Public Class UL_OWClrEntry_Add
     End Sub
 
     Public Sub datagrid1_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
-
+        Try
+            ' A picked row is corrected with Update; adding waits until it is updated.
+            If e.CommandName = "Select" Then
+                BTNUpdGrd.Disabled = False
+                BTNAddToGrid.Disabled = True
+            End If
+        Catch Ex As Exception
+            Publish(Ex)
+            Session("TTErrMsg") = TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, Ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
     End Sub
 
 #End Region

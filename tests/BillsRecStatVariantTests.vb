@@ -63,4 +63,12 @@ Public Class BillsRecStatVariantTests
         objWeb.Post("BtnParent")
         Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Html)
     End Sub
+
+    <Fact>
+    Public Sub BranchRange_AfterAMessage_StaysOnItsOwnPage()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M208")
+        Assert.Contains("Enter all the key fields", Action(objWeb, "N"))
+        Answer(objWeb, "Y")
+        Assert.Contains("/UL_BRSBilRecStatUpd_Add_CCC.aspx?", objWeb.Url)
+    End Sub
 End Class

@@ -99,4 +99,23 @@ Public Class ClrRetnMarkTests
         objWeb.Post("BtnParent")
         Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Html)
     End Sub
+
+    <Fact>
+    Public Sub NoneTicked_TheAnswerKeepsTheAdd_AndTheTickedOnesConfirm()
+        OWClrEntryTests.AddBatch("RM", "2026-12-04")
+        OWClrEntryTests.Authorise("RM", "2026-12-04")
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M102")
+        Action(objWeb, "N", Filter("2026-12-04"))
+        objWeb.Post("BTNfilter")
+        objWeb.Post("BTNupdate", Fields("TTDReturnDate", "2026-12-15", "CBOReturnReason", "FUNDS"))
+        Assert.Contains("Tick at least one cheque", objWeb.Message())
+        Answer(objWeb, "Y")
+        objWeb.Post("BTNfilter")
+        Dim DicMark = Fields("TTDReturnDate", "2026-12-15", "CBOReturnReason", "FUNDS")
+        For Each StrBox As String In TickBoxes(objWeb)
+            DicMark(StrBox) = "on"
+        Next
+        objWeb.Post("BTNupdate", DicMark)
+        Assert.Contains("waits for authorisation", Action(objWeb, "C"))
+    End Sub
 End Class

@@ -108,4 +108,23 @@ Public Class InwardClearingEntryTests
         objWeb.Post("BtnParent")
         Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Html)
     End Sub
+
+    <Fact>
+    Public Sub GetIt_ShowsTheKeys_AndConfirmSaves()
+        Action(Load("C7"), "C")
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M104")
+        Action(objMgr, "U", Keys("C7"))
+        Action(objMgr, "A")
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M104")
+        objWeb.Post("btnGetIt", Fields("txtGetIt", "IWC/M/BR01/2026-12-14/C7"))
+        Assert.Equal("C7", objWeb.Field("TXTBatchID"))
+        Assert.Contains("waits for authorisation", Action(objWeb, "C"))
+    End Sub
+
+    <Fact>
+    Public Sub RowFetch_ShowsTheAccountReadOnly_AndOpensNoForm()
+        Dim StrModal As String = Regex.Match(New WebSession().GetPage("/Includes/TTClient.js"), "function modalWin[\s\S]*?\n}").Value
+        Assert.Contains("alert(", StrModal)
+        Assert.DoesNotContain("window.open", StrModal)
+    End Sub
 End Class

@@ -189,4 +189,35 @@ Public Class OWClrEntryTests
         Dim objWeb As New WebSession
         Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.GetPage("/UL_OWClrEntry_Add.aspx?ACR=N&MID=M101&SCR=OWC&MPT=Main"))
     End Sub
+
+    <Fact>
+    Public Sub SelectARow_TurnsAddIntoUpdate_UntilTheRowIsUpdated()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
+        Action(objWeb, "N", Keys("S1"))
+        Dim DicFirst = Cheque("000001", "100")
+        DicFirst("TXTBatchTotalAmount") = "100"
+        objWeb.Post("BTNAddToGrid", DicFirst)
+        Assert.Throws(Of InvalidOperationException)(Function() objWeb.Post("BTNUpdGrd"))
+        objWeb.Post(GridSelectTargets(objWeb, "datagrid1")(0))
+        Assert.Throws(Of InvalidOperationException)(Function() objWeb.Post("BTNAddToGrid"))
+        objWeb.Post("BTNUpdGrd", Fields("TXTInstrNo", "000005"))
+        Assert.Contains("000005", objWeb.Html)
+        Assert.Throws(Of InvalidOperationException)(Function() objWeb.Post("BTNUpdGrd"))
+    End Sub
+
+    <Fact>
+    Public Sub Logout_EndsTheSession()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
+        Dim StrTag As String = System.Web.HttpUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Match(objWeb.Html, "<input[^>]*id=""BtnLogout""[^>]*>").Value)
+        objWeb.GetPage(System.Text.RegularExpressions.Regex.Match(StrTag, "FnLinkUp\('([^']*)'\)").Groups(1).Value)
+        Assert.DoesNotContain("Signed in as", objWeb.Html)
+        Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.GetPage("/UL_OWClrEntry_Add.aspx?ACR=N&MID=M101&SCR=OWC&MPT=Main"))
+    End Sub
+
+    <Fact>
+    Public Sub ListsTheCodeDisables_TheClientScriptDisables()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
+        Assert.Matches("<select[^>]*id=""CBOInstrType""[^>]*class=""aspNetDisabled""", objWeb.Html)
+        Assert.Matches("querySelectorAll\('select\.aspNetDisabled'\)[^}]*\.disabled = true", objWeb.GetPage("/Includes/TTClient.js"))
+    End Sub
 End Class

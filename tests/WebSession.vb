@@ -39,6 +39,15 @@ Public Class WebSession
 
     ''' <summary>Posts the form back: its fields, the given changes, and the event target (a server button's name).</summary>
     Public Function Post(ByVal StrTarget As String, Optional ByVal DicChanges As Dictionary(Of String, String) = Nothing, Optional ByVal StrSubmit As String = Nothing) As String
+        ' A browser cannot press a control that the page renders disabled (Mono marks a disabled list or link with aspNetDisabled only).
+        For Each StrName As String In {StrTarget, StrSubmit}
+            If String.IsNullOrEmpty(StrName) Then Continue For
+            For Each m As Match In Regex.Matches(Html, "<(?:input|select|textarea|button|a)\b(?:[^>""]|""[^""]*"")*>", RegexOptions.IgnoreCase)
+                If (FnAttr(m.Value, "name") = StrName OrElse FnAttr(m.Value, "id") = StrName.Replace("$", "_")) AndAlso Regex.IsMatch(m.Value, "\bdisabled\b|aspNetDisabled", RegexOptions.IgnoreCase) Then
+                    Throw New InvalidOperationException(StrName & " is disabled on the page: a browser cannot press it.")
+                End If
+            Next
+        Next
         Dim DicPost As New Dictionary(Of String, String)(Fields)
         If DicChanges IsNot Nothing Then
             For Each kv In DicChanges

@@ -78,14 +78,19 @@ var objTB = {
 
 function FnAfterTBaction(scrType) { objTB.Build(scrType); }
 
-// The account look-up of an inward clearing row: <Data><row><brid/><accid/><prid/></row></Data>.
+// The account look-up of an inward clearing row, shown read-only: <Data><row><brid/><accid/><prid/></row></Data>.
 function modalWin(xml) {
     var doc = new DOMParser().parseFromString(xml, 'text/xml');
     function v(tag) { var n = doc.getElementsByTagName(tag); return n.length ? n[0].textContent : ''; }
-    window.open('/UL_InwardAccountDetails.aspx?BrID=' + encodeURIComponent(v('brid')) + '&PrdID=' + encodeURIComponent(v('prid')) +
-        '&AcctID=' + encodeURIComponent(v('accid')), 'AccountLookup', 'width=600,height=500');
+    alert('Account of the row\nBranch: ' + v('brid') + '\nProduct: ' + v('prid') + '\nAccount: ' + v('accid'));
 }
 
 function RedirectToAccountDetails(url) { window.open(url, 'AccountDetails', 'width=600,height=500'); }
 
 window.addEventListener('load', function () { var t = FnEl('HdnScrType'); objTB.Build(t ? t.value : ''); });
+
+// Mono renders a disabled DropDownList with the class aspNetDisabled only: disable it here too.
+window.addEventListener('load', function () {
+    var lists = document.querySelectorAll('select.aspNetDisabled');
+    for (var i = 0; i < lists.length; i++) lists[i].disabled = true;
+});
