@@ -151,11 +151,11 @@ INSERT INTO SAM_tBrMst VALUES ('BR03', 'Market Branch', 'WB', '2026-12-14', 'INR
 INSERT INTO SAM_tAcctMst VALUES ('BR03', 'BRS', 'BRS301', 'Bills collection account');
 INSERT INTO SAM_tAcctMst VALUES ('BR03', 'SB', 'SB301', 'Lakshmi Stores');
 INSERT INTO SAM_tAcctMst VALUES ('BR03', 'CA', 'CA301', 'Harbour Exports');
-WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 60)
+WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 99)
 INSERT INTO BRS_tBillsReceivDet (KeyFields, RecStatus, Version, ModifiedBy, ModifiedDate, BrID, BRDID, BRSPrdId, BRSAcctID, CMPID,
     InstrTypCd, InstrNo, InstrDt, InstrAmt, DrawnBnk, DrawnBr, Deposited, InstrStat)
 SELECT 'BR03/M' || printf('%02d', i), 'A', 1, 'SEED', '2026-12-01', 'BR03', 'M' || printf('%02d', i), 'BRS', 'BRS301',
-    CASE WHEN i % 2 = 0 THEN 'C01' ELSE 'C02' END, 'CHQ', printf('%06d', 600000 + i), date('2026-10-01', '+' || i || ' days'), CAST(i * 100 AS TEXT),
+    CASE WHEN i % 2 = 0 THEN 'C01' ELSE 'C02' END, 'CHQ', printf('%06d', 600000 + i), date('2026-10-01', '+' || ((i - 1) % 60 + 1) || ' days'), CAST(i * 100 AS TEXT),
     CASE WHEN i % 2 = 0 THEN 'SBK' ELSE 'CBK' END, CASE WHEN i % 2 = 0 THEN 'S01' ELSE 'C01' END, 'N', 'Pending' FROM n;
 INSERT INTO BRS_tInstrAcctLink (RecStatus, Version, BrID, BRDID, BRID_BRS_tInstrAcctLink, BRDID_BRS_tInstrAcctLink, PRDID, AcctID, AMT, OprtnID, AcctRealzAmt, Remarks)
 SELECT 'A', 1, 'BR03', BRDID, 'BR03', BRDID, 'SB', 'SB301', InstrAmt, 'CR', '', '' FROM BRS_tBillsReceivDet WHERE BrID = 'BR03';
