@@ -190,6 +190,7 @@ Public MustInherit Class OM_Record
                 StrRowStatus = StrStatus
                 FnBeforeStatus("R")
             Next
+            StrRowStatus = "U"
             FnDelete("A")
             FnDelete("U")
             FnDelete("F")

@@ -16,6 +16,14 @@ Public Class InwardClearingEntryTests
         Return objWeb
     End Function
 
+    ''' <summary>A batch loaded, confirmed and authorised.</summary>
+    Private Shared Sub Authorised(ByVal StrBatch As String)
+        Action(Load(StrBatch), "C")
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M104")
+        Action(objMgr, "U", Keys(StrBatch))
+        Action(objMgr, "A")
+    End Sub
+
     ''' <summary>The popup URL that the AcctDetl row button registers, "" when none.</summary>
     Private Shared Function PopupUrl(ByVal objWeb As WebSession) As String
         objWeb.Post("", Nothing, "datagrid1$ctl01$BtnAcct")
@@ -87,10 +95,7 @@ Public Class InwardClearingEntryTests
 
     <Fact>
     Public Sub View_ClearCancel_GetIt_UpAndClose()
-        Action(Load("C6"), "C")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M104")
-        Action(objMgr, "U", Keys("C6"))
-        Action(objMgr, "A")
+        Authorised("C6")
         Dim objWeb As WebSession = OpenScreen("OPR1", "M104")
         Action(objWeb, "V", Keys("C6"))
         Assert.Contains("UL_InwardClearingEntry_View.aspx", objWeb.Url)
@@ -111,10 +116,7 @@ Public Class InwardClearingEntryTests
 
     <Fact>
     Public Sub GetIt_ShowsTheKeys_AndConfirmSaves()
-        Action(Load("C7"), "C")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M104")
-        Action(objMgr, "U", Keys("C7"))
-        Action(objMgr, "A")
+        Authorised("C7")
         Dim objWeb As WebSession = OpenScreen("OPR1", "M104")
         objWeb.Post("btnGetIt", Fields("txtGetIt", "IWC/M/BR01/2026-12-14/C7"))
         Assert.Equal("C7", objWeb.Field("TXTBatchID"))
