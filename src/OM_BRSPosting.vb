@@ -55,7 +55,17 @@ Namespace OM_BRS
             End Try
         End Function
 
-        ''' <summary>The posting keeps only the chosen bills, which must still be realised and unposted, and their accounts.</summary>
+        ''' <summary>A posting read back holds only its chosen bills.</summary>
+        Protected Overrides Sub FnAfterLoad(ByVal StrStatus As String)
+            Dim dtBills As DataTable = FnGridRows(ArrGrids(0))
+            dtBills.Columns.Add("Select").SetOrdinal(0)
+            For Each rowBill As DataRow In dtBills.Rows
+                rowBill("Select") = "Y"
+            Next
+            FnDsRow("TBLCONTROL")("GrdStatUpd_GrdXml") = FnGridXml(dtBills, ArrGrids(0))
+        End Sub
+
+        ''' <summary>The posting keeps only the chosen bills, which must still be realised and unposted (or posted by this posting), and their accounts.</summary>
         Protected Overrides Function FnValidate() As String
             Try
                 Dim dtBills As DataTable = FnGridRows(ArrGrids(0))
@@ -64,7 +74,9 @@ Namespace OM_BRS
                 Next
                 If dtBills.Rows.Count = 0 Then Return "Choose at least one bill to post."
                 For Each rowBill As DataRow In dtBills.Rows
-                    If CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM BRS_tBillsReceivDet WHERE RecStatus = 'A' AND BRDID = @BRDID AND InstrStat = 'Realised' AND IFNULL(JVNo, '') = ''", "@BRDID", rowBill("BRDID"))) = 0 Then
+                    Dim LstParams As New List(Of Object)({"@BRDID", rowBill("BRDID")})
+                    If CInt(ObjWELNONO.FnExecuteScalar("SELECT COUNT(*) FROM BRS_tBillsReceivDet WHERE RecStatus = 'A' AND BRDID = @BRDID AND InstrStat = 'Realised' " & _
+                            "AND (IFNULL(JVNo, '') = '' OR JVNo IN (SELECT JVNo FROM BRS_tBRSPosting WHERE RecStatus = 'A'" & FnKeyWhere(LstParams) & "))", LstParams.ToArray)) = 0 Then
                         Return "Bill " & CStr(rowBill("BRDID")) & " is not a realised, unposted bill."
                     End If
                 Next
@@ -99,12 +111,15 @@ Namespace OM_BRS
             End Try
         End Function
 
-        ''' <summary>A rejected posting takes its journal number off the bills.</summary>
+        ''' <summary>A rejected posting takes its journal number off the bills; those of the authorised posting get its number back.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
                 If StrTag <> "R" Then Exit Sub
                 For Each rowBill As DataRow In FnPendingRows("BRS_tBRSPostingDtl", "").Rows
                     ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsReceivDet SET JVNo = '' WHERE RecStatus = 'A' AND BRDID = @BRDID", "@BRDID", rowBill("BRDID"))
+                Next
+                For Each rowBill As DataRow In FnAuthorisedRows("BRS_tBRSPostingDtl", "").Rows
+                    ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsReceivDet SET JVNo = @JVNo WHERE RecStatus = 'A' AND BRDID = @BRDID", "@JVNo", rowBill("JVNo"), "@BRDID", rowBill("BRDID"))
                 Next
             Catch
                 Throw

@@ -73,11 +73,14 @@ Namespace BRS_OM
             Return ""
         End Function
 
-        ''' <summary>A rejected deposit leaves its cheques undeposited again.</summary>
+        ''' <summary>A rejected deposit leaves its cheques undeposited again, or as the authorised deposit set them.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             If StrTag <> "R" Then Exit Sub
             For Each rowCheque As DataRow In FnPendingRows(ArrGrids(0)(2), " AND Deposited <> ''").Rows
                 FnMarkCheque(rowCheque, "N", "")
+            Next
+            For Each rowCheque As DataRow In FnAuthorisedRows(ArrGrids(0)(2), " AND Deposited <> ''").Rows
+                FnMarkCheque(rowCheque, Convert.ToString(rowCheque("Deposited")), FnFldVal("DtOfDep"))
             Next
         End Sub
 

@@ -71,11 +71,14 @@ Namespace BRS_OM
             Return FnDsVal("BRS_tBillsReceivDet", "TotRecords") & " records processed."
         End Function
 
-        ''' <summary>A rejected processing leaves its records due again.</summary>
+        ''' <summary>A rejected processing leaves its records due again, but for those of the authorised processing.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             If StrTag <> "R" Then Exit Sub
             For Each rowDue As DataRow In FnPendingRows("BRS_tECSPrcsDtl", "").Rows
                 FnMarkProcessed(rowDue("BRDID"), "N")
+            Next
+            For Each rowDue As DataRow In FnAuthorisedRows("BRS_tECSPrcsDtl", "").Rows
+                FnMarkProcessed(rowDue("BRDID"), "Y")
             Next
         End Sub
 

@@ -76,7 +76,8 @@ Public MustInherit Class OM_Record
 
     ''' <summary>
     ''' What a screen does to its other tables before its record is authorised (A) or rejected (R).
-    ''' Deleting a record rejects (R) its pending change and then the record itself, FnPendingRows reading the rows of each.
+    ''' Deleting a record rejects (R) its pending change and then the record itself, FnPendingRows reading the rows of each;
+    ''' a take-back sets the rows of FnAuthorisedRows again as the authorised record set them.
     ''' </summary>
     Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
     End Sub
@@ -301,7 +302,19 @@ Public MustInherit Class OM_Record
 
     ''' <summary>The rows of the record waiting for authorisation (while deleting, of the version being taken back) in one of its tables, with a further condition.</summary>
     Protected Function FnPendingRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
-        Dim LstParams As New List(Of Object)(ArrMore) From {"@RowStatus", StrRowStatus}
+        Return FnVersionRows(StrRowStatus, StrTable, StrWhere, ArrMore)
+    End Function
+
+    ''' <summary>
+    ''' While the pending change is taken back, the rows of the authorised record (none when the
+    ''' authorised record itself is taken back), which a rejected modification leaves as that record set them.
+    ''' </summary>
+    Protected Function FnAuthorisedRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
+        Return FnVersionRows(IIf(StrRowStatus = "U", "A", ""), StrTable, StrWhere, ArrMore)
+    End Function
+
+    Private Function FnVersionRows(ByVal StrStatus As String, ByVal StrTable As String, ByVal StrWhere As String, ByVal ArrMore() As Object) As DataTable
+        Dim LstParams As New List(Of Object)(ArrMore) From {"@RowStatus", StrStatus}
         Return ObjWELNONO.FnGetDataTable("SELECT * FROM " & StrTable & " WHERE RecStatus = @RowStatus" & FnKeyWhere(LstParams) & StrWhere, LstParams.ToArray)
     End Function
 

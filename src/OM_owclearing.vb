@@ -67,12 +67,15 @@ Namespace OM_BRS
             End Try
         End Function
 
-        ''' <summary>A rejected marking takes the return marks of its cheques back.</summary>
+        ''' <summary>A rejected marking takes the return marks of its cheques back, and puts back those of the authorised marking.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
                 If StrTag <> "R" Then Exit Sub
                 For Each rowCheque As DataRow In FnPendingRows("BRS_tOWRetnMarkDtl", "").Rows
                     FnMarkCheque(rowCheque, "N")
+                Next
+                For Each rowCheque As DataRow In FnAuthorisedRows("BRS_tOWRetnMarkDtl", "").Rows
+                    FnMarkCheque(rowCheque, "Y")
                 Next
             Catch
                 Throw

@@ -439,6 +439,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             FnEnableKeyCtls(False)
             FnEnableSubKeyCtls(False)
             FnEnableBtnCtls(True)
+            FnGridApprove()
             SetFocus("txtGetIt")
         Catch ex As Exception
             Throw

@@ -106,6 +106,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             FnEnableKeyCtls(False)
             FnEnableSubKeyCtls(False)
             FnEnableBtnCtls(True)
+            FnGridApprove()
             SetFocus("txtGetIt")
         Catch
             Throw

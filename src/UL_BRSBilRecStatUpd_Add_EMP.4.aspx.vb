@@ -193,6 +193,7 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
             FnEnableKeyCtls(False)
             FnEnableSubKeyCtls(False)
             FnEnableBtnCtls(True)
+            FnGridApprove()
             SetFocus("txtGetIt") 'txtGetIt control id varies accordingly for each screen
 
         Catch ex As Exception

@@ -81,6 +81,24 @@ Public Class BRSPostingTests
     End Sub
 
     <Fact>
+    Public Sub Modify_Confirms_AndItsBillsStayPostedWhenTheModificationIsRejectedOrAuthorised()
+        Dim StrBills As String = RealiseTwo("2027-01-08", "2027-01-09")
+        Post("2026-12-22", StrBills)
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M210")
+        Action(objMgr, "U", Keys("2026-12-22", ""))
+        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        For Each StrAnswer As String In {"R", "A"}
+            Dim objWeb As WebSession = OpenScreen("OPR1", "M210")
+            Assert.Equal("", Action(objWeb, "M", Keys("2026-12-22", "")))
+            Assert.Matches("Journal number JV\d{12}", Action(objWeb, "C"))
+            objMgr = OpenScreen("MGR1", "M210")
+            Action(objMgr, "U", Keys("2026-12-22", ""))
+            Assert.Contains("Record " & If(StrAnswer = "R", "rejected", "authorised"), Action(objMgr, StrAnswer))
+            Assert.Matches("No realised bills|Choose at least one bill", Post("2026-12-23", StrBills))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ClearCancel_GetIt_UpAndClose()
         Dim objWeb As WebSession = OpenScreen("OPR1", "M210")
         Action(objWeb, "L", Keys("2026-12-14", ""))

@@ -77,6 +77,24 @@ Public Class BillsDepDetailsTests
         Assert.Equal(LstIds, Listed(objWeb).Intersect(LstIds).ToList)
     End Sub
 
+    <Fact>
+    Public Sub RejectingAModification_LeavesTheAuthorisedDepositsChequesDeposited()
+        Dim LstIds As List(Of String) = Deposit("M204", "2026-11-24", "2026-12-24")
+        Dim objMgr As WebSession = OpenScreen("MGR1", "M204")
+        Action(objMgr, "U", Keys("M204", "2026-11-24", "2026-12-24"))
+        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M204")
+        Action(objWeb, "M", Keys("M204", "2026-11-24", "2026-12-24"))
+        Dim StrBox As String = Regex.Match(objWeb.Html, "name=""(datagrid1\$ctl\d+\$Dropdownlist2)""").Groups(1).Value
+        Assert.Contains("waits for authorisation", Action(objWeb, "C", Fields(StrBox, "CBK")))
+        objMgr = OpenScreen("MGR1", "M204")
+        Action(objMgr, "U", Keys("M204", "2026-11-24", "2026-12-24"))
+        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        objWeb = OpenScreen("OPR1", "M204")
+        Action(objWeb, "N", Keys("M204", "2026-11-24", "2026-12-25"))
+        Assert.Empty(Listed(objWeb).Intersect(LstIds))
+    End Sub
+
     <Theory>
     <InlineData("M204")>
     <InlineData("M205")>

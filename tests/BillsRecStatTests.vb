@@ -46,11 +46,13 @@ Public Class BillsRecStatTests
         Return LstBills.ToArray
     End Function
 
+    ''' <summary>U shows the update with each row's status list disabled and its commission read-only; then A.</summary>
     Friend Shared Function Authorise(ByVal StrMId As String, ByVal DicKeys As Dictionary(Of String, String)) As String
         Dim objMgr As WebSession = OpenScreen("MGR1", StrMId)
         Action(objMgr, "U", DicKeys)
-        objMgr.Post("btnHidden")
-        Assert.Contains("aspNetDisabled", objMgr.Html)
+        Assert.NotEmpty(Rows(objMgr))
+        Assert.All(Regex.Matches(objMgr.Html, "<select[^>]*\$Dropdownlist2""[^>]*>").Cast(Of Match), Sub(m) Assert.Contains("aspNetDisabled", m.Value))
+        Assert.All(Regex.Matches(objMgr.Html, "<input[^>]*\$Textbox1""[^>]*>").Cast(Of Match), Sub(m) Assert.Contains("readonly", m.Value))
         Return Action(objMgr, "A")
     End Function
 
