@@ -52,9 +52,7 @@ Public Class BRSPostingTests
         Action(objWeb, "P", Keys("2026-12-16", ""))
         Assert.Matches("JV\d{12}", objWeb.GetPage(System.Web.HttpUtility.HtmlDecode(Regex.Match(objWeb.Html, "window.open\('([^']*)'").Groups(1).Value)))
         Post("2026-12-17", StrBills.Split(","c)(1))
-        objMgr = OpenScreen("MGR1", "M210")
-        Action(objMgr, "U", Keys("2026-12-17", ""))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M210", Keys("2026-12-17", ""), "R"))
         Assert.Contains("Journal number", Post("2026-12-18", StrBills.Split(","c)(1)))
     End Sub
 
@@ -63,9 +61,7 @@ Public Class BRSPostingTests
         Dim StrBill As String = BillsRecStatTests.Update("M206", BillsRecStatTests.Keys("2026-12-05"), "2027-01-05")(0)
         BillsRecStatTests.Authorise("M206", BillsRecStatTests.Keys("2026-12-05"))
         Dim StrFirst As String = Regex.Match(Post("2026-12-19", StrBill), "JV\d{12}").Value
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M210")
-        Action(objMgr, "U", Keys("2026-12-19", ""))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M210", Keys("2026-12-19", ""), "R"))
         Dim StrAgain As String = Post("2026-12-20", StrBill)
         Assert.Matches("Journal number JV\d{12}", StrAgain)
         Assert.DoesNotContain(StrFirst, StrAgain)
@@ -84,16 +80,12 @@ Public Class BRSPostingTests
     Public Sub Modify_Confirms_AndItsBillsStayPostedWhenTheModificationIsRejectedOrAuthorised()
         Dim StrBills As String = RealiseTwo("2027-01-08", "2027-01-09")
         Post("2026-12-22", StrBills)
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M210")
-        Action(objMgr, "U", Keys("2026-12-22", ""))
-        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        Assert.Contains("Record authorised", Authorisation("M210", Keys("2026-12-22", ""), "A"))
         For Each StrAnswer As String In {"R", "A"}
             Dim objWeb As WebSession = OpenScreen("OPR1", "M210")
             Assert.Equal("", Action(objWeb, "M", Keys("2026-12-22", "")))
             Assert.Matches("Journal number JV\d{12}", Action(objWeb, "C"))
-            objMgr = OpenScreen("MGR1", "M210")
-            Action(objMgr, "U", Keys("2026-12-22", ""))
-            Assert.Contains("Record " & If(StrAnswer = "R", "rejected", "authorised"), Action(objMgr, StrAnswer))
+            Assert.Contains("Record " & If(StrAnswer = "R", "rejected", "authorised"), Authorisation("M210", Keys("2026-12-22", ""), StrAnswer))
             Assert.Matches("No realised bills|Choose at least one bill", Post("2026-12-23", StrBills))
         Next
     End Sub

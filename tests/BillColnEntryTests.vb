@@ -15,9 +15,7 @@ Public Class BillColnEntryTests
     End Function
 
     Private Shared Function Authorise(ByVal StrBill As String) As String
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M202")
-        Action(objMgr, "U", Keys(StrBill))
-        Return Action(objMgr, "A")
+        Return Authorisation("M202", Keys(StrBill), "A")
     End Function
 
     <Fact>
@@ -58,9 +56,7 @@ Public Class BillColnEntryTests
     Public Sub Delete_OnlyAnAuthorisedBill_AndReject()
         Lodge("B4")
         Assert.Contains("No authorised record", Action(OpenScreen("OPR1", "M202"), "D", Keys("B4")))
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M202")
-        Action(objMgr, "U", Keys("B4"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M202", Keys("B4"), "R"))
         Lodge("B5")
         Authorise("B5")
         Assert.Contains("Record deleted", Action(OpenScreen("OPR1", "M202"), "D", Keys("B5")))

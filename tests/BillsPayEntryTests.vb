@@ -23,9 +23,7 @@ Public Class BillsPayEntryTests
     End Function
 
     Friend Shared Function Authorise(ByVal StrFrom As String) As String
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M203")
-        Action(objMgr, "U", Keys(StrFrom))
-        Return Action(objMgr, "A")
+        Return Authorisation("M203", Keys(StrFrom), "A")
     End Function
 
     <Fact>
@@ -64,9 +62,7 @@ Public Class BillsPayEntryTests
         Dim objWeb As WebSession = OpenScreen("OPR1", "M203")
         Assert.Equal("", Action(objWeb, "M", Keys("2026-12-03")))
         Assert.Contains("waits for authorisation", Action(objWeb, "C", Fields("TXTToWhomIssued", "Metro Traders")))
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M203")
-        Action(objMgr, "U", Keys("2026-12-03"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M203", Keys("2026-12-03"), "R"))
         Assert.Contains("Record deleted", Action(OpenScreen("OPR1", "M203"), "D", Keys("2026-12-03")))
     End Sub
 

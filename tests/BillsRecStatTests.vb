@@ -102,9 +102,7 @@ Public Class BillsRecStatTests
         Assert.Equal("", Action(objWeb, "G", Keys("2026-11-21")))
         Assert.NotEmpty(Rows(objWeb))
         Update("M206", Keys("2026-11-20"), "2026-12-04")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M206")
-        Action(objMgr, "U", Keys("2026-11-20"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M206", Keys("2026-11-20"), "R"))
     End Sub
 
     <Fact>

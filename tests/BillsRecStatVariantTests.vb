@@ -29,9 +29,7 @@ Public Class BillsRecStatVariantTests
     <InlineData("M209")>
     Public Sub SelectRow_Page_DraftResume_Reject(ByVal StrMId As String)
         BillsRecStatTests.Update(StrMId, Keys(StrMId, "2026-11-15"), If(StrMId = "M208", "2026-12-08", "2026-12-28"))
-        Dim objMgr As WebSession = OpenScreen("MGR1", StrMId)
-        Action(objMgr, "U", Keys(StrMId, "2026-11-15"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation(StrMId, Keys(StrMId, "2026-11-15"), "R"))
         Dim objWeb As WebSession = OpenScreen("OPR1", StrMId)
         Action(objWeb, "N", Keys(StrMId, "2026-11-15"))
         objWeb.Post(GridSelectTargets(objWeb, "datagrid1").First)

@@ -38,9 +38,7 @@ Public Class BillsReceivableEntryTests
         Dim objMgr As WebSession = OpenScreen("MGR1", "M201")
         Assert.Equal("", Action(objMgr, "U", Bill("R006")))
         Assert.Contains("Record authorised", Action(objMgr, "A"))
-        objMgr = OpenScreen("MGR1", "M201")
-        Action(objMgr, "U", Bill("R007"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M201", Bill("R007"), "R"))
         Assert.Contains("waiting for authorisation", Action(OpenScreen("MGR1", "M201"), "U", Bill("R007")))
     End Sub
 

@@ -15,9 +15,7 @@ Public Class ECSPrcsTests
         Dim objWeb As WebSession = OpenScreen("OPR1", "M212")
         Assert.Equal("", Action(objWeb, "N", Keys(StrDate, StrPurpose)))
         Action(objWeb, "C")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M212")
-        Action(objMgr, "U", Keys(StrDate, StrPurpose))
-        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        Assert.Contains("Record authorised", Authorisation("M212", Keys(StrDate, StrPurpose), "A"))
     End Sub
 
     <Fact>
@@ -48,9 +46,7 @@ Public Class ECSPrcsTests
         Dim objWeb As WebSession = OpenScreen("OPR1", "M212")
         Action(objWeb, "N", Keys("2026-12-15", "ECS"))
         Action(objWeb, "C")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M212")
-        Action(objMgr, "U", Keys("2026-12-15", "ECS"))
-        Assert.Contains("Record authorised", Action(objMgr, "A"))
+        Assert.Contains("Record authorised", Authorisation("M212", Keys("2026-12-15", "ECS"), "A"))
         objWeb = OpenScreen("OPR1", "M212")
         Action(objWeb, "P", Keys("2026-12-15", "ECS"))
         Assert.Contains("BR01/2026-12-15/ECS", objWeb.GetPage(System.Web.HttpUtility.HtmlDecode(Regex.Match(objWeb.Html, "window.open\('([^']*)'").Groups(1).Value)))
@@ -60,9 +56,7 @@ Public Class ECSPrcsTests
         objWeb = OpenScreen("OPR1", "M212")
         Action(objWeb, "N", Keys("2026-12-16", "PDC"))
         Action(objWeb, "C")
-        objMgr = OpenScreen("MGR1", "M212")
-        Action(objMgr, "U", Keys("2026-12-16", "PDC"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M212", Keys("2026-12-16", "PDC"), "R"))
         objWeb = OpenScreen("OPR1", "M212")
         Assert.Equal("", Action(objWeb, "N", Keys("2026-12-16", "PDC")))
         Assert.Equal(2, Listed(objWeb))

@@ -23,9 +23,7 @@ Public Class IWEntryScreenTests
     End Function
 
     Friend Shared Function Authorise(ByVal StrBatch As String) As String
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M103")
-        Action(objMgr, "U", Keys(StrBatch))
-        Return Action(objMgr, "A")
+        Return Authorisation("M103", Keys(StrBatch), "A")
     End Function
 
     <Fact>
@@ -61,9 +59,7 @@ Public Class IWEntryScreenTests
         Assert.Equal("", Action(objWeb, "G", Keys("W3")))
         Assert.Contains("900021", objWeb.Html)
         EnterBatch("W4")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M103")
-        Action(objMgr, "U", Keys("W4"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M103", Keys("W4"), "R"))
         EnterBatch("W5")
         Authorise("W5")
         Assert.Contains("Record deleted", Action(OpenScreen("OPR1", "M103"), "D", Keys("W5")))

@@ -19,9 +19,7 @@ Public Class InwardClearingEntryTests
     ''' <summary>A batch loaded, confirmed and authorised.</summary>
     Private Shared Sub Authorised(ByVal StrBatch As String)
         Action(Load(StrBatch), "C")
-        Dim objMgr As WebSession = OpenScreen("MGR1", "M104")
-        Action(objMgr, "U", Keys(StrBatch))
-        Action(objMgr, "A")
+        Authorisation("M104", Keys(StrBatch), "A")
     End Sub
 
     ''' <summary>The popup URL that the AcctDetl row button registers, "" when none.</summary>
@@ -88,9 +86,7 @@ Public Class InwardClearingEntryTests
         Assert.Equal("", PopupUrl(objMgr))
         Assert.Contains("Record authorised", Action(objMgr, "A"))
         Action(Load("C5"), "C")
-        objMgr = OpenScreen("MGR1", "M104")
-        Action(objMgr, "U", Keys("C5"))
-        Assert.Contains("Record rejected", Action(objMgr, "R"))
+        Assert.Contains("Record rejected", Authorisation("M104", Keys("C5"), "R"))
     End Sub
 
     <Fact>

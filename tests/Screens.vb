@@ -23,6 +23,13 @@ Public Module Screens
         Return objWeb.Message()
     End Function
 
+    ''' <summary>The manager gets the record waiting for authorisation (U) and authorises (A) or rejects (R) it; the message.</summary>
+    Public Function Authorisation(ByVal StrMId As String, ByVal DicKeys As Dictionary(Of String, String), ByVal StrAct As String) As String
+        Dim objMgr As WebSession = OpenScreen("MGR1", StrMId)
+        Action(objMgr, "U", DicKeys)
+        Return Action(objMgr, StrAct)
+    End Function
+
     ''' <summary>Answers the message box (Y or N) as the client script does.</summary>
     Public Function Answer(ByVal objWeb As WebSession, ByVal StrAnswer As String) As String
         Return objWeb.Post("btnHdnErrMsg", New Dictionary(Of String, String) From {{"HdnErrMsgvalue", StrAnswer}})
