@@ -111,14 +111,14 @@ Namespace OM_BRS
             End Try
         End Function
 
-        ''' <summary>A rejected posting takes its journal number off the bills; those of the authorised posting get its number back.</summary>
+        ''' <summary>The posting set aside takes its journal number off the bills; those of the posting that stands get its number back.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
-                If StrTag <> "R" Then Exit Sub
-                For Each rowBill As DataRow In FnPendingRows("BRS_tBRSPostingDtl", "").Rows
+                Dim ArrRows As DataTable() = FnStatusRows(StrTag, "BRS_tBRSPostingDtl", "")
+                For Each rowBill As DataRow In ArrRows(0).Rows
                     ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsReceivDet SET JVNo = '' WHERE RecStatus = 'A' AND BRDID = @BRDID", "@BRDID", rowBill("BRDID"))
                 Next
-                For Each rowBill As DataRow In FnAuthorisedRows("BRS_tBRSPostingDtl", "").Rows
+                For Each rowBill As DataRow In ArrRows(1).Rows
                     ObjWELNONO.FnExecuteNonQuery("UPDATE BRS_tBillsReceivDet SET JVNo = @JVNo WHERE RecStatus = 'A' AND BRDID = @BRDID", "@JVNo", rowBill("JVNo"), "@BRDID", rowBill("BRDID"))
                 Next
             Catch

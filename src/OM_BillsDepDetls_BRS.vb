@@ -73,13 +73,13 @@ Namespace BRS_OM
             Return ""
         End Function
 
-        ''' <summary>A rejected deposit leaves its cheques undeposited again, or as the authorised deposit set them.</summary>
+        ''' <summary>The cheques of the deposit set aside are undeposited again, and those of the deposit that stands deposited as it set them.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
-            If StrTag <> "R" Then Exit Sub
-            For Each rowCheque As DataRow In FnPendingRows(ArrGrids(0)(2), " AND Deposited <> ''").Rows
+            Dim ArrRows As DataTable() = FnStatusRows(StrTag, ArrGrids(0)(2), " AND Deposited <> ''")
+            For Each rowCheque As DataRow In ArrRows(0).Rows
                 FnMarkCheque(rowCheque, "N", "")
             Next
-            For Each rowCheque As DataRow In FnAuthorisedRows(ArrGrids(0)(2), " AND Deposited <> ''").Rows
+            For Each rowCheque As DataRow In ArrRows(1).Rows
                 FnMarkCheque(rowCheque, Convert.ToString(rowCheque("Deposited")), FnFldVal("DtOfDep"))
             Next
         End Sub

@@ -71,13 +71,13 @@ Namespace BRS_OM
             Return FnDsVal("BRS_tBillsReceivDet", "TotRecords") & " records processed."
         End Function
 
-        ''' <summary>A rejected processing leaves its records due again, but for those of the authorised processing.</summary>
+        ''' <summary>The records of the processing set aside are due again, but for those of the processing that stands.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
-            If StrTag <> "R" Then Exit Sub
-            For Each rowDue As DataRow In FnPendingRows("BRS_tECSPrcsDtl", "").Rows
+            Dim ArrRows As DataTable() = FnStatusRows(StrTag, "BRS_tECSPrcsDtl", "")
+            For Each rowDue As DataRow In ArrRows(0).Rows
                 FnMarkProcessed(rowDue("BRDID"), "N")
             Next
-            For Each rowDue As DataRow In FnAuthorisedRows("BRS_tECSPrcsDtl", "").Rows
+            For Each rowDue As DataRow In ArrRows(1).Rows
                 FnMarkProcessed(rowDue("BRDID"), "Y")
             Next
         End Sub

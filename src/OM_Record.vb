@@ -77,7 +77,7 @@ Public MustInherit Class OM_Record
     ''' <summary>
     ''' What a screen does to its other tables before its record is authorised (A) or rejected (R).
     ''' Deleting a record rejects (R) its pending change and then the record itself, FnPendingRows reading the rows of each;
-    ''' a take-back sets the rows of FnAuthorisedRows again as the authorised record set them.
+    ''' FnStatusRows gives the rows of the version that is set aside and of the one that stands.
     ''' </summary>
     Protected Overridable Sub FnBeforeStatus(ByVal StrTag As String)
     End Sub
@@ -311,6 +311,16 @@ Public MustInherit Class OM_Record
     ''' </summary>
     Protected Function FnAuthorisedRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
         Return FnVersionRows(IIf(StrRowStatus = "U", "A", ""), StrTable, StrWhere, ArrMore)
+    End Function
+
+    ''' <summary>
+    ''' The rows of the version that authorising (A, the authorised record) or rejecting (R, the pending change) sets aside,
+    ''' and of the version that stands after it: a take-back undoes the first and sets the second again as that version set them.
+    ''' </summary>
+    Protected Function FnStatusRows(ByVal StrTag As String, ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable()
+        Dim ArrRows As DataTable() = {FnPendingRows(StrTable, StrWhere, ArrMore), FnAuthorisedRows(StrTable, StrWhere, ArrMore)}
+        If StrTag = "A" Then Array.Reverse(ArrRows)
+        Return ArrRows
     End Function
 
     Private Function FnVersionRows(ByVal StrStatus As String, ByVal StrTable As String, ByVal StrWhere As String, ByVal ArrMore() As Object) As DataTable

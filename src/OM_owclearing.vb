@@ -67,14 +67,14 @@ Namespace OM_BRS
             End Try
         End Function
 
-        ''' <summary>A rejected marking takes the return marks of its cheques back, and puts back those of the authorised marking.</summary>
+        ''' <summary>The marking set aside takes the return marks of its cheques back, and the marking that stands puts back its own.</summary>
         Protected Overrides Sub FnBeforeStatus(ByVal StrTag As String)
             Try
-                If StrTag <> "R" Then Exit Sub
-                For Each rowCheque As DataRow In FnPendingRows("BRS_tOWRetnMarkDtl", "").Rows
+                Dim ArrRows As DataTable() = FnStatusRows(StrTag, "BRS_tOWRetnMarkDtl", "")
+                For Each rowCheque As DataRow In ArrRows(0).Rows
                     FnMarkCheque(rowCheque, "N")
                 Next
-                For Each rowCheque As DataRow In FnAuthorisedRows("BRS_tOWRetnMarkDtl", "").Rows
+                For Each rowCheque As DataRow In ArrRows(1).Rows
                     FnMarkCheque(rowCheque, "Y")
                 Next
             Catch

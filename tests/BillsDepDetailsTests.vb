@@ -75,18 +75,35 @@ Public Class BillsDepDetailsTests
         Assert.Equal(LstIds, Listed(objWeb).Intersect(LstIds).ToList)
     End Sub
 
+    ''' <summary>
+    ''' Deposits two cheques on M204 and has it authorised; M gives the first cheque another bank (the empty choice takes it out
+    ''' of the deposit), C, and the manager authorises (A) or rejects (R) the modification. The cheque ids deposited first.
+    ''' </summary>
+    Private Shared Function ModifyFirstBank(ByVal StrDepDt As String, ByVal StrBank As String, ByVal StrTag As String) As List(Of String)
+        Dim LstIds As List(Of String) = Deposit("M204", "2026-11-24", StrDepDt)
+        Assert.Contains("Record authorised", Authorisation("M204", Keys("M204", "2026-11-24", StrDepDt), "A"))
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M204")
+        Action(objWeb, "M", Keys("M204", "2026-11-24", StrDepDt))
+        Dim StrBox As String = Regex.Match(objWeb.Html, "name=""(datagrid1\$ctl\d+\$Dropdownlist2)""").Groups(1).Value
+        Assert.Contains("waits for authorisation", Action(objWeb, "C", Fields(StrBox, StrBank, "TTNToChequeNo", IIf(StrBank = "", "1", "2"))))
+        Assert.Contains("Record " & IIf(StrTag = "A", "authorised", "rejected"), Authorisation("M204", Keys("M204", "2026-11-24", StrDepDt), StrTag))
+        Return LstIds
+    End Function
+
     <Fact>
     Public Sub RejectingAModification_LeavesTheAuthorisedDepositsChequesDeposited()
-        Dim LstIds As List(Of String) = Deposit("M204", "2026-11-24", "2026-12-24")
-        Assert.Contains("Record authorised", Authorisation("M204", Keys("M204", "2026-11-24", "2026-12-24"), "A"))
+        Dim LstIds As List(Of String) = ModifyFirstBank("2026-12-24", "CBK", "R")
         Dim objWeb As WebSession = OpenScreen("OPR1", "M204")
-        Action(objWeb, "M", Keys("M204", "2026-11-24", "2026-12-24"))
-        Dim StrBox As String = Regex.Match(objWeb.Html, "name=""(datagrid1\$ctl\d+\$Dropdownlist2)""").Groups(1).Value
-        Assert.Contains("waits for authorisation", Action(objWeb, "C", Fields(StrBox, "CBK")))
-        Assert.Contains("Record rejected", Authorisation("M204", Keys("M204", "2026-11-24", "2026-12-24"), "R"))
-        objWeb = OpenScreen("OPR1", "M204")
         Action(objWeb, "N", Keys("M204", "2026-11-24", "2026-12-25"))
         Assert.Empty(Listed(objWeb).Intersect(LstIds))
+    End Sub
+
+    <Fact>
+    Public Sub AuthorisingAModification_UndepositsTheChequeItDropped()
+        Dim LstIds As List(Of String) = ModifyFirstBank("2026-12-26", "", "A")
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M204")
+        Action(objWeb, "N", Keys("M204", "2026-11-24", "2026-12-27"))
+        Assert.Equal({LstIds(0)}, Listed(objWeb).Intersect(LstIds))
     End Sub
 
     <Theory>
