@@ -306,8 +306,8 @@ Public MustInherit Class OM_Record
     End Function
 
     ''' <summary>
-    ''' While the pending change is taken back, the rows of the authorised record (none when the
-    ''' authorised record itself is taken back), which a rejected modification leaves as that record set them.
+    ''' While the pending change is authorised or taken back, the rows of the authorised record
+    ''' (none when the authorised record itself is taken back).
     ''' </summary>
     Protected Function FnAuthorisedRows(ByVal StrTable As String, ByVal StrWhere As String, ByVal ParamArray ArrMore() As Object) As DataTable
         Return FnVersionRows(IIf(StrRowStatus = "U", "A", ""), StrTable, StrWhere, ArrMore)

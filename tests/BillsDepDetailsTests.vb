@@ -13,6 +13,13 @@ Public Class BillsDepDetailsTests
         Return Regex.Matches(objWeb.Html, "<td>(M\d\d)</td>").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToList
     End Function
 
+    ''' <summary>The cheque ids that a new listing (N) up to 2026-11-24 offers for the deposit date.</summary>
+    Private Shared Function ListedOn(ByVal StrMId As String, ByVal StrDepDt As String) As List(Of String)
+        Dim objWeb As WebSession = OpenScreen("OPR1", StrMId)
+        Action(objWeb, "N", Keys(StrMId, "2026-11-24", StrDepDt))
+        Return Listed(objWeb)
+    End Function
+
     ''' <summary>Lists the cheques (N), chooses a bank for the first two and confirms; the chosen cheque ids.</summary>
     Friend Shared Function Deposit(ByVal StrMId As String, ByVal StrUpto As String, ByVal StrDepDt As String) As List(Of String)
         Dim objWeb As WebSession = OpenScreen("OPR1", StrMId)
@@ -32,9 +39,7 @@ Public Class BillsDepDetailsTests
     Public Sub List_Deposit_AndListingAgainShowsThemDeposited(ByVal StrMId As String)
         Assert.Contains("No undeposited cheques", Action(OpenScreen("OPR1", StrMId), "N", Keys(StrMId, "2026-10-01", "2026-12-14")))
         Dim LstIds As List(Of String) = Deposit(StrMId, "2026-11-24", "2026-12-14")
-        Dim objWeb As WebSession = OpenScreen("OPR1", StrMId)
-        Action(objWeb, "N", Keys(StrMId, "2026-11-24", "2026-12-15"))
-        Assert.Empty(Listed(objWeb).Intersect(LstIds))
+        Assert.Empty(ListedOn(StrMId, "2026-12-15").Intersect(LstIds))
         Dim objMgr As WebSession = OpenScreen("MGR1", StrMId)
         Action(objMgr, "U", Keys(StrMId, "2026-11-24", "2026-12-14"))
         Assert.Contains(">SBK<", objMgr.Html.Replace("selected=""selected"" value=""SBK"">", ">SBK<"))
@@ -70,9 +75,7 @@ Public Class BillsDepDetailsTests
         Assert.Equal(LstIds, Listed(objWeb).Take(2).ToList)
         LstIds = Deposit(StrMId, "2026-11-24", "2026-12-19")
         Assert.Contains("Record rejected", Authorisation(StrMId, Keys(StrMId, "2026-11-24", "2026-12-19"), "R"))
-        objWeb = OpenScreen("OPR1", StrMId)
-        Action(objWeb, "N", Keys(StrMId, "2026-11-24", "2026-12-20"))
-        Assert.Equal(LstIds, Listed(objWeb).Intersect(LstIds).ToList)
+        Assert.Equal(LstIds, ListedOn(StrMId, "2026-12-20").Intersect(LstIds).ToList)
     End Sub
 
     ''' <summary>
@@ -93,17 +96,13 @@ Public Class BillsDepDetailsTests
     <Fact>
     Public Sub RejectingAModification_LeavesTheAuthorisedDepositsChequesDeposited()
         Dim LstIds As List(Of String) = ModifyFirstBank("2026-12-24", "CBK", "R")
-        Dim objWeb As WebSession = OpenScreen("OPR1", "M204")
-        Action(objWeb, "N", Keys("M204", "2026-11-24", "2026-12-25"))
-        Assert.Empty(Listed(objWeb).Intersect(LstIds))
+        Assert.Empty(ListedOn("M204", "2026-12-25").Intersect(LstIds))
     End Sub
 
     <Fact>
     Public Sub AuthorisingAModification_UndepositsTheChequeItDropped()
         Dim LstIds As List(Of String) = ModifyFirstBank("2026-12-26", "", "A")
-        Dim objWeb As WebSession = OpenScreen("OPR1", "M204")
-        Action(objWeb, "N", Keys("M204", "2026-11-24", "2026-12-27"))
-        Assert.Equal({LstIds(0)}, Listed(objWeb).Intersect(LstIds))
+        Assert.Equal({LstIds(0)}, ListedOn("M204", "2026-12-27").Intersect(LstIds))
     End Sub
 
     <Theory>

@@ -20,8 +20,9 @@ Public Class BillsPayStatTests
         GridAdd(objWeb, "GRDGrdPayDet", Fields("CBOInstrStat", StrStatus, "TTDInstrStatDt", StrStatDt), IntRow)
     End Sub
 
-    ''' <summary>Lists a period's instruments (N), sets the first Paid and the second Stopped, and confirms.</summary>
+    ''' <summary>Issues two instruments on the period's first and last days, lists them (N), sets the first Paid and the second Stopped, and confirms.</summary>
     Private Shared Function Update(ByVal StrFrom As String, ByVal StrTo As String) As String
+        Issue(StrFrom, StrTo)
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
         Assert.Equal("", Action(objWeb, "N", Keys(StrFrom, StrTo)))
         SetStatus(objWeb, 0, "Paid", "2026-12-14")
@@ -29,14 +30,18 @@ Public Class BillsPayStatTests
         Return Action(objWeb, "C")
     End Function
 
+    ''' <summary>The statuses that a new listing (N) of the period shows, in row order.</summary>
+    Private Shared Function Statuses(ByVal StrFrom As String, ByVal StrTo As String) As String()
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
+        Action(objWeb, "N", Keys(StrFrom, StrTo))
+        Return GridRows(objWeb, "GRDGrdPayDet").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("InstrStat"))).ToArray
+    End Function
+
     <Fact>
     Public Sub List_SetTwoStatuses_Confirm_AndListingAgainShowsThem()
         Assert.Contains("No payable instruments", Action(OpenScreen("OPR1", "M211"), "N", Keys("2025-01-01", "2025-01-31")))
-        Issue("2026-11-01", "2026-11-02")
         Assert.Contains("waits for authorisation", Update("2026-11-01", "2026-11-02"))
-        Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
-        Action(objWeb, "N", Keys("2026-11-01", "2026-11-03"))
-        Assert.Equal({"Paid", "Stopped"}, GridRows(objWeb, "GRDGrdPayDet").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("InstrStat"))).ToArray)
+        Assert.Equal({"Paid", "Stopped"}, Statuses("2026-11-01", "2026-11-03"))
     End Sub
 
     <Fact>
@@ -55,7 +60,6 @@ Public Class BillsPayStatTests
 
     <Fact>
     Public Sub Authorise_Reject_View_Requery_Print_AndBackToAdd()
-        Issue("2026-11-06", "2026-11-07")
         Update("2026-11-06", "2026-11-07")
         Assert.Contains("Record authorised", Authorisation("M211", Keys("2026-11-06", "2026-11-07"), "A"))
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
@@ -70,14 +74,12 @@ Public Class BillsPayStatTests
         Action(objWeb, "V", Keys("2026-11-06", "2026-11-07"))
         Action(objWeb, "M")
         Assert.Contains("UL_BRS_BillsPayStatUpd_Add.aspx", objWeb.Url)
-        Issue("2026-11-08", "2026-11-09")
         Update("2026-11-08", "2026-11-09")
         Assert.Contains("Record rejected", Authorisation("M211", Keys("2026-11-08", "2026-11-09"), "R"))
     End Sub
 
     <Fact>
     Public Sub RejectingAChange_PutsBackTheAuthorisedStatuses()
-        Issue("2026-11-10", "2026-11-11")
         Update("2026-11-10", "2026-11-11")
         Assert.Contains("Record authorised", Authorisation("M211", Keys("2026-11-10", "2026-11-11"), "A"))
         Dim objWeb As WebSession = OpenScreen("OPR1", "M211")
@@ -85,9 +87,7 @@ Public Class BillsPayStatTests
         SetStatus(objWeb, 0, "Cancelled", "2026-12-15")
         Assert.Contains("waits for authorisation", Action(objWeb, "C"))
         Assert.Contains("Record rejected", Authorisation("M211", Keys("2026-11-10", "2026-11-11"), "R"))
-        objWeb = OpenScreen("OPR1", "M211")
-        Action(objWeb, "N", Keys("2026-11-10", "2026-11-12"))
-        Assert.Equal({"Paid", "Stopped"}, GridRows(objWeb, "GRDGrdPayDet").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("InstrStat"))).ToArray)
+        Assert.Equal({"Paid", "Stopped"}, Statuses("2026-11-10", "2026-11-12"))
     End Sub
 
     <Fact>

@@ -23,9 +23,17 @@ Public Class OWClrEntryTests
     End Function
 
     Friend Shared Function Authorise(ByVal StrBatch As String, Optional ByVal StrDate As String = "2026-12-14") As String
-        Dim objWeb As WebSession = OpenScreen("MGR1", "M101")
-        Action(objWeb, "U", Keys(StrBatch, StrDate))
-        Return Action(objWeb, "A")
+        Return Authorisation("M101", Keys(StrBatch, StrDate), "A")
+    End Function
+
+    ''' <summary>Keys, N, and a first cheque of 100 added to the grid with the batch total.</summary>
+    Private Shared Function FirstCheque(ByVal StrBatch As String, ByVal StrNo As String, ByVal StrTotal As String) As WebSession
+        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
+        Action(objWeb, "N", Keys(StrBatch))
+        Dim DicFirst = Cheque(StrNo, "100")
+        DicFirst("TXTBatchTotalAmount") = StrTotal
+        objWeb.Post("BTNAddToGrid", DicFirst)
+        Return objWeb
     End Function
 
     <Fact>
@@ -53,11 +61,7 @@ Public Class OWClrEntryTests
 
     <Fact>
     Public Sub UpdateRow_BeyondTheBatchTotal_IsRefused()
-        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
-        Action(objWeb, "N", Keys("T1"))
-        Dim DicFirst = Cheque("000001", "100")
-        DicFirst("TXTBatchTotalAmount") = "150"
-        objWeb.Post("BTNAddToGrid", DicFirst)
+        Dim objWeb As WebSession = FirstCheque("T1", "000001", "150")
         objWeb.Post("BTNAddToGrid", Cheque("000002", "100"))
         Assert.Contains("exceed the batch total", objWeb.Message())
         Assert.Contains("add up to 100.00, not to the batch total 150.00", Action(objWeb, "C"))
@@ -65,11 +69,7 @@ Public Class OWClrEntryTests
 
     <Fact>
     Public Sub Draft_IsSaved_AndResumed()
-        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
-        Action(objWeb, "N", Keys("F1"))
-        Dim DicFirst = Cheque("000007", "100")
-        DicFirst("TXTBatchTotalAmount") = "100"
-        objWeb.Post("BTNAddToGrid", DicFirst)
+        Dim objWeb As WebSession = FirstCheque("F1", "000007", "100")
         Assert.Contains("Draft saved", Action(objWeb, "F"))
         Dim objNext As WebSession = OpenScreen("OPR1", "M101")
         Assert.Equal("", Action(objNext, "G", Keys("F1")))
@@ -192,11 +192,7 @@ Public Class OWClrEntryTests
 
     <Fact>
     Public Sub SelectARow_TurnsAddIntoUpdate_UntilTheRowIsUpdated()
-        Dim objWeb As WebSession = OpenScreen("OPR1", "M101")
-        Action(objWeb, "N", Keys("S1"))
-        Dim DicFirst = Cheque("000001", "100")
-        DicFirst("TXTBatchTotalAmount") = "100"
-        objWeb.Post("BTNAddToGrid", DicFirst)
+        Dim objWeb As WebSession = FirstCheque("S1", "000001", "100")
         Assert.Throws(Of InvalidOperationException)(Function() objWeb.Post("BTNUpdGrd"))
         objWeb.Post(GridSelectTargets(objWeb, "datagrid1")(0))
         Assert.Throws(Of InvalidOperationException)(Function() objWeb.Post("BTNAddToGrid"))
