@@ -108,6 +108,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
             '<-- Clearing Keys -->
             DTXTBrID.Text = ""
+            TXTBrID.Text = ""
             DTXTBRSPrdId.Text = ""
             TXTBRSPrdId.Text = ""
             DTXTBRSAcctID.Text = ""
