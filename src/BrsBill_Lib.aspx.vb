@@ -491,6 +491,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim nodesgrp As XmlNodeList
         Dim strgrp As String
         Try
+            strgrp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For idx = 0 To DView.Count - 1
                 strXpath = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView(idx)("Name")), strgrp.Length + 2) & "']/PageCtlName"
                 ' Names with no matching Table node are skipped. Only the first PageCtlCaption
@@ -609,7 +610,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             LVLBToWhomIssued.Text = FnAsgnCaptn(xmlDoc, "ToWhomIssued", "ToWhomIssued", objTdll.FNReadResource(strModuleId & "_ToWhomIssued", strlang, "CAPTION"))
             LVLBIssuedBnk.Text = FnAsgnCaptn(xmlDoc, "IssuedBnk", "IssuedBnk", objTdll.FNReadResource(strModuleId & "_IssuedBnk", strlang, "CAPTION"))
             LVLBIssuedBr.Text = FnAsgnCaptn(xmlDoc, "IssuedBr", "IssuedBr", objTdll.FNReadResource(strModuleId & "_IssuedBr", strlang, "CAPTION"))
-            LVLBInstrDt.Text = FnAsgnCaptn(xmlDoc, "From Date", "InstrDt", objTdll.FNReadResource(strModuleId & "_InstrDt", strlang, "CAPTION"))
+            LVLBInstrDt.Text = FnAsgnCaptn(xmlDoc, "InstrDt", "InstrDt", objTdll.FNReadResource(strModuleId & "_InstrDt", strlang, "CAPTION"))
             LVLBInstrAmt.Text = FnAsgnCaptn(xmlDoc, "InstrAmt", "InstrAmt", objTdll.FNReadResource(strModuleId & "_InstrAmt", strlang, "CAPTION"))
             LVLBInstrStat.Text = FnAsgnCaptn(xmlDoc, "InstrStat", "InstrStat", objTdll.FNReadResource(strModuleId & "_InstrStat", strlang, "CAPTION"))
             LVLBInstrStatDt.Text = FnAsgnCaptn(xmlDoc, "InstrStatDt", "InstrStatDt", objTdll.FNReadResource(strModuleId & "_InstrStatDt", strlang, "CAPTION"))
