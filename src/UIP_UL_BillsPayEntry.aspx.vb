@@ -214,7 +214,7 @@ Partial Public Class UL_BillsPayEntry_View
             Dim eleErr As System.Xml.XmlNode
             Dim CNodeCol As Integer
             RtnMessage = New XmlDocument
-            Call RtnMessage.LoadXml(StrXML)
+            Call RtnMessage.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             eleErr = RtnMessage.SelectSingleNode("ERRMSG")
             CNodeCol = eleErr.SelectNodes(MsgType).Count
             If CNodeCol > 0 Then
@@ -284,7 +284,7 @@ Partial Public Class UL_BillsPayEntry_View
                 ''Bypassing the Error Page
                 Call FnRetriveFromDs()
             Else
-                Str_Js = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "');"
+                Str_Js = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "');"
                 Dim strScrType As String
                 If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                     If ViewState("ScrType") <> Nothing Then
