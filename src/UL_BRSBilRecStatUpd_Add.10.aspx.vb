@@ -119,7 +119,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                             Else
                                 ds4.Tables("Table").Rows(i)("WaiveOthBnkChrg") = "N"
                             End If
-                            ds4.Tables("Table").Rows(i)("NetTransAmt") = ds4.Tables("Table").Rows(i)("InstrRealzAmt") - ds4.Tables("Table").Rows(i)("CommAmt")
+                            If ds4.Tables("Table").Rows(i)("CommAmt") = "" Then
+                                ds4.Tables("Table").Rows(i)("NetTransAmt") = ds4.Tables("Table").Rows(i)("InstrRealzAmt")
+                            Else
+                                ds4.Tables("Table").Rows(i)("NetTransAmt") = ds4.Tables("Table").Rows(i)("InstrRealzAmt") - ds4.Tables("Table").Rows(i)("CommAmt")
+                            End If
 
 
 
@@ -162,7 +166,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                                     drNewRowAddr = dsItmDet.Tables("ITEMDET").NewRow()
                                     dsItmDet.Tables("ITEMDET").Rows.Add(drNewRowAddr)
                                     For l = 0 To dv.Table.Columns.Count - 1
-                                        Call FnAssignToDS1(dsItmDet, dv.Table.Columns(l).ColumnName, dv.Table.DefaultView(k)(l), k)
+                                        Call FnAssignToDS1(dsItmDet, dv.Table.Columns(l).ColumnName, dv.Table.DefaultView(k)(l).ToString(), k)
                                     Next
 
                                 Next
@@ -181,6 +185,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 GetDsTemp = objthedll.FnXMLToDS(aa, "")
 
                 ''assigning the values of normally captured transaction into xsd amt attribute
+                If Not GetDsTemp.Tables.Contains("ITEMDET") Then GetDsTemp.Tables.Add("ITEMDET") ' no realised bill: no account lines
                 For j = 0 To GetDsTemp.Tables("ITEMDET").Rows.Count - 1
                     For i = 0 To ds4.Tables("Table").Rows.Count - 1
                         If ds4.Tables("Table").Rows(i)("BRDID") = GetDsTemp.Tables("ITEMDET").Rows(j)("BRDID_BRS_tInstrAcctLink") Then
@@ -370,7 +375,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                             End If
                             ds4.Tables("Table").Rows(i)("CommAmt") = CType(datagrid1.Items(j).Cells(9).FindControl("Textbox1"), TextBox).Text
                             ds4.Tables("Table").Rows(i)("BankCharges") = CType(datagrid1.Items(j).Cells(10).FindControl("Textbox12"), TextBox).Text
-                            ds4.Tables("Table").Rows(i)("NetTransAmt") = ds4.Tables("Table").Rows(i)("InstrAmt") - ds4.Tables("Table").Rows(i)("CommAmt")
+                            If ds4.Tables("Table").Rows(i)("CommAmt") = "" Then
+                                ds4.Tables("Table").Rows(i)("NetTransAmt") = ds4.Tables("Table").Rows(i)("InstrAmt")
+                            Else
+                                ds4.Tables("Table").Rows(i)("NetTransAmt") = ds4.Tables("Table").Rows(i)("InstrAmt") - ds4.Tables("Table").Rows(i)("CommAmt")
+                            End If
 
                         End If
                     Next
@@ -405,13 +414,13 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 dsBnkChg = objTdll.FnXMLToDS(btnHidden.Value(), "")
                 GetDs1 = dsBnkChg
                 For i = 0 To datagrid1.Items.Count - 1
-                    If dsBnkChg.Tables(0).Rows(i)("BRDID") = GetDs1.Tables(0).Rows(i)("BRDID") Then
+                    If dsBnkChg.Tables(0).Rows(i + datagrid1.CurrentPageIndex * datagrid1.PageSize)("BRDID") = GetDs1.Tables(0).Rows(i + datagrid1.CurrentPageIndex * datagrid1.PageSize)("BRDID") Then
 
                         CType(datagrid1.Items(i).Cells(1).FindControl("Dropdownlist2"), DropDownList).Enabled = False
                         CType(datagrid1.Items(i).Cells(1).FindControl("Dropdownlist2"), DropDownList).Attributes.Add("class", "Label")
                         CType(datagrid1.Items(i).Cells(3).FindControl("Textbox1"), TextBox).ReadOnly = True
                         datagrid1.Items(i).Cells(4).Enabled = False
-                        If dsBnkChg.Tables(0).Rows(i)("WaiveOthBnkChrg") = "Y" Then
+                        If dsBnkChg.Tables(0).Rows(i + datagrid1.CurrentPageIndex * datagrid1.PageSize)("WaiveOthBnkChrg") = "Y" Then
                             CType(datagrid1.Items(i).Cells(5).FindControl("CheckBox2"), CheckBox).Checked = True
                         Else
                             CType(datagrid1.Items(i).Cells(5).FindControl("CheckBox2"), CheckBox).Checked = False
@@ -451,13 +460,13 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
 
                 For i = 0 To datagrid1.Items.Count - 1
-                    If GetDst.Tables(0).Rows(i)("BRDID") = GetDs1.Tables(0).Rows(i)("BRDID") Then
+                    If GetDst.Tables(0).Rows(i + datagrid1.CurrentPageIndex * datagrid1.PageSize)("BRDID") = GetDs1.Tables(0).Rows(i + datagrid1.CurrentPageIndex * datagrid1.PageSize)("BRDID") Then
                         CType(datagrid1.Items(i).Cells(1).FindControl("Dropdownlist2"), DropDownList).Enabled = False
                         CType(datagrid1.Items(i).Cells(1).FindControl("Dropdownlist2"), DropDownList).Attributes.Add("class", "Label")
                         CType(datagrid1.Items(i).Cells(3).FindControl("Textbox1"), TextBox).ReadOnly = True
                         datagrid1.Items(i).Cells(4).Enabled = False
 
-                        If GetDst.Tables(0).Rows(i)("WaiveOthBnkChrg") = "Y" Then
+                        If GetDst.Tables(0).Rows(i + datagrid1.CurrentPageIndex * datagrid1.PageSize)("WaiveOthBnkChrg") = "Y" Then
                             CType(datagrid1.Items(i).Cells(10).FindControl("CheckBox2"), CheckBox).Checked = True
                         Else
                             CType(datagrid1.Items(i).Cells(10).FindControl("CheckBox2"), CheckBox).Checked = False
@@ -479,7 +488,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 If btnHidden.Value <> "" Then
                     ds5 = objTdll.FnXMLToDS(btnHidden.Value(), "")
                     datagrid1.CurrentPageIndex = 0
-                    If Textbox2.Text <> "" Then
+                    If IsNumeric(Textbox2.Text) Then
                         If Textbox2.Text > 0 Then
                             datagrid1.PageSize = Textbox2.Text
                         End If
@@ -540,7 +549,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 If btnHidden.Value <> "" Then
                     ds5 = objTdll.FnXMLToDS(btnHidden.Value(), "")
-                    If Textbox3.Text <> "" Then
+                    If IsNumeric(Textbox3.Text) Then
                         If datagrid1.PageCount > Textbox3.Text Then
                             If Textbox3.Text >= 0 Then
                                 datagrid1.CurrentPageIndex = Textbox3.Text
