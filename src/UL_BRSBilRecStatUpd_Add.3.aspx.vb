@@ -175,15 +175,15 @@ Partial Class UL_BRSBilRecStatUpd_Add
 
             dsGetMnu = New DataSet
             dsGetMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If (dsGetMnu.Tables.Count > 0) Then
+            If (dsGetMnu.Tables.Count > 0) AndAlso dsGetMnu.Tables(0).Rows.Count > 0 Then
                 drGetMnu = dsGetMnu.Tables(0).Rows(0)
                 StrOutput = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drGetMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("AccessRights").Trim, "String")
-                StrLnkStr = FnChkDBNull(drGetMnu("link").Trim, "String")
-                StrMnusTyp = FnChkDBNull(drGetMnu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drGetMnu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("AccessRights"), "String").Trim
+                StrLnkStr = FnChkDBNull(drGetMnu("link"), "String").Trim
+                StrMnusTyp = FnChkDBNull(drGetMnu("MnuType"), "String").Trim
                 If StrMnusTyp = "M" Then
                     StrUpCode = StrLnkStr
                 Else
@@ -214,15 +214,15 @@ Partial Class UL_BRSBilRecStatUpd_Add
         Try
             dsGetMnu = New DataSet
             dsGetMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If (dsGetMnu.Tables.Count > 0) Then
+            If (dsGetMnu.Tables.Count > 0) AndAlso dsGetMnu.Tables(0).Rows.Count > 0 Then
                 drGetMnu = dsGetMnu.Tables(0).Rows(0)
                 strOutput = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drGetMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("AccessRights").Trim, "String")
-                StrLnkStr = FnChkDBNull(drGetMnu("link").Trim, "String")
-                StrMnusTyp = FnChkDBNull(drGetMnu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drGetMnu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value + FnChkDBNull(drGetMnu("AccessRights"), "String").Trim
+                StrLnkStr = FnChkDBNull(drGetMnu("link"), "String").Trim
+                StrMnusTyp = FnChkDBNull(drGetMnu("MnuType"), "String").Trim
                 If StrMnusTyp = "M" Then
                     StrUpCode = StrLnkStr
                 Else
