@@ -352,6 +352,8 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim strXPath As String
             Dim strModulePath As String
 
+            strModulePath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+
             For i = 0 To DView.Count - 1
 
                 ' Mid starts one character past the module path length, which drops the path and
@@ -511,7 +513,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             LTXTBRSPrdId.Text = FnAsgnCaptn(xmlDoc, "BRS ProductID", "BRSPrdId", objTdll.FNReadResource(strModule & "_BRSPrdId", strlang, "CAPTION"))
             LTXTBRSAcctID.Text = FnAsgnCaptn(xmlDoc, "BRS Account ID", "BRSAcctID", objTdll.FNReadResource(strModule & "_BRSAcctID", strlang, "CAPTION"))
             LTTDUptoDate_TEXT.Text = FnAsgnCaptn(xmlDoc, "UptoDate", "UptoDate", objTdll.FNReadResource(strModule & "_UptoDate", strlang, "CAPTION"))
-            LTTDValueDate_TEXT.Text = FnAsgnCaptn(xmlDoc, "ValueDate", "ValueDate", objTdll.FNReadResource(strModule & "_UptoDate", strlang, "CAPTION"))
+            LTTDValueDate_TEXT.Text = FnAsgnCaptn(xmlDoc, "ValueDate", "ValueDate", objTdll.FNReadResource(strModule & "_ValueDate", strlang, "CAPTION"))
             LTXTSelect.Text = FnAsgnCaptn(xmlDoc, "Select Records", "Select ", objTdll.FNReadResource(strModule & "_Select ", strlang, "CAPTION"))
             LCBOInstrStat.Text = FnAsgnCaptn(xmlDoc, "Instrument Status", "InstrStat", objTdll.FNReadResource(strModule & "_InstrStat", strlang, "CAPTION"))
             LTTDInstrStatDt_TEXT.Text = FnAsgnCaptn(xmlDoc, "Instrument status Date", "InstrStatDt", objTdll.FNReadResource(strModule & "_InstrStatDt", strlang, "CAPTION"))
