@@ -179,7 +179,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
         Dim XNode As XmlNode
         Try
             Dim XDoc As New XmlDocument
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             XNode = XDoc.SelectSingleNode("ERRMSG")
             XNodes = XNode.SelectNodes(MsgType) 'To Check Is there any Process Element ie; Success Message
             Dim XNodCnt As Integer = XNodes.Count
