@@ -384,7 +384,9 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 End If
                 Dt = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")).Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -412,7 +414,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                         TTDValueDate.Text = StrKeyResults(7).ToString()
                 End Select
             Next
-            If StrKeyResults.Length > 1 Then
+            If StrKeyResults.Length > 2 Then
                 StrKeyValue = StrKeyResults(2)
                 Select Case StrKeyValue
                     ' Mode "C" is kept in ToolTxt as "C", but the toolbar is driven as "M".
@@ -428,7 +430,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' A one-element string sets ToolTxt to "Z" without calling FnToolbarActions.
+                ' A string without slot 2 sets ToolTxt to "Z" without calling FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
         Catch
