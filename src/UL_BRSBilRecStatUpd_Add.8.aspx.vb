@@ -438,6 +438,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
 
         Try
             DTXTBrID.Text = ""
+            CType(TXTBrID, TextBox).Text = ""
             DTXTBRSPrdId.Text = ""
             CType(TXTBRSPrdId, TextBox).Text = ""
             DTXTBRSAcctID.Text = ""
