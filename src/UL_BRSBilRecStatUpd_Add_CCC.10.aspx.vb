@@ -69,7 +69,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                             Else
                                 dsgrid3.Tables("Table").Rows(intj).Item("WaiveOthBnkChrg") = "N"
                             End If
-                            dsgrid3.Tables("Table").Rows(intj).Item("NetTransAmt") = dsgrid3.Tables("Table").Rows(intj).Item("InstrRealzAmt") - dsgrid3.Tables("Table").Rows(intj).Item("CommAmt")
+                            If dsgrid3.Tables("Table").Rows(intj).Item("CommAmt") = "" Then
+                                dsgrid3.Tables("Table").Rows(intj).Item("NetTransAmt") = dsgrid3.Tables("Table").Rows(intj).Item("InstrRealzAmt")
+                            Else
+                                dsgrid3.Tables("Table").Rows(intj).Item("NetTransAmt") = dsgrid3.Tables("Table").Rows(intj).Item("InstrRealzAmt") - dsgrid3.Tables("Table").Rows(intj).Item("CommAmt")
+                            End If
 
                         End If
                     Next
@@ -103,7 +107,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                                     drRow1 = dsgrid36.Tables("ITEMDET").NewRow()
                                     dsgrid36.Tables("ITEMDET").Rows.Add(drRow1)
                                     For intj = 0 To dv1.Table.Columns.Count - 1
-                                        Me.FnAssignToDS1(dsgrid36, dv1.Table.Columns(intj).ColumnName, dv1.Table.DefaultView(inti)(intj), inti)
+                                        Me.FnAssignToDS1(dsgrid36, dv1.Table.Columns(intj).ColumnName, dv1.Table.DefaultView(inti)(intj).ToString(), inti)
                                     Next intj
                                 Next inti
                                 ItemStrXml2 += objthedll.FnXMLInAttrFrmt(dsgrid36)
@@ -245,7 +249,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                             End If
                             dsgrid10.Tables("Table").Rows(intj).Item("CommAmt") = CType(datagrid1.Items(intk).Cells(9).FindControl("Textbox1"), TextBox).Text
                             dsgrid10.Tables("Table").Rows(intj).Item("BankCharges") = CType(datagrid1.Items(intk).Cells(10).FindControl("Textbox12"), TextBox).Text
-                            dsgrid10.Tables("Table").Rows(intj).Item("NetTransAmt") = dsgrid10.Tables("Table").Rows(intj).Item("InstrAmt") - dsgrid10.Tables("Table").Rows(intj).Item("CommAmt")
+                            If dsgrid10.Tables("Table").Rows(intj).Item("CommAmt") = "" Then
+                                dsgrid10.Tables("Table").Rows(intj).Item("NetTransAmt") = dsgrid10.Tables("Table").Rows(intj).Item("InstrAmt")
+                            Else
+                                dsgrid10.Tables("Table").Rows(intj).Item("NetTransAmt") = dsgrid10.Tables("Table").Rows(intj).Item("InstrAmt") - dsgrid10.Tables("Table").Rows(intj).Item("CommAmt")
+                            End If
                         End If
 
                     Next
@@ -277,7 +285,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         CType(datagrid1.Items(intk).Cells(1).FindControl("Dropdownlist2"), DropDownList).Attributes.Add("class", "Label")
                         CType(datagrid1.Items(intk).Cells(3).FindControl("Textbox1"), TextBox).ReadOnly = True
                         CType(datagrid1.Items(intk).Cells(4), TableCell).Enabled = False
-                        If dsgrid3.Tables(0).Rows(intk).Item("WaiveOthBnkChrg") = "Y" Then
+                        If dsgrid3.Tables(0).Rows(datagrid1.CurrentPageIndex * datagrid1.PageSize + intk).Item("WaiveOthBnkChrg") = "Y" Then
                             CType(datagrid1.Items(intk).Cells(5).FindControl("CheckBox2"), CheckBox).Checked = True
                         Else
                             CType(datagrid1.Items(intk).Cells(5).FindControl("CheckBox2"), CheckBox).Checked = False
@@ -306,7 +314,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         CType(datagrid1.Items(intk).Cells(1).FindControl("Dropdownlist2"), DropDownList).Attributes.Add("class", "Label")
                         CType(datagrid1.Items(intk).Cells(3).FindControl("Textbox1"), TextBox).ReadOnly = True
                         CType(datagrid1.Items(intk).Cells(4), TableCell).Enabled = False
-                        If dsgrid3.Tables(0).Rows(intk).Item("WaiveOthBnkChrg") = "Y" Then
+                        If dsgrid3.Tables(0).Rows(datagrid1.CurrentPageIndex * datagrid1.PageSize + intk).Item("WaiveOthBnkChrg") = "Y" Then
                             CType(datagrid1.Items(intk).Cells(10).FindControl("CheckBox2"), CheckBox).Checked = True
                         Else
                             CType(datagrid1.Items(intk).Cells(10).FindControl("CheckBox2"), CheckBox).Checked = False
@@ -325,7 +333,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 If (btnHidden.Value <> "") Then
                     dsgrid2 = objTdll.FnXMLToDS(btnHidden.Value, "")
                     datagrid1.CurrentPageIndex = 0
-                    If (Textbox2.Text <> "") Then
+                    If (Textbox2.Text <> "") AndAlso IsNumeric(Textbox2.Text) Then
                         If CType(Textbox2.Text, Double) > 0 Then
                             datagrid1.PageSize = Textbox2.Text
                         End If
@@ -379,7 +387,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             If (ToolTxt.Value = "M") Then
                 If (btnHidden.Value <> "") Then
                     dsgrid2 = objTdll.FnXMLToDS(btnHidden.Value, "")
-                    If (Textbox3.Text <> "") Then
+                    If IsNumeric(Textbox3.Text) Then
                         If (datagrid1.PageCount > CType(Textbox3.Text, Double)) Then
                             If (CType(Textbox3.Text, Double) >= 0) Then
                                 datagrid1.CurrentPageIndex = Textbox3.Text
