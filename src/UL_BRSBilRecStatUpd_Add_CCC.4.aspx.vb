@@ -270,22 +270,22 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
             'menu id and screen id are taken from the page's hidden field, not from the session
             dsup = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsup.Tables.Count > 0 Then
+            If dsup.Tables.Count > 0 AndAlso dsup.Tables(0).Rows.Count > 0 Then
                 dr = dsup.Tables(0).Rows(0)
 
                 strTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
 
                 strhdnValue = HdnPageQryStrVal
-                strhdnValue.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
+                strhdnValue.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
                 strhdnValue = HdnPageQryStrVal
-                strhdnValue.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
+                strhdnValue.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
                 strhdnValue = HdnPageQryStrVal
-                strhdnValue.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
+                strhdnValue.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
 
-                strLink = FnChkDBNull(dr("link").Trim, "String")
+                strLink = FnChkDBNull(dr("link"), "String").Trim
 
-                strMenuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                strMenuType = FnChkDBNull(dr("MnuType"), "String").Trim
 
                 If strMenuType = "M" Then
                     strFullLink = strLink
@@ -316,21 +316,21 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             Dim strhdnValue As System.Web.UI.HtmlControls.HtmlInputHidden
 
             dsup = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsup.Tables.Count > 0 Then
+            If dsup.Tables.Count > 0 AndAlso dsup.Tables(0).Rows.Count > 0 Then
                 dr = dsup.Tables(0).Rows(0)
 
                 strTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
 
                 strhdnValue = HdnPageQryStrVal
-                strhdnValue.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
+                strhdnValue.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
                 strhdnValue = HdnPageQryStrVal
-                strhdnValue.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
+                strhdnValue.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
                 strhdnValue = HdnPageQryStrVal
-                strhdnValue.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
+                strhdnValue.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
 
-                strLink = FnChkDBNull(dr("link").Trim, "String")
-                strMenuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                strLink = FnChkDBNull(dr("link"), "String").Trim
+                strMenuType = FnChkDBNull(dr("MnuType"), "String").Trim
 
                 If strMenuType = "M" Then
                     strFullLink = strLink
