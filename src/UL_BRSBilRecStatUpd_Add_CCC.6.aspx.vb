@@ -85,7 +85,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             ''''''''''''''
             LTTDValueDate_TEXT.Text = FnAsgnCaptn(xmlDoc, "ValueDate", _
                                                 "ValueDate", _
-                                                objTdll.FNReadResource(strPgId & "_UptoDate", strlang, "CAPTION"))
+                                                objTdll.FNReadResource(strPgId & "_ValueDate", strlang, "CAPTION"))
 
             ''''''''''''''
             '  Select       
