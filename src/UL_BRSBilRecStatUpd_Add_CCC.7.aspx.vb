@@ -170,7 +170,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
         Try
             Dim XDoc As New XmlDocument
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             Dim ParentNode As XmlNode = XDoc.SelectSingleNode("ERRMSG")
             Dim Nodes As XmlNodeList = ParentNode.SelectNodes(MsgType)
             Dim count As Integer = Nodes.Count
@@ -238,7 +238,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Call FnRetriveFromDs()
                 Exit Function
             Else
-                Dim StrRsMsg As String = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" + StrRsDefault + "', 'Alert',true,'" + StrRsFocus + "','" + StrRsBtn + "','" + StrRsCnfMsg + "');"
+                Dim StrRsMsg As String = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" + StrRsDefault + "', 'Alert',true,'" + StrRsFocus + "','" + StrRsBtn + "','" + StrRsCnfMsg + "');"
                 Dim StrScrType As String
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                     If ViewState("ScrType") <> Nothing Then
