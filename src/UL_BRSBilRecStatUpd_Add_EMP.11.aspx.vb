@@ -31,7 +31,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                             Else
                                 dsmapdetail.Tables("Table").Rows(introw).Item("WaiveOthBnkChrg") = "N"
                             End If
-                            dsmapdetail.Tables("Table").Rows(introw).Item("NetTransAmt") = dsmapdetail.Tables("Table").Rows(introw).Item("InstrRealzAmt") - dsmapdetail.Tables("Table").Rows(introw).Item("CommAmt")
+                            If dsmapdetail.Tables("Table").Rows(introw).Item("CommAmt") = "" Then
+                                dsmapdetail.Tables("Table").Rows(introw).Item("NetTransAmt") = dsmapdetail.Tables("Table").Rows(introw).Item("InstrRealzAmt")
+                            Else
+                                dsmapdetail.Tables("Table").Rows(introw).Item("NetTransAmt") = dsmapdetail.Tables("Table").Rows(introw).Item("InstrRealzAmt") - dsmapdetail.Tables("Table").Rows(introw).Item("CommAmt")
+                            End If
                         End If
                     Next
                 Next
@@ -62,7 +66,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                                     drActselect = dsActSelect.Tables("ITEMDET").NewRow()
                                     dsActSelect.Tables("ITEMDET").Rows.Add(drActselect)
                                     For intcolProp As Integer = 0 To dvacct.Table.Columns.Count - 1
-                                        FnAssignToDS1(dsActSelect, dvacct.Table.Columns(intcolProp).ColumnName, dvacct.Table.DefaultView(introwView).Item(intcolProp), introwView)
+                                        FnAssignToDS1(dsActSelect, dvacct.Table.Columns(intcolProp).ColumnName, dvacct.Table.DefaultView(introwView).Item(intcolProp).ToString(), introwView)
                                     Next
                                 Next
                                 strActSelect = strActSelect + objthedll.FnXMLInAttrFrmt(dsActSelect)
@@ -182,12 +186,12 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 dsgetgrid = objTdll.FnXMLToDS(btnHidden.Value, "")
                 dsMapApp = dsgetgrid
                 For introw As Integer = 0 To datagrid1.Items.Count - 1
-                    If dsgetgrid.Tables(0).Rows(introw).Item("BRDID") = dsMapApp.Tables(0).Rows(introw).Item("BRDID") Then
+                    If dsgetgrid.Tables(0).Rows(datagrid1.CurrentPageIndex * datagrid1.PageSize + introw).Item("BRDID") = dsMapApp.Tables(0).Rows(datagrid1.CurrentPageIndex * datagrid1.PageSize + introw).Item("BRDID") Then
                         CType(datagrid1.Items(introw).Cells(1).FindControl("Dropdownlist2"), DropDownList).Enabled = False
                         CType(datagrid1.Items(introw).Cells(1).FindControl("Dropdownlist2"), DropDownList).Attributes.Add("class", "Label")
                         CType(datagrid1.Items(introw).Cells(3).FindControl("Textbox1"), TextBox).ReadOnly = True
                         datagrid1.Items(introw).Cells(4).Enabled = False
-                        If (dsgetgrid.Tables(0).Rows(introw).Item("WaiveOthBnkChrg") = "Y") Then
+                        If (dsgetgrid.Tables(0).Rows(datagrid1.CurrentPageIndex * datagrid1.PageSize + introw).Item("WaiveOthBnkChrg") = "Y") Then
                             CType(datagrid1.Items(introw).Cells(5).FindControl("CheckBox2"), CheckBox).Checked = True
                         Else
                             CType(datagrid1.Items(introw).Cells(5).FindControl("CheckBox2"), CheckBox).Checked = False
@@ -231,7 +235,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 If Not btnHidden.Value = "" Then
                     Dim ds As DataSet = objTdll.FnXMLToDS(btnHidden.Value, "")
                     datagrid1.CurrentPageIndex = 0
-                    If Not Textbox2.Text = "" Then
+                    If Not Textbox2.Text = "" AndAlso IsNumeric(Textbox2.Text) Then
                         If Textbox2.Text > 0 Then
                             datagrid1.PageSize = Textbox2.Text
                         End If
@@ -283,7 +287,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             If ToolTxt.Value = "M" Then
                 If Not btnHidden.Value = "" Then
                     Dim ds As DataSet = objTdll.FnXMLToDS(btnHidden.Value, "")
-                    If Not Textbox3.Text = "" Then
+                    If IsNumeric(Textbox3.Text) Then
                         If datagrid1.PageCount > Textbox3.Text Then
                             If Textbox3.Text >= 0 Then
                                 datagrid1.CurrentPageIndex = Textbox3.Text
