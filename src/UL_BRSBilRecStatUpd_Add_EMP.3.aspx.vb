@@ -242,16 +242,16 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             Dim Dsup As New DataSet
             Dsup = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
             Dim UpHref, ReqdLink, StrFrmHDNValue, StrMnuType, strjs As String
-            If Dsup.Tables.Count > 0 Then
+            If Dsup.Tables.Count > 0 AndAlso Dsup.Tables(0).Rows.Count > 0 Then
                 Dim UpDr As DataRow = Dsup.Tables(0).Rows(0)
                 StrFrmHDNValue = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(UpDr.Item("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(UpDr.Item("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("AccessRights"), "String").Trim()
 
-                UpHref = FnChkDBNull(UpDr.Item("link").Trim(), "String")
-                StrMnuType = FnChkDBNull(UpDr.Item("MnuType").Trim(), "String")
+                UpHref = FnChkDBNull(UpDr.Item("link"), "String").Trim()
+                StrMnuType = FnChkDBNull(UpDr.Item("MnuType"), "String").Trim()
 
                 If StrMnuType = "M" Then
                     ReqdLink = UpHref
@@ -275,16 +275,16 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             Dim Dsup As New DataSet
             Dsup = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
             Dim UpHref, ReqdLink, StrFrmHDNValue, StrMnuType, strjs As String
-            If Dsup.Tables.Count > 0 Then
+            If Dsup.Tables.Count > 0 AndAlso Dsup.Tables(0).Rows.Count > 0 Then
                 Dim UpDr As DataRow = Dsup.Tables(0).Rows(0)
                 StrFrmHDNValue = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(UpDr.Item("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(UpDr.Item("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(UpDr.Item("AccessRights"), "String").Trim()
 
-                UpHref = FnChkDBNull(UpDr.Item("link").Trim(), "String")
-                StrMnuType = FnChkDBNull(UpDr.Item("MnuType").Trim(), "String")
+                UpHref = FnChkDBNull(UpDr.Item("link"), "String").Trim()
+                StrMnuType = FnChkDBNull(UpDr.Item("MnuType"), "String").Trim()
 
                 If StrMnuType = "M" Then
                     ReqdLink = UpHref
