@@ -732,7 +732,7 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
 
-        Dim StrDetail As String
+        Dim StrDetail As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
         Try
             Dim XNodeList As XmlNodeList, XNode As XmlNode
