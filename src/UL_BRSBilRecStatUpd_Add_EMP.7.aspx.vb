@@ -194,7 +194,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             Dim XDoc As New XmlDocument
             Dim MsgTypeXEle As XmlNode
             Dim MsgTypeCnt As Integer
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             MsgTypeXEle = XDoc.SelectSingleNode("ERRMSG")
             MsgTypeCnt = MsgTypeXEle.SelectNodes(MsgType).Count
             If MsgTypeCnt > 0 Then Return True
@@ -280,7 +280,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 Exit Function
             End If
 
-            RegScrStr = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & strBtnType & "', 'Alert',true,'" & strDefFocus & "','" & strDefEvent & "','" & strMsgBtnCrit & "');"
+            RegScrStr = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(strBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(strDefFocus) & "','" & HttpUtility.JavaScriptStringEncode(strDefEvent) & "','" & HttpUtility.JavaScriptStringEncode(strMsgBtnCrit) & "');"
             ' After a toolbar action that returned process messages, the client-side handler runs
             ' with the screen type.
             If (AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process"))) Then
