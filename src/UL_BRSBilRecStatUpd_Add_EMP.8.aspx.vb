@@ -372,7 +372,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 End If
                 tblCtrlHd = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(StrCtrlValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrCtrlValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrCtrlValue, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -404,7 +404,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         TTDValuedt.Text = StrValue(7).ToString()
                 End Select
             Next
-            If StrValue.Length > 1 Then
+            If StrValue.Length > 2 Then
                 ' Position 2 is the action. "C" is shown in ToolTxt as "C", but the toolbar is
                 ' driven as "M". An empty action becomes "Z". Any other action is used as it
                 ' stands.
@@ -420,7 +420,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single field there is no action position, so "Z" is set but
+                ' With fewer than three fields there is no action position, so "Z" is set but
                 ' FnToolbarActions is not called.
                 ToolTxt.Value = "Z"
             End If
