@@ -308,16 +308,16 @@ Partial Public Class UL_BRSBilRecStatUpd_View
         Try
             Dim dsUpMenuDet As New DataSet
             dsUpMenuDet = ObjOmMgr.FnGetUpMenuDetl(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Date.Now.TimeOfDay.ToString, Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsUpMenuDet.Tables.Count > 0 Then
+            If dsUpMenuDet.Tables.Count > 0 AndAlso dsUpMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim drUpMenuDet As DataRow
                 drUpMenuDet = dsUpMenuDet.Tables(0).Rows(0)
                 Dim sTmpHdnPageQryStrVal As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = Me.FnChkDBNull(drUpMenuDet("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenuDet("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenuDet("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += Me.FnChkDBNull(drUpMenuDet("AccessRights").Trim, "String")
-                Dim StrMnuLink As String = Me.FnChkDBNull(drUpMenuDet("link").Trim(), "String")
-                Dim StrMnuType As String = Me.FnChkDBNull(drUpMenuDet("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = Me.FnChkDBNull(drUpMenuDet("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenuDet("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenuDet("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += Me.FnChkDBNull(drUpMenuDet("AccessRights"), "String").Trim
+                Dim StrMnuLink As String = Me.FnChkDBNull(drUpMenuDet("link"), "String").Trim()
+                Dim StrMnuType As String = Me.FnChkDBNull(drUpMenuDet("MnuType"), "String").Trim()
                 Dim StrFileUrl As String
                 If StrMnuType = "M" Then
                     StrFileUrl = StrMnuLink
