@@ -13,7 +13,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strMnuType As String
             Dim StrHdnQryType As String
             dsMenuDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenuDet.Tables.Count > 0 Then
+            If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim DRow As DataRow
                 ' Assumes the first table has at least one row; Rows(0) throws on an empty table.
                 DRow = dsMenuDet.Tables(0).Rows(0)
@@ -23,12 +23,12 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                 StrHdnQryType = HdnPageQryStrVal.Value
                 ' Field order is MId|ScrId|MenuPath|AccessRights, matching positions 1 to 4 used
                 ' across this page, e.g. "M1|S1|Path|RW" gives "S1" at position 2.
-                HdnPageQryStrVal.Value = FnChkDBNull(DRow("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DRow("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DRow("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DRow("AccessRights").Trim, "String")
-                strMnuLnk = FnChkDBNull(DRow("link").Trim, "String")
-                strMnuType = FnChkDBNull(DRow("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DRow("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DRow("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DRow("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DRow("AccessRights"), "String").Trim
+                strMnuLnk = FnChkDBNull(DRow("link"), "String").Trim
+                strMnuType = FnChkDBNull(DRow("MnuType"), "String").Trim
                 ' Menu type "M" links are used as is; every other type gets the ACR, MID, SCR and
                 ' MPT query values appended.
                 If strMnuType = "M" Then
@@ -616,7 +616,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strXpth As String
             Dim NLXMLDesc As XmlNodeList
             Dim xmlNode As XmlNode
-            Dim strTblGrdPrefix As String
+            Dim strTblGrdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For intCnt = 0 To DView.Count - 1
                 strXpth = "DETAIL/Table[PageCtlName='" & Mid(DView(intCnt).Item("Name"), strTblGrdPrefix.Length + 2) & "']/PageCtlName"
                 xmlNode = xmlDoc.SelectSingleNode(strXpth)
