@@ -153,7 +153,7 @@ Partial Class UL_BRSBilRecStatUpd_View
         Try
             Dim XDoc As New XmlDocument
             XDoc.XmlResolver = Nothing
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             Dim xNode As XmlNode
             Dim xCount As Integer
             xNode = XDoc.SelectSingleNode("ERRMSG")
@@ -220,7 +220,7 @@ Partial Class UL_BRSBilRecStatUpd_View
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs()
             Else
-                Dim StrScript As String = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & strRes & "');"
+                Dim StrScript As String = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(StrDefFocus) & "','" & HttpUtility.JavaScriptStringEncode(StrDefEvent) & "','" & HttpUtility.JavaScriptStringEncode(strRes) & "');"
                 If (AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process"))) Then
                     If Not Me.ViewState("ScrType") = Nothing Then
                         StrScrTyp = Me.ViewState("ScrType")
