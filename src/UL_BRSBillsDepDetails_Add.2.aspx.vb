@@ -260,15 +260,15 @@ Partial Public Class UL_BRSBillsDepDetails_Add
             dsBtnUp = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, _
                                               FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
 
-            If dsBtnUp.Tables.Count > 0 Then
+            If dsBtnUp.Tables.Count > 0 AndAlso dsBtnUp.Tables(0).Rows.Count > 0 Then
                 dtRow = dsBtnUp.Tables(0).Rows(0)
                 strTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtRow.Item("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("AccessRights").Trim(), "String")
-                StrParLnk = FnChkDBNull(dtRow.Item("link").Trim(), "String")
-                StrMnuType = FnChkDBNull(dtRow.Item("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtRow.Item("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("AccessRights"), "String").Trim()
+                StrParLnk = FnChkDBNull(dtRow.Item("link"), "String").Trim()
+                StrMnuType = FnChkDBNull(dtRow.Item("MnuType"), "String").Trim()
                 If StrMnuType = "M" Then
                     StrRtnLnk = StrParLnk
                 Else
@@ -294,15 +294,15 @@ Partial Public Class UL_BRSBillsDepDetails_Add
             dsBtnUp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, _
                                               FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
 
-            If dsBtnUp.Tables.Count > 0 Then
+            If dsBtnUp.Tables.Count > 0 AndAlso dsBtnUp.Tables(0).Rows.Count > 0 Then
                 dtRow = dsBtnUp.Tables(0).Rows(0)
                 strTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtRow.Item("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("AccessRights").Trim(), "String")
-                StrParLnk = FnChkDBNull(dtRow.Item("link").Trim(), "String")
-                StrMnuType = FnChkDBNull(dtRow.Item("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtRow.Item("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtRow.Item("AccessRights"), "String").Trim()
+                StrParLnk = FnChkDBNull(dtRow.Item("link"), "String").Trim()
+                StrMnuType = FnChkDBNull(dtRow.Item("MnuType"), "String").Trim()
                 If StrMnuType = "M" Then
                     StrRtnLnk = StrParLnk
                 Else
