@@ -273,7 +273,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
 
                     datagrid1.CurrentPageIndex = 0
 
-                    If Not TextBox1.Text = "" Then
+                    If IsNumeric(TextBox1.Text) Then
                         If TextBox1.Text > 0 Then
 
                             datagrid1.PageSize = TextBox1.Text
@@ -305,7 +305,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                 If Not btnHidden.Value = "" Then
                     xmldata = objTdll.FnXMLToDS(btnHidden.Value, "")
 
-                    If Not TextBox2.Text = "" Then
+                    If IsNumeric(TextBox2.Text) Then
                         If datagrid1.PageCount > TextBox2.Text Then
 
 
