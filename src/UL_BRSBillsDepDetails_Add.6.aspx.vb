@@ -297,16 +297,16 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
             Dim temp As String
 
             ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 curRow = ds.Tables(0).Rows(0)
                 temp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(curRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(curRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(curRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(curRow("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(curRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(curRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(curRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(curRow("AccessRights"), "String").Trim()
 
-                sRecLink = FnChkDBNull(curRow("link").Trim(), "String")
-                MnuCode = FnChkDBNull(curRow("MnuType").Trim(), "String")
+                sRecLink = FnChkDBNull(curRow("link"), "String").Trim()
+                MnuCode = FnChkDBNull(curRow("MnuType"), "String").Trim()
                 If MnuCode = "M" Then
                     sDispLink = sRecLink
                 Else
@@ -336,15 +336,15 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
             Dim temp As String
 
             ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 curRow = ds.Tables(0).Rows(0)
                 temp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(curRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(curRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(curRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(curRow("AccessRights").Trim(), "String")
-                sRecLink = FnChkDBNull(curRow("link").Trim(), "String")
-                MnuCode = FnChkDBNull(curRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(curRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(curRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(curRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(curRow("AccessRights"), "String").Trim()
+                sRecLink = FnChkDBNull(curRow("link"), "String").Trim()
+                MnuCode = FnChkDBNull(curRow("MnuType"), "String").Trim()
                 If MnuCode = "M" Then
                     sDispLink = sRecLink
                 Else
