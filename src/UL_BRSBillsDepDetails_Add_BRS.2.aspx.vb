@@ -428,7 +428,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     'Replace caption from the collection
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim strPgeCtlName As String
+        Dim strPgeCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim Ictr As Integer
             Dim xmlNDPageCtl As System.Xml.XmlNode
