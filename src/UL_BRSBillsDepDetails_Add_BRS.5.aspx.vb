@@ -396,7 +396,8 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                 dtTemp = Nothing
             End If
 
-            ctrlName.Items.FindByValue(FnChkDBNull(StrDefVal, "String")).Selected = True
+            Dim ItmDef As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(StrDefVal, "String"))
+            If ItmDef IsNot Nothing Then ItmDef.Selected = True
         Catch
             Throw
         End Try
@@ -422,7 +423,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                     Case 7 : TXTToBrID.Text = StrArrKeyVal(7).ToString
                 End Select
             Next
-            If StrArrKeyVal.Length > 1 Then
+            If StrArrKeyVal.Length > 2 Then
                 Struserval = StrArrKeyVal(2)
                 Select Case Struserval
                     ' "C" keeps "C" in ToolTxt but runs the toolbar as "M".
@@ -437,7 +438,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With no separator in the key string, the mode becomes "Z" and no toolbar action
+                ' With fewer than two separators in the key string, the mode becomes "Z" and no toolbar action
                 ' is run.
                 ToolTxt.Value = "Z"
             End If
