@@ -378,9 +378,10 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
     Private Sub btnGHUHidden_ServerClick(sender As Object, e As EventArgs) Handles btnGHUHidden.ServerClick
         Try
-            ' HdnErrMsgvalue is set to "-1" before it is tested.
+            ' HdnErrMsgvalue is reset to "-1" after its posted value is read.
+            Dim strErrMsgVal As String = HdnErrMsgvalue.Value
             HdnErrMsgvalue.Value = "-1"
-            If HdnErrMsgvalue.Value = "1" Then
+            If strErrMsgVal = "1" Then
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
                 Call FnChangeToPreTBAction()
