@@ -263,7 +263,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             Else
 
                 If TXTFrmBrID.Enabled = True Then
-                    SetFocus("TXFrmTBrID")
+                    SetFocus("TXTFrmBrID")
                 End If
 
 
@@ -614,9 +614,9 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                     ' Reset to the first page, since a new page size can leave the old index past
                     ' the last page.
                     datagrid1.CurrentPageIndex = 0
-                    If TextBox1.Text <> "" Then
-                        ' Only a positive size is applied; an empty box or zero keeps the current
-                        ' size, and text that is not a number throws when compared.
+                    If IsNumeric(TextBox1.Text) Then
+                        ' Only a positive size is applied; an empty box, text that is not a number or
+                        ' zero keeps the current size.
                         If TextBox1.Text > 0 Then datagrid1.PageSize = CInt(TextBox1.Text)
                     End If
                     TextBox1.Text = ""
@@ -639,7 +639,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
                 If btnHidden.Value <> "" Then
                     dsFirst = objTdll.FnXMLToDS((Me.btnHidden.Value), "")
-                    If TextBox2.Text <> "" Then
+                    If IsNumeric(TextBox2.Text) Then
                         ' PageCount here is still the one from the earlier bind, read before
                         ' rebinding. The box holds a zero-based page index, so with 5 pages only 0
                         ' to 4 are taken, and anything else leaves the current page as it is.
