@@ -132,15 +132,15 @@ Partial Public Class UL_BRSPosting_Add
             Dim DsMenu As New DataSet
             Dim strLnk, strUpAcr, StrMnuRt, strScript, StrRtQry As String
             DsMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If DsMenu.Tables.Count > 0 Then
+            If DsMenu.Tables.Count > 0 AndAlso DsMenu.Tables(0).Rows.Count > 0 Then
                 Dim drLnk As DataRow = DsMenu.Tables(0).Rows(0)
                 StrRtQry = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drLnk("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("AccessRights").Trim, "String")
-                strLnk = FnChkDBNull(drLnk("link").Trim, "String")
-                StrMnuRt = FnChkDBNull(drLnk("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drLnk("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("AccessRights"), "String").Trim
+                strLnk = FnChkDBNull(drLnk("link"), "String").Trim
+                StrMnuRt = FnChkDBNull(drLnk("MnuType"), "String").Trim
                 If StrMnuRt = "M" Then
                     strUpAcr = strLnk
                 Else
@@ -162,15 +162,15 @@ Partial Public Class UL_BRSPosting_Add
             Dim DsMenu As New DataSet
             Dim strLnk, strUpAcr, StrMnuRt, strScript, StrRtQry As String
             DsMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If DsMenu.Tables.Count > 0 Then
+            If DsMenu.Tables.Count > 0 AndAlso DsMenu.Tables(0).Rows.Count > 0 Then
                 Dim drLnk As DataRow = DsMenu.Tables(0).Rows(0)
                 StrRtQry = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drLnk("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("AccessRights").Trim, "String")
-                strLnk = FnChkDBNull(drLnk("link").Trim, "String")
-                StrMnuRt = FnChkDBNull(drLnk("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drLnk("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drLnk("AccessRights"), "String").Trim
+                strLnk = FnChkDBNull(drLnk("link"), "String").Trim
+                StrMnuRt = FnChkDBNull(drLnk("MnuType"), "String").Trim
                 If StrMnuRt = "M" Then
                     strUpAcr = strLnk
                 Else
