@@ -288,6 +288,7 @@ Partial Public Class UL_BRSPosting_Add
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Dim PGCTLNAME As String
         Try
+            PGCTLNAME = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
             Dim Btn_Indx As Integer
             Dim NODELIST As XmlNodeList
