@@ -239,7 +239,7 @@ Partial Class UL_BRSPosting_Add
             Dim XDoc As New XmlDocument
             ' No resolver, so external entities and DTDs are not fetched while loading.
             XDoc.XmlResolver = Nothing
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             Dim XNod As XmlNode = XDoc.SelectSingleNode("ERRMSG")
             Dim iCount As Integer = XNod.SelectNodes(MsgType).Count
             If iCount > 0 Then
@@ -334,7 +334,7 @@ Partial Class UL_BRSPosting_Add
             If Action = "E" And Not FnGetTagValue(StrRtnErrMsg, "MSGVALUE") <> "" Then
                 FnRetriveFromDs()
             Else
-                errXML = "<SCRIPT language='javascript'>" & "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnTyp & "', 'Alert',true,'" & StrDefFocusOn & "','" & StrDefEventTyp & "','" & StrRedirectMsg & "');"
+                errXML = "<SCRIPT language='javascript'>" & "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnTyp & "', 'Alert',true,'" & StrDefFocusOn & "','" & StrDefEventTyp & "','" & HttpUtility.JavaScriptStringEncode(StrRedirectMsg) & "');"
 
                 ' Process messages after a toolbar action call FnAfterTBaction with the screen
                 ' type. Y or N follows blnHasChildPage when ViewState holds no ScrType.
