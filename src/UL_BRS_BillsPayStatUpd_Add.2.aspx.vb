@@ -278,15 +278,15 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Try
             ds = New DataSet
             ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 objRow = ds.Tables(0).Rows(0)
                 strSaveHdnPageQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights").Trim, "String")
-                strScrAction = FnChkDBNull(objRow("link").Trim, "String")
-                strType = FnChkDBNull(objRow("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights"), "String").Trim
+                strScrAction = FnChkDBNull(objRow("link"), "String").Trim
+                strType = FnChkDBNull(objRow("MnuType"), "String").Trim
                 If strType = "M" Then
                     strReturn = strScrAction
                 Else
@@ -315,15 +315,15 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Try
             ds = New DataSet
             ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 objRow = ds.Tables(0).Rows(0)
                 strSaveHdnPageQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights").Trim, "String")
-                strScrAction = FnChkDBNull(objRow("link").Trim, "String")
-                strType = FnChkDBNull(objRow("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights"), "String").Trim
+                strScrAction = FnChkDBNull(objRow("link"), "String").Trim
+                strType = FnChkDBNull(objRow("MnuType"), "String").Trim
                 If strType = "M" Then
                     strReturn = strScrAction
                 Else
