@@ -33,7 +33,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             Me.LLBLToWhomIssued.Text = FnAsgnCaptn(xmlDoc, "ToWhomIssued", "ToWhomIssued", objTdll.FNReadResource(strCaptn + "_ToWhomIssued", strlang, "CAPTION"))
             Me.LLBLIssuedBnk.Text = FnAsgnCaptn(xmlDoc, "Issued Bank", "IssuedBnk", objTdll.FNReadResource(strCaptn + "_IssuedBnk", strlang, "CAPTION"))
             Me.LLBLIssuedBr.Text = FnAsgnCaptn(xmlDoc, "Issued Branch", "IssuedBr", objTdll.FNReadResource(strCaptn + "_IssuedBr", strlang, "CAPTION"))
-            Me.LLBLInstrDt.Text = FnAsgnCaptn(xmlDoc, "From Date", "InstrDt", objTdll.FNReadResource(strCaptn + "_InstrDt", strlang, "CAPTION"))
+            Me.LLBLInstrDt.Text = FnAsgnCaptn(xmlDoc, "InstrDt", "InstrDt", objTdll.FNReadResource(strCaptn + "_InstrDt", strlang, "CAPTION"))
             Me.LLBLInstrAmt.Text = FnAsgnCaptn(xmlDoc, "InstrAmt", "InstrAmt", objTdll.FNReadResource(strCaptn + "_InstrAmt", strlang, "CAPTION"))
             Me.LCBOInstrStat.Text = FnAsgnCaptn(xmlDoc, "InstrStat", "InstrStat", objTdll.FNReadResource(strCaptn + "_InstrStat", strlang, "CAPTION"))
             Me.LTTDInstrStatDt_TEXT.Text = FnAsgnCaptn(xmlDoc, "InstrStatDt", "InstrStatDt", objTdll.FNReadResource(strCaptn + "_InstrStatDt", strlang, "CAPTION"))
