@@ -471,7 +471,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             & "  </Table>" _
             & "  <Table>" _
             & "    <PageCtlName>" & "InstrDt" & "</PageCtlName>" _
-            & "    <PageCtlCaption>" & "From Date" & "</PageCtlCaption>" _
+            & "    <PageCtlCaption>" & "Instrument Date" & "</PageCtlCaption>" _
             & "  </Table>" _
             & "  <Table>" _
             & "    <PageCtlName>" & "InstrNo" & "</PageCtlName>" _
