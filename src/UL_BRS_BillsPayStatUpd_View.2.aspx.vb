@@ -230,15 +230,15 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Try
             dsTopMenu = New DataSet
             dsTopMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsTopMenu.Tables.Count > 0 Then
+            If dsTopMenu.Tables.Count > 0 AndAlso dsTopMenu.Tables(0).Rows.Count > 0 Then
                 With dsTopMenu.Tables(0).Rows(0)
                     StrPageHdnValueTemp = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    HrefLinkUp = FnChkDBNull(.Item("link").Trim, "String")
-                    StrScrPntMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    HrefLinkUp = FnChkDBNull(.Item("link"), "String").Trim
+                    StrScrPntMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If StrScrPntMnuType = "M" Then
                         StrLinkVal = HrefLinkUp
                     Else
@@ -263,15 +263,15 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Try
             dsTopMenu = New DataSet
             dsTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsTopMenu.Tables.Count > 0 Then
+            If dsTopMenu.Tables.Count > 0 AndAlso dsTopMenu.Tables(0).Rows.Count > 0 Then
                 With dsTopMenu.Tables(0).Rows(0)
                     StrPageHdnValueTemp = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    HrefLinkUp = FnChkDBNull(.Item("link").Trim, "String")
-                    StrScrPntMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    HrefLinkUp = FnChkDBNull(.Item("link"), "String").Trim
+                    StrScrPntMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If StrScrPntMnuType = "M" Then
                         StrLinkVal = HrefLinkUp
                     Else
