@@ -356,7 +356,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
 
                 End Select
             Next
-            If StrParam.Length > 1 Then
+            If StrParam.Length > 2 Then
                 ForProperty = StrParam(2)
                 Select Case ForProperty
                     ' Action "C" keeps "C" in ToolTxt but sets up the toolbar as "M".
@@ -375,7 +375,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
 
                 End Select
             Else
-                ' A single-part string sets "Z" without running the toolbar actions.
+                ' A string with fewer than three parts sets "Z" without running the toolbar actions.
                 ToolTxt.Value = "Z"
             End If
 
