@@ -277,17 +277,17 @@ Partial Public Class UL_BillColnEntry_Add
             Dim dsMenu As New DataSet
             Dim strUpPath, StrPath, JsString, LoadMenuTree As String
             dsMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenu.Tables.Count > 0 Then
+            If dsMenu.Tables.Count > 0 AndAlso dsMenu.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow
                 dr = dsMenu.Tables(0).Rows(0)
                 Dim HdnPgVal As String
                 HdnPgVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                StrPath = FnChkDBNull(dr("link").Trim, "String")
-                LoadMenuTree = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                StrPath = FnChkDBNull(dr("link"), "String").Trim
+                LoadMenuTree = FnChkDBNull(dr("MnuType"), "String").Trim
                 If LoadMenuTree = "M" Then
                     strUpPath = StrPath
                 Else
