@@ -26,7 +26,7 @@ Partial Public Class UL_BillColnEntry_Add
             ' The first argument joins the screen id, the user id and the time of day, so it
             ' differs on every call even for the same user and screen.
             dsMenuDetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenuDetl.Tables.Count > 0 Then
+            If dsMenuDetl.Tables.Count > 0 AndAlso dsMenuDetl.Tables(0).Rows.Count > 0 Then
                 Dim rowMenu As DataRow = dsMenuDetl.Tables(0).Rows(0)
                 Dim strPageQryStrVal As String
                 Dim strOpenLink As String
@@ -38,13 +38,13 @@ Partial Public Class UL_BillColnEntry_Add
                 strPageQryStrVal = HdnPageQryStrVal.Value
 
                 '---Changing and Adding Top Level HDN field Value
-                HdnPageQryStrVal.Value = FnChkDBNull(rowMenu.Item("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rowMenu.Item("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rowMenu.Item("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rowMenu.Item("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(rowMenu.Item("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rowMenu.Item("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rowMenu.Item("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rowMenu.Item("AccessRights"), "String").Trim()
 
-                strLink = FnChkDBNull(rowMenu.Item("link").Trim(), "String")
-                strMnuType = FnChkDBNull(rowMenu.Item("MnuType").Trim(), "String")
+                strLink = FnChkDBNull(rowMenu.Item("link"), "String").Trim()
+                strMnuType = FnChkDBNull(rowMenu.Item("MnuType"), "String").Trim()
 
                 ' A menu of type "M" opens its link as is; any other type gets ACR, MID, SCR and
                 ' MPT appended, in the same form the page itself is opened with.
@@ -667,7 +667,7 @@ Partial Public Class UL_BillColnEntry_Add
 
 #Region "Fn to Assign captions to controls based on their name"
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strParTxtBox As String
+        Dim strParTxtBox As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim intCnt As Integer
             Dim xmlNodeList As XmlNodeList
