@@ -166,7 +166,7 @@ Partial Public Class UL_BillColnEntry_Add
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
         Try
             Dim XDoc As New Xml.XmlDocument
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             Dim Node As XmlNode = XDoc.SelectSingleNode("ERRMSG")
             Dim MsgListCount As Integer = Node.SelectNodes(MsgType).Count
             If MsgListCount > 0 Then
@@ -228,7 +228,7 @@ Partial Public Class UL_BillColnEntry_Add
                 Exit Function
             End If
             Dim StrMsgFunction As String
-            StrMsgFunction = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrBtnType + "', 'Alert',true,'" + SecondBtnJs + "','" + Firstbtnjs + "','" + FirstParamJs + "');"
+            StrMsgFunction = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrBtnType + "', 'Alert',true,'" + SecondBtnJs + "','" + Firstbtnjs + "','" + HttpUtility.JavaScriptStringEncode(FirstParamJs) + "');"
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                 If Me.ViewState("ScrType") <> Nothing Then
                     StrScrType = Me.ViewState("ScrType")
