@@ -285,18 +285,18 @@ Partial Class UL_BillsPayEntry_Add
             Dim StrQryStr As String
             Dim dsMenuDet As New DataSet()
             dsMenuDet = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenuDet.Tables.Count > 0 Then
+            If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim drMenuDet As DataRow = dsMenuDet.Tables(0).Rows(0)
                 Dim strPrevPgQryStr As String
                 Dim strHdnQryStrVal As String
                 strPrevPgQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenuDet.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("AccessRights").Trim, "String")
-                strHdnQryStrVal = FnChkDBNull(drMenuDet.Item("link").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenuDet.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("AccessRights"), "String").Trim
+                strHdnQryStrVal = FnChkDBNull(drMenuDet.Item("link"), "String").Trim
                 Dim strUpMnuType As String
-                strUpMnuType = FnChkDBNull(drMenuDet.Item("MnuType").Trim, "String")
+                strUpMnuType = FnChkDBNull(drMenuDet.Item("MnuType"), "String").Trim
                 If strUpMnuType = "M" Then
                     StrQryStr = strHdnQryStrVal
                 Else
@@ -319,19 +319,19 @@ Partial Class UL_BillsPayEntry_Add
             Dim StrQryStr As String
             Dim dsMenuDet As New DataSet()
             dsMenuDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenuDet.Tables.Count > 0 Then
+            If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim drMenuDet As DataRow = dsMenuDet.Tables(0).Rows(0)
                 Dim strPrevPgQryStr As String
                 Dim strHdnQryStrVal As String
                 strPrevPgQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenuDet.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("AccessRights").Trim, "String")
-                strHdnQryStrVal = FnChkDBNull(drMenuDet.Item("link").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenuDet.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("AccessRights"), "String").Trim
+                strHdnQryStrVal = FnChkDBNull(drMenuDet.Item("link"), "String").Trim
 
                 Dim strUpMnuType As String
-                strUpMnuType = FnChkDBNull(drMenuDet.Item("MnuType").Trim, "String")
+                strUpMnuType = FnChkDBNull(drMenuDet.Item("MnuType"), "String").Trim
                 If strUpMnuType = "M" Then
                     StrQryStr = strHdnQryStrVal
                 Else
