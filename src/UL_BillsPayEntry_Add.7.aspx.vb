@@ -168,7 +168,7 @@ Partial Public Class UL_BillsPayEntry_Add
         Dim XDoc As New XmlDocument
         Dim cnt As Integer
         Try
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             XNode = XDoc.SelectSingleNode("ERRMSG")
             cnt = XNode.SelectNodes(MsgType).Count
             If cnt > 0 Then FnIsMsgTypeExist = True
@@ -239,7 +239,7 @@ Partial Public Class UL_BillsPayEntry_Add
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs()
             Else
-                StrScript = "<SCRIPT language='javascript'>" & "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & DefaultFocus & "','" & DefEvent & "','" & ChildConfirm & "');"
+                StrScript = "<SCRIPT language='javascript'>" & "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(DefaultFocus) & "','" & HttpUtility.JavaScriptStringEncode(DefEvent) & "','" & HttpUtility.JavaScriptStringEncode(ChildConfirm) & "');"
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrScrTyp = Me.ViewState("ScrType")
