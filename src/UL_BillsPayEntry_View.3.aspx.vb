@@ -303,17 +303,17 @@ Partial Class UL_BillsPayEntry_View
             Dim strLink As String, strLink2 As String, strMnuType As String, strJs As String
             Dim strOrgHdnPageQryString As String
             objDs = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If objDs.Tables.Count > 0 Then
+            If objDs.Tables.Count > 0 AndAlso objDs.Tables(0).Rows.Count > 0 Then
                 With objDs.Tables(0).Rows(0)
                     strOrgHdnPageQryString = HdnPageQryStrVal.Value
 
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim(), "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim()
 
-                    strLink2 = FnChkDBNull(.Item("link").Trim(), "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").Trim(), "String")
+                    strLink2 = FnChkDBNull(.Item("link"), "String").Trim()
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim()
 
                     If strMnuType = "M" Then
                         strLink = strLink2
@@ -343,17 +343,17 @@ Partial Class UL_BillsPayEntry_View
             Dim strLink As String, strLink2 As String, strMnuType As String, strJs As String
             Dim strOrgHdnPageQryString As String
             objDs = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If objDs.Tables.Count > 0 Then
+            If objDs.Tables.Count > 0 AndAlso objDs.Tables(0).Rows.Count > 0 Then
                 With objDs.Tables(0).Rows(0)
                     strOrgHdnPageQryString = HdnPageQryStrVal.Value
 
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim(), "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim()
 
-                    strLink2 = FnChkDBNull(.Item("link").Trim(), "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").Trim(), "String")
+                    strLink2 = FnChkDBNull(.Item("link"), "String").Trim()
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim()
 
                     If strMnuType = "M" Then
                         strLink = strLink2
