@@ -402,7 +402,7 @@ Partial Class UL_BillsPayEntry_View
             'If it is "C" then, it represents a block record.
             Dim StrActionValue As String
             Dim str2 As String
-            If strVar.Length > 1 Then
+            If strVar.Length > 2 Then
 
                 StrActionValue = strVar(2)
                 str2 = StrActionValue
