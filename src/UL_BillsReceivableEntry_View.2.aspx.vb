@@ -271,16 +271,16 @@ Partial Public Class UL_BillsReceivableEntry_View
             DsUp = New DataSet
             DsUp = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, _
                                             FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If DsUp.Tables.Count > 0 Then
+            If DsUp.Tables.Count > 0 AndAlso DsUp.Tables(0).Rows.Count > 0 Then
                 drUp = DsUp.Tables(0).Rows(0)
                 strOldQryString = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drUp.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drUp.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("AccessRights"), "String").Trim
 
-                StrBtnUpPath = FnChkDBNull(drUp.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drUp.Item("MnuType").Trim, "String")
+                StrBtnUpPath = FnChkDBNull(drUp.Item("link"), "String").Trim
+                StrMnuType = FnChkDBNull(drUp.Item("MnuType"), "String").Trim
 
                 If StrMnuType = "M" Then
                     strMnuPat = StrBtnUpPath
@@ -312,16 +312,16 @@ Partial Public Class UL_BillsReceivableEntry_View
             DsUp = New DataSet
             DsUp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, _
                                             FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If DsUp.Tables.Count > 0 Then
+            If DsUp.Tables.Count > 0 AndAlso DsUp.Tables(0).Rows.Count > 0 Then
                 drUp = DsUp.Tables(0).Rows(0)
                 strOldQryString = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drUp.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drUp.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drUp.Item("AccessRights"), "String").Trim
 
-                StrBtnUpPath = FnChkDBNull(drUp.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drUp.Item("MnuType").Trim, "String")
+                StrBtnUpPath = FnChkDBNull(drUp.Item("link"), "String").Trim
+                StrMnuType = FnChkDBNull(drUp.Item("MnuType"), "String").Trim
 
                 If StrMnuType = "M" Then
                     strMnuPat = StrBtnUpPath
