@@ -253,17 +253,17 @@ Partial Public Class UL_ECSPrcs_Add
             Dim dtblUpMenu As New System.Data.DataSet
             dtblUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
             Dim drwMenuDetl As DataRow
-            If dtblUpMenu.Tables.Count > 0 Then
+            If dtblUpMenu.Tables.Count > 0 AndAlso dtblUpMenu.Tables(0).Rows.Count > 0 Then
                 Dim StrSaveQuery As String
                 drwMenuDetl = dtblUpMenu.Tables(0).Rows(0)
                 StrSaveQuery = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drwMenuDetl("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drwMenuDetl("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("AccessRights"), "String").Trim()
 
-                Dim StrSrc As String = FnChkDBNull(drwMenuDetl("link").Trim(), "String")
-                Dim StrUpMenuType As String = FnChkDBNull(drwMenuDetl("MnuType").Trim(), "String")
+                Dim StrSrc As String = FnChkDBNull(drwMenuDetl("link"), "String").Trim()
+                Dim StrUpMenuType As String = FnChkDBNull(drwMenuDetl("MnuType"), "String").Trim()
                 Dim StrActURL As String
                 If StrUpMenuType = "M" Then
                     StrActURL = StrSrc
@@ -285,17 +285,17 @@ Partial Public Class UL_ECSPrcs_Add
             Dim dtblTopMenu As New System.Data.DataSet
             dtblTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
             Dim drwMenuDetl As DataRow
-            If dtblTopMenu.Tables.Count > 0 Then
+            If dtblTopMenu.Tables.Count > 0 AndAlso dtblTopMenu.Tables(0).Rows.Count > 0 Then
                 Dim StrSaveQuery As String
                 drwMenuDetl = dtblTopMenu.Tables(0).Rows(0)
                 StrSaveQuery = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drwMenuDetl("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drwMenuDetl("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwMenuDetl("AccessRights"), "String").Trim()
 
-                Dim StrSrc As String = FnChkDBNull(drwMenuDetl("link").Trim(), "String")
-                Dim StrTopMenuType As String = FnChkDBNull(drwMenuDetl("MnuType").Trim(), "String")
+                Dim StrSrc As String = FnChkDBNull(drwMenuDetl("link"), "String").Trim()
+                Dim StrTopMenuType As String = FnChkDBNull(drwMenuDetl("MnuType"), "String").Trim()
                 Dim StrActURL As String
                 If StrTopMenuType = "M" Then
                     StrActURL = StrSrc
