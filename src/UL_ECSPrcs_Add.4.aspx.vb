@@ -478,7 +478,7 @@ Partial Public Class UL_ECSPrcs_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPreFix As String
+        Dim strPreFix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Dim intLoop As Integer
         Dim xmnode As XmlNode
         Dim strXpath As String
@@ -618,7 +618,7 @@ Partial Public Class UL_ECSPrcs_Add
             If strLbltext = "" Then LTXTPGCaption.Text = ObjDAL.FnGetPrdName(strCapTnID) Else LTXTPGCaption.Text = strLbltext
             LTXTBrID.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID", objTdll.FNReadResource(strCapTnID & "_BrID", strlang, "CAPTION"))
             ' The value-date label reads the _UptoDate resource but matches the XML by ValueDate.
-            LTTDValueDate_TEXT.Text = FnAsgnCaptn(xmlDoc, "ValueDate", "ValueDate", objTdll.FNReadResource(strCapTnID & "_UptoDate", strlang, "CAPTION"))
+            LTTDValueDate_TEXT.Text = FnAsgnCaptn(xmlDoc, "ValueDate", "ValueDate", objTdll.FNReadResource(strCapTnID & "_ValueDate", strlang, "CAPTION"))
             LTTNTotAmt.Text = FnAsgnCaptn(xmlDoc, "Total  Amount", "TotAmt", objTdll.FNReadResource(strCapTnID & "_TotAmt", strlang, "CAPTION"))
             LTTNTotRecords.Text = FnAsgnCaptn(xmlDoc, "No of Records", "TotRecords", objTdll.FNReadResource(strCapTnID & "_TotRecords", strlang, "CAPTION"))
         Catch
