@@ -150,7 +150,7 @@ Partial Class UL_ECSPrcs_Add
         Dim IsMsgExist As Boolean = False
         Try
             xr = New XmlDocument
-            xr.LoadXml(StrXML)
+            xr.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             xrdContainerNode = xr.SelectSingleNode("ERRMSG")
             xrNodeList = xrdContainerNode.SelectNodes(MsgType)
             Count = xrNodeList.Count
@@ -206,7 +206,7 @@ Partial Class UL_ECSPrcs_Add
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs() : Exit Function
             End If
-            StrJsFnCall = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrmsgType & "', 'Alert',true,'" & StrDeffocus & "','" & StrDefEvent & "','" & StrBtntype & "');"
+            StrJsFnCall = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrmsgType & "', 'Alert',true,'" & StrDeffocus & "','" & StrDefEvent & "','" & StrBtntype & "');"
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                 If Me.ViewState("ScrType") <> Nothing Then
                     StrScrType = Me.ViewState("ScrType")
