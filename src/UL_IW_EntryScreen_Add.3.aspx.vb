@@ -146,15 +146,15 @@ Partial Public Class UL_IW_EntryScreen_Add
 
             dsUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session.Item("evUsrId")), CStr(Session.Item("evJobRole")))
 
-            If dsUpMenu.Tables.Count > 0 Then
+            If dsUpMenu.Tables.Count > 0 AndAlso dsUpMenu.Tables(0).Rows.Count > 0 Then
                 dr = dsUpMenu.Tables(0).Rows(0)
                 strPageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("AccessRights").Trim, "String")
-                strLink = FnChkDBNull(dr.Item("link").Trim, "String")
-                strMenuType = FnChkDBNull(dr.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("AccessRights"), "String").Trim
+                strLink = FnChkDBNull(dr.Item("link"), "String").Trim
+                strMenuType = FnChkDBNull(dr.Item("MnuType"), "String").Trim
                 If strMenuType = "M" Then
                     strTreeView = strLink
                 Else
@@ -182,15 +182,15 @@ Partial Public Class UL_IW_EntryScreen_Add
 
             dsUpMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session.Item("evUsrId")), CStr(Session.Item("evJobRole")))
 
-            If dsUpMenu.Tables.Count > 0 Then
+            If dsUpMenu.Tables.Count > 0 AndAlso dsUpMenu.Tables(0).Rows.Count > 0 Then
                 dr = dsUpMenu.Tables(0).Rows(0)
                 strPageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("AccessRights").Trim, "String")
-                strLink = FnChkDBNull(dr.Item("link").Trim, "String")
-                strMenuType = FnChkDBNull(dr.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr.Item("AccessRights"), "String").Trim
+                strLink = FnChkDBNull(dr.Item("link"), "String").Trim
+                strMenuType = FnChkDBNull(dr.Item("MnuType"), "String").Trim
                 If strMenuType = "M" Then
                     strTreeView = strLink
                 Else
