@@ -378,7 +378,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     ''' 
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strGetNode As String
+        Dim strGetNode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim intCount, i As Integer
             Dim strXPath As String
