@@ -256,7 +256,7 @@ Partial Class UL_InwardClearingEntry_Add
                     If Not (HLink Is Nothing) Then
 
                         strBrCode = Session("evBrId")
-                        strAcctDetlWin = ("?PKID=" + e.Item.Cells(0).Text + "&BrID=" + e.Item.Cells(5).Text + "&PrdID=" + e.Item.Cells(6).Text + "&AcctID=" + e.Item.Cells(7).Text + "&AcctName=" + e.Item.Cells(8).Text + "&InstrDt=" + e.Item.Cells(13).Text + "&Favouring=" + e.Item.Cells(15).Text + "&strbusnsdt=" + strbusnsdt + "&InstrNO=" + e.Item.Cells(12).Text)
+                        strAcctDetlWin = ("?PKID=" + FnUrlCell(e.Item.Cells(0).Text) + "&BrID=" + FnUrlCell(e.Item.Cells(5).Text) + "&PrdID=" + FnUrlCell(e.Item.Cells(6).Text) + "&AcctID=" + FnUrlCell(e.Item.Cells(7).Text) + "&AcctName=" + FnUrlCell(e.Item.Cells(8).Text) + "&InstrDt=" + FnUrlCell(e.Item.Cells(13).Text) + "&Favouring=" + FnUrlCell(e.Item.Cells(15).Text) + "&strbusnsdt=" + HttpUtility.UrlEncode(strbusnsdt) + "&InstrNO=" + FnUrlCell(e.Item.Cells(12).Text))
                         strAcctDetlWin = "UL_InwardAccountDetails.aspx" & strAcctDetlWin
 
                         ' When the operation tag is "U", no account details window is opened.
@@ -269,9 +269,15 @@ Partial Class UL_InwardClearingEntry_Add
             End If
 
         Catch ex As Exception
-
+            WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = WELNONOFRW.FRW.TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
         End Try
     End Sub
+
+    Private Function FnUrlCell(ByVal Value As String) As String
+        Return HttpUtility.UrlEncode(HttpUtility.HtmlDecode(Value.Replace("&nbsp;", "")))
+    End Function
 
     Protected Sub datagrid1_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles datagrid1.ItemDataBound
     End Sub
