@@ -303,16 +303,16 @@ Partial Public Class UL_InwardClearingEntry_Add
         Try
             Dim dsMenuChildPage As New DataSet
             dsMenuChildPage = ObjOmMgr.FnGetUpMenuDetl(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenuChildPage.Tables.Count > 0 Then
+            If dsMenuChildPage.Tables.Count > 0 AndAlso dsMenuChildPage.Tables(0).Rows.Count > 0 Then
                 Dim drCurMenu As DataRow = dsMenuChildPage.Tables(0).Rows(0), strTmpQryStr As String
                 strTmpQryStr = Me.HdnPageQryStrVal.Value
-                Me.HdnPageQryStrVal.Value = Me.FnChkDBNull(drCurMenu("MId").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += Me.FnChkDBNull(drCurMenu("ScrId").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += Me.FnChkDBNull(drCurMenu("MenuPath").Trim, "String") + "|"
-                Me.HdnPageQryStrVal.Value += Me.FnChkDBNull(drCurMenu("AccessRights").Trim, "String")
+                Me.HdnPageQryStrVal.Value = Trim(Me.FnChkDBNull(drCurMenu("MId"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(Me.FnChkDBNull(drCurMenu("ScrId"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(Me.FnChkDBNull(drCurMenu("MenuPath"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(Me.FnChkDBNull(drCurMenu("AccessRights"), "String"))
                 Dim strLink As String, strTmpLnk As String, strMnuType As String
-                strLink = Me.FnChkDBNull(drCurMenu("link").Trim, "String")
-                strMnuType = Me.FnChkDBNull(drCurMenu("MnuType").Trim, "String")
+                strLink = Trim(Me.FnChkDBNull(drCurMenu("link"), "String"))
+                strMnuType = Trim(Me.FnChkDBNull(drCurMenu("MnuType"), "String"))
                 If strMnuType = "M" Then
                     strTmpLnk = strLink
                 Else
