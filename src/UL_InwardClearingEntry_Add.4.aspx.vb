@@ -27,18 +27,18 @@ Partial Public Class UL_InwardClearingEntry_Add
             ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
             ' With no table returned, no redirect script is registered and the page stays as it
             ' is.
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 dr = ds.Tables(0).Rows(0)
                 ' HdnPageQryStrVal is borrowed to hold the target menu's values so FnRetPageHdnVal
                 ' can read them in the same order (1 MId, 2 ScrId, 3 MenuPath, 4 AccessRights); it
                 ' is put back before leaving.
                 StrBrws = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                Dim StrLnk As String = FnChkDBNull(dr("link").Trim, "String")
-                Dim strMnuTyp As String = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(dr("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(dr("AccessRights"), "String"))
+                Dim StrLnk As String = Trim(FnChkDBNull(dr("link"), "String"))
+                Dim strMnuTyp As String = Trim(FnChkDBNull(dr("MnuType"), "String"))
                 ' Menu type "M" uses the link exactly as stored; any other type gets access
                 ' rights, menu id, screen id and menu path added as ACR, MID, SCR and MPT.
                 If strMnuTyp = "M" Then
@@ -683,7 +683,7 @@ Partial Public Class UL_InwardClearingEntry_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)      'may16
-        Dim CtlIdPrefix As String
+        Dim CtlIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
 
             Dim strMStr As String
