@@ -233,7 +233,7 @@ Partial Class UL_InwardClearingEntry_Add
         Try
 
             Dim XDoc As XmlDocument = New XmlDocument
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             XNode = XDoc.SelectSingleNode("ERRMSG")
 
             CNodes = XNode.SelectNodes(MsgType).Count
@@ -336,7 +336,7 @@ Partial Class UL_InwardClearingEntry_Add
                 FnRetriveFromDs()
                 Exit Function
             End If
-            Alert = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBoxType & "', 'Alert',true,'" & StrDefaultFocus & "','" & StrDefaultButton & "','" & StrErrMsg & "');"
+            Alert = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBoxType & "', 'Alert',true,'" & StrDefaultFocus & "','" & StrDefaultButton & "','" & StrErrMsg & "');"
 
             ' Process wins over Validations when both are present. The screen type comes from
             ' ViewState ScrType, otherwise Y or N depending on blnHasChildPage.
