@@ -348,7 +348,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                         Me.TXTBatchID.Text = StrSession(5).ToString
                 End Select
             Next
-            If StrSession.Length > 1 Then
+            If StrSession.Length > 2 Then
                 ' Part 2 is the toolbar action. "C" is stored as "C" but runs the "M" action, an
                 ' empty part becomes "Z", and any other letter passes through unchanged.
                 Select Case StrSession(2)
@@ -363,7 +363,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                         FnToolbarActions(Me.ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two parts the action is set to "Z" and no toolbar action runs.
+                ' With fewer than three parts the action is set to "Z" and no toolbar action runs.
                 Me.ToolTxt.Value = "Z"
             End If
         Catch
