@@ -281,15 +281,15 @@ Partial Public Class UL_OWClrEntry_Add
             Dim StrLnkcaption As String
             Dim strOMPath As String
             dsMen = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMen.Tables.Count > 0 Then
+            If dsMen.Tables.Count > 0 AndAlso dsMen.Tables(0).Rows.Count > 0 Then
                 dtr = dsMen.Tables(0).Rows(0)
                 strTmp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtr("AccessRights").Trim, "String")
-                strOMPath = FnChkDBNull(dtr("link").Trim, "String")
-                StrLnkcaption = FnChkDBNull(dtr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtr("AccessRights"), "String").Trim
+                strOMPath = FnChkDBNull(dtr("link"), "String").Trim
+                StrLnkcaption = FnChkDBNull(dtr("MnuType"), "String").Trim
 
 
                 If StrLnkcaption = "M" Then
@@ -319,15 +319,15 @@ Partial Public Class UL_OWClrEntry_Add
             Dim StrLnkcaption As String
             Dim strOMPath As String
             dsMen = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMen.Tables.Count > 0 Then
+            If dsMen.Tables.Count > 0 AndAlso dsMen.Tables(0).Rows.Count > 0 Then
                 dtr = dsMen.Tables(0).Rows(0)
                 strTmp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtr("AccessRights").Trim, "String")
-                strOMPath = FnChkDBNull(dtr("link").Trim, "String")
-                StrLnkcaption = FnChkDBNull(dtr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtr("AccessRights"), "String").Trim
+                strOMPath = FnChkDBNull(dtr("link"), "String").Trim
+                StrLnkcaption = FnChkDBNull(dtr("MnuType"), "String").Trim
 
                 If StrLnkcaption = "M" Then
                     strPath = strOMPath
