@@ -216,9 +216,9 @@ Partial Public Class UL_OWClrEntry_Add
                 ' The page index goes back to the first page because the old index could be past
                 ' the end once the page size changes.
                 datagrid1.CurrentPageIndex = 0
-                ' Only a positive number changes the page size, so zero or a negative entry keeps
-                ' the current size.
-                If CDbl(TextBox1.Text) > 0 Then
+                ' Only a number that rounds to a positive whole number changes the page size, so an
+                ' empty, zero or negative entry keeps the current size.
+                If IsNumeric(TextBox1.Text) AndAlso CInt(TextBox1.Text) > 0 Then
                     datagrid1.PageSize = CInt(TextBox1.Text)
                 End If
                 TextBox1.Text = ""
@@ -242,7 +242,7 @@ Partial Public Class UL_OWClrEntry_Add
                 dsold = objTdll.FnXMLToDS(btnHidden.Value, "")
                 ' The entry is used as a zero-based page index and is applied only when 0 <= value
                 ' < PageCount. With 3 pages, 2 opens the last page and 3 is ignored.
-                If datagrid1.PageCount > CDbl(TextBox2.Text) Then
+                If IsNumeric(TextBox2.Text) AndAlso datagrid1.PageCount > CDbl(TextBox2.Text) Then
                     If CDbl(TextBox2.Text) >= 0 Then
                         datagrid1.CurrentPageIndex = CInt(TextBox2.Text)
                     End If
