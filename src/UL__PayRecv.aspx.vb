@@ -676,7 +676,7 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
         Try
 
             Dim i As Int32
-            Dim strLen As String
+            Dim strLen As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim Objnodes As XmlNodeList
             Dim CheckNode As XmlNode
             Dim SearchString As String
