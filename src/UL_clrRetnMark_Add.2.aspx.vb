@@ -147,15 +147,15 @@ Partial Public Class UL_clrRetnMark_Add
             Dim strMenuScript As String
             Dim strPageQueryString As String
             UpMenudetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If UpMenudetl.Tables.Count > 0 Then
+            If UpMenudetl.Tables.Count > 0 AndAlso UpMenudetl.Tables(0).Rows.Count > 0 Then
                 drMenu = UpMenudetl.Tables(0).Rows(0)
                 strPageQueryString = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
-                strUpMenu = FnChkDBNull(drMenu("link").Trim, "String")
-                strMenuType = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim
+                strUpMenu = FnChkDBNull(drMenu("link"), "String").Trim
+                strMenuType = FnChkDBNull(drMenu("MnuType"), "String").Trim
                 If strMenuType = "M" Then
                     strNextMenu = strUpMenu
                 Else
@@ -187,15 +187,15 @@ Partial Public Class UL_clrRetnMark_Add
             Dim strMenuScript As String
             Dim strPageQueryString As String
             Menudetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If Menudetl.Tables.Count > 0 Then
+            If Menudetl.Tables.Count > 0 AndAlso Menudetl.Tables(0).Rows.Count > 0 Then
                 drMenu = Menudetl.Tables(0).Rows(0)
                 strPageQueryString = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights").Trim, "String")
-                strUpMenu = FnChkDBNull(drMenu("link").Trim, "String")
-                strMenuType = FnChkDBNull(drMenu("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenu("AccessRights"), "String").Trim
+                strUpMenu = FnChkDBNull(drMenu("link"), "String").Trim
+                strMenuType = FnChkDBNull(drMenu("MnuType"), "String").Trim
                 If strMenuType = "M" Then
                     strNextMenu = strUpMenu
                 Else
