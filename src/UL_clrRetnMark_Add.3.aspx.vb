@@ -334,6 +334,7 @@ Partial Public Class UL_clrRetnMark_Add
         Dim XMLNodeList As System.Xml.XmlNodeList
 
         Try
+            strCtlScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             intCount = DView.Count - 1
             For intLoop = 0 To intCount
                 strXMLNodeName = "DETAIL/Table[PageCtlName='" & Mid(DView(intLoop)("Name"), strCtlScrType.Length + 2) & "']/PageCtlName"
