@@ -203,7 +203,7 @@ Partial Public Class UL_clrRetnMark_Add
             Dim MyXnode As XmlNode
             Dim ListCount As Integer
             MyXdoc.XmlResolver = Nothing
-            MyXdoc.LoadXml(StrXML)
+            MyXdoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             MyXnode = MyXdoc.SelectSingleNode("ERRMSG")
             ListCount = MyXnode.SelectNodes(MsgType).Count
             If ListCount > 0 Then Return True
@@ -271,7 +271,7 @@ Partial Public Class UL_clrRetnMark_Add
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs()
             Else
-                ErrMsg = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefFocus + "','" + StrDefEvent + "','" + StrFunctn + "');"
+                ErrMsg = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefFocus + "','" + StrDefEvent + "','" + StrFunctn + "');"
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If ViewState("ScrType") <> Nothing Then
                         StrTabScrType = ViewState("ScrType")
