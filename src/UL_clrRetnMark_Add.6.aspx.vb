@@ -377,9 +377,9 @@ Partial Public Class UL_clrRetnMark_Add
                 End If
                 tblListItems = Nothing
             End If
-            ' A blank value selects the "<Select>" item added above. Any other value must still be
-            ' in the reloaded list, since FindByValue returns Nothing otherwise.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSelValue, "String")).Selected = True
+            ' A blank value selects the "<Select>" item added above. Any other value no longer
+            ' in the reloaded list selects nothing.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSelValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSelValue, "String")).Selected = True
 
         Catch
             Throw
@@ -457,7 +457,7 @@ Partial Public Class UL_clrRetnMark_Add
             Next
             ' to identify the tlbar btn key words are stacked into session by Toolbar
             ' by comparing the collected key words
-            If arrStr.Length > 1 Then
+            If arrStr.Length > 2 Then
                 strToolBtn = arrStr(2)
                 ' Piece 2 is the toolbar action. "C" keeps ToolTxt as "C" but runs the "M"
                 ' actions, a blank action becomes "Z", and anything else runs as given.
@@ -474,7 +474,7 @@ Partial Public Class UL_clrRetnMark_Add
                         Call FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single piece no toolbar action is run; only ToolTxt is set to "Z".
+                ' With fewer than three pieces no toolbar action is run; only ToolTxt is set to "Z".
                 ToolTxt.Value = "Z"
             End If
 
