@@ -289,8 +289,9 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
     End Sub
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
+            Dim strErrMsgVal As String = HdnErrMsgvalue.Value
             HdnErrMsgvalue.Value = "-1"
-            If HdnErrMsgvalue.Value = "1" Then
+            If strErrMsgVal = "1" Then
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
                 FnChangeToPreTBAction()
