@@ -462,7 +462,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim StrFirstName As String
+        Dim StrFirstName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim intCnt As Integer
             Dim strXmlNodes As XmlNodeList
