@@ -358,9 +358,9 @@ Partial Class UL_BRSBilRecStatUpd_Add_CCC
                 dtList = Nothing
             End If
             ' Reselects the value that was selected before the reload. With no earlier selection,
-            ' "" matches the "<Select>" entry. A previous value no longer in the list makes
-            ' FindByValue return Nothing and the assignment throws.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrVal, "String")).Selected = True
+            ' "" matches the "<Select>" entry. A previous value no longer in the list selects
+            ' nothing.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrVal, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -399,10 +399,9 @@ Partial Class UL_BRSBilRecStatUpd_Add_CCC
                         TTDToDate.Text = arrKeyWords(11).ToString()
                 End Select
             Next
-            ' Needs at least three parts once there is more than one, because index 2 is read;
-            ' exactly two parts makes arrKeyWords(2) out of range. With only one part the action
-            ' becomes "Z" but no toolbar action runs.
-            If arrKeyWords.Length > 1 Then
+            ' Index 2 holds the action. With fewer than three parts the action becomes "Z" but no
+            ' toolbar action runs.
+            If arrKeyWords.Length > 2 Then
                 strKeyAction = arrKeyWords(2)
                 ' Action "C" is kept in ToolTxt as "C" but runs the toolbar as "M"; an empty
                 ' action runs as "Z".
