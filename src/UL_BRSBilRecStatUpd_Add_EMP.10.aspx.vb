@@ -6,12 +6,12 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
 Inherits System.Web.UI.Page
 
     ''' <summary>
-    ''' This clears the key boxes so a new lookup starts blank. TXTBrID keeps its value; only
-    ''' DTXTBrID is cleared.
+    ''' This clears the key boxes so a new lookup starts blank.
     ''' </summary>
     Public Function FnClearKeyCtls()
         Try
             DTXTBrID.Text = ""
+            TXTBrID.Text = ""
             DTXTBRSPrdId.Text = ""
             TXTBRSPrdId.Text = ""
             DTXTBRSAcctID.Text = ""
