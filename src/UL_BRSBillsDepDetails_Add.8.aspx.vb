@@ -225,9 +225,10 @@ Partial Public Class UL_BRSBillsDepDetails_Add
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnGHUHidden.ServerClick
         Try
-            ' As on the _BRS page, the value is set to "-1" before it is tested.
+            ' As on the _BRS page, HdnErrMsgvalue is reset to "-1" after its posted value is read.
+            Dim strErrMsgVal As String = HdnErrMsgvalue.Value
             HdnErrMsgvalue.Value = "-1"
-            If HdnErrMsgvalue.Value = "1" Then
+            If strErrMsgVal = "1" Then
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
                 Call FnChangeToPreTBAction()
@@ -870,7 +871,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
             Dim XNode As XmlNode
             Dim cntMsgNode As Integer
             XDoc.XmlResolver = Nothing
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             XNode = XDoc.SelectSingleNode("ERRMSG")
             cntMsgNode = XNode.SelectNodes(MsgType).Count
             If cntMsgNode > 0 Then
@@ -941,7 +942,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                 Call FnRetriveFromDs()
                 Exit Function
             Else
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrAlert + "', 'Alert',true,'" & StrEvent & "','" & StrFocus & "','" & StrMsgComment & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrAlert + "', 'Alert',true,'" & StrEvent & "','" & StrFocus & "','" & StrMsgComment & "');"
             End If
 
             If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
