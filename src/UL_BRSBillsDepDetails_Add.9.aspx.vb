@@ -259,7 +259,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                 End If
                 dtTemp = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(StrDefVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrDefVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrDefVal, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -278,7 +278,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                     Case 5 : TTDDtOfDep.Text = StrArrKeyVal(5).ToString
                 End Select
             Next
-            If StrArrKeyVal.Length > 1 Then
+            If StrArrKeyVal.Length > 2 Then
                 Struserval = StrArrKeyVal(2)
                 Select Case Struserval
                     Case "C"
