@@ -284,7 +284,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
             ' With no resolver, external DTDs and entities in the message XML are not fetched.
             XDoc.XmlResolver = Nothing
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             XNode = XDoc.SelectSingleNode("ERRMSG") 'Parent
             cntMsgNode = XNode.SelectNodes(MsgType).Count
             If cntMsgNode > 0 Then
@@ -367,7 +367,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                 Call Me.FnRetriveFromDs()
                 Exit Function
             Else
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrAlert + "', 'Alert',true,'" & StrEvent & "','" & StrFocus & "','" & StrMsgComment & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrAlert + "', 'Alert',true,'" & StrEvent & "','" & StrFocus & "','" & StrMsgComment & "');"
             End If
 
             If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
