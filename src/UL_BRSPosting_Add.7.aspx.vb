@@ -462,7 +462,7 @@ Partial Public Class UL_BRSPosting_Add
                         TTDInstrDepDt.Text = StrKeyResults(6).ToString()
                 End Select
             Next
-            If StrKeyResults.Length > 1 Then
+            If StrKeyResults.Length > 2 Then
                 StrKeyValue = StrKeyResults(2)
                 Select Case StrKeyValue
                     Case "C"
