@@ -505,7 +505,7 @@ Partial Public Class UL_BRSPosting_Add
                 Dt = Nothing
             End If
             If Not ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")) Is Nothing Then
-                ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")).Selected = True
+                If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")).Selected = True
             End If
         Catch
             Throw
