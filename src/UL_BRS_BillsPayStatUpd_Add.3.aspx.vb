@@ -550,7 +550,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
 
     'assign the caption to the pagectl element from label table element
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim _prefix As String
+        Dim _prefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
 
             Dim PageCtlName As String
