@@ -238,7 +238,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
 
             FnIsMsgTypeExist = False
             XDoc = New System.Xml.XmlDocument
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             xnEle = XDoc.SelectSingleNode("ERRMSG")
             Count = xnEle.SelectNodes(MsgType).Count
 
