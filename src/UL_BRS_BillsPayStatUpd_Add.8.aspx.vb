@@ -478,7 +478,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                 Next
                 objdt = Nothing
             End If
-            ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String"))).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String")))) Then ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String"))).Selected = True
         Catch
             Throw
         End Try
@@ -509,7 +509,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                         TTDToDate.Text = StrParam(7).ToString
                 End Select
             Next
-            If StrParam.Length > 1 Then
+            If StrParam.Length > 2 Then
                 ForProperty = StrParam(2)
                 Select Case ForProperty
                     Case "C"
