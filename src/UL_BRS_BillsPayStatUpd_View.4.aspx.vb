@@ -242,7 +242,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Try
             ' Setting no resolver stops LoadXml from fetching external DTDs or entities.
             XmlDoc.XmlResolver = Nothing
-            XmlDoc.LoadXml(StrXML)
+            XmlDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             ' The root element must be ERRMSG. Any other root gives Nothing here and the next line
             ' throws.
             XmlMsgTxt = XmlDoc.SelectSingleNode("ERRMSG")
@@ -334,7 +334,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs()
             Else
-                strToErrMsgScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrTBtnLbl & "');"
+                strToErrMsgScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrTBtnLbl & "');"
 
                 'If it is called after Tool bar action, we need to perform more action
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
