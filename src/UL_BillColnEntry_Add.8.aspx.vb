@@ -343,7 +343,7 @@ Partial Public Class UL_BillColnEntry_Add
                 End Select
             Next
             ' Index 2 is the mode: "C" runs Modify, "" cancels, any other code runs as given.
-            If ArrKeyWrds.Length > 1 Then
+            If ArrKeyWrds.Length > 2 Then
                 KeyValues = ArrKeyWrds(2)
                 Select Case KeyValues
                     Case "C"
