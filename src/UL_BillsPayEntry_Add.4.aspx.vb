@@ -476,7 +476,7 @@ Partial Public Class UL_BillsPayEntry_Add
             Dim xPath As String
             Dim cnt As Integer
             Dim CtlName As String
-            Dim strCName As String
+            Dim strCName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For cnt = 0 To DView.Count - 1
                 CtlName = Mid(DView(cnt)("Name"), strCName.Length + 2)
                 xPath = "DETAIL/Table[PageCtlName='" & CtlName & "']/PageCtlName"
