@@ -478,7 +478,7 @@ Partial Public Class UL_BillsPayEntry_Add
                 Next
                 objdt = Nothing
             End If
-            ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String"))).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String")))) Then ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String"))).Selected = True
         Catch
             Throw
         End Try
@@ -505,7 +505,7 @@ Partial Public Class UL_BillsPayEntry_Add
                 End Select
             Next
             ' Part 2 is the mode: "C" runs Modify, "" Cancel, any other code itself.
-            If ArrKeyWrds.Length > 1 Then
+            If ArrKeyWrds.Length > 2 Then
                 Select Case ArrKeyWrds(2)
                     Case "C"
                         ToolTxt.Value = ArrKeyWrds(2)
