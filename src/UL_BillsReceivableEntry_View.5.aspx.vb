@@ -228,7 +228,7 @@ Partial Public Class UL_BillsReceivableEntry_View
         Dim xDoc As XmlDocument
         Try
             xDoc = New XmlDocument
-            xDoc.LoadXml(StrXML)
+            xDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             xNode = xDoc.SelectSingleNode("ERRMSG")
             cnt = xNode.SelectNodes(MsgType).Count
             If cnt > 0 Then FnIsMsgTypeExist = True
@@ -308,7 +308,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                 FnRetriveFromDs()
                 Exit Function
             End If
-            Str = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & No & "', 'Alert',true,'" & Yes & "','" & Fun & "','" & StrScrScrTyp & "');"
+            Str = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & No & "', 'Alert',true,'" & Yes & "','" & Fun & "','" & StrScrScrTyp & "');"
 
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then 'for after event of delete button
                 ' The child flag comes from ViewState ScrType first, then "Y" when the page has a
