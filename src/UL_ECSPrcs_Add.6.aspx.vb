@@ -66,7 +66,7 @@ Partial Public Class UL_ECSPrcs_Add
                     ' Moves back to the first page before the page size changes, so the current
                     ' index cannot fall past the last page of the rebound grid.
                     datagrid1.CurrentPageIndex = 0
-                    If Not Textbox2.Text = "" Then
+                    If IsNumeric(Textbox2.Text) Then
                         ' A zero or negative entry leaves the page size unchanged. The box is
                         ' cleared afterwards either way.
                         If Textbox2.Text > 0 Then datagrid1.PageSize = CInt(Textbox2.Text)
@@ -141,7 +141,7 @@ Partial Public Class UL_ECSPrcs_Add
                 If Not btnHidden.Value = "" Then
                     dsDet = objTdll.FnXMLToDS(btnHidden.Value, "")
 
-                    If Not Textbox3.Text = "" Then
+                    If IsNumeric(Textbox3.Text) Then
                         ' The entry is a zero-based page index checked against the PageCount of
                         ' the previous bind. For example, with 5 pages, 4 shows the last page,
                         ' while 5 or -1 leaves the current page as it is.
