@@ -129,7 +129,7 @@ Partial Public Class UL_ECSPrcs_Add
                         Next
                 End Select
             Next
-            If StrKeyResults.Length > 1 Then
+            If StrKeyResults.Length > 2 Then
                 StrKeyValue = StrKeyResults(2)
                 Select Case StrKeyValue
                     ' Mode "C" is kept in ToolTxt, but the toolbar runs "M".
@@ -333,7 +333,7 @@ Partial Public Class UL_ECSPrcs_Add
                 End If
                 Dt = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strCtrlValue, "String")).Selected = True
         Catch
             Throw
         End Try
