@@ -852,7 +852,7 @@ Partial Public Class UL_IW_EntryScreen_Add
         Try
             Dim XDoc As New XmlDocument
             XDoc.XmlResolver = Nothing
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             Dim TmpRootEle As XmlNode = XDoc.SelectSingleNode("ERRMSG")
             If TmpRootEle.SelectNodes(MsgType).Count > 0 Then
                 Return True
@@ -925,7 +925,7 @@ Partial Public Class UL_IW_EntryScreen_Add
             If ((Action = "E") And (FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "")) Then
                 FnRetriveFromDs()
             Else
-                StrJscript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrSplMsg & "');"
+                StrJscript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrSplMsg & "');"
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If ViewState("ScrType") <> Nothing Then
                         StrScrType = ViewState("ScrType")
