@@ -396,7 +396,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 End Select
             Next
             ' "C" runs Modify, "" Cancel, anything else that action.
-            If ArrKeyWrds.Length > 1 Then
+            If ArrKeyWrds.Length > 2 Then
                 Select Case ArrKeyWrds(2)
                     Case "C"
                         ToolTxt.Value = ArrKeyWrds(2)
