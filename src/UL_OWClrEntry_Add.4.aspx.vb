@@ -501,7 +501,7 @@ Partial Public Class UL_OWClrEntry_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim StrPrnt As String
+        Dim StrPrnt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim intRow As Integer
             Dim StrCtlName As String
