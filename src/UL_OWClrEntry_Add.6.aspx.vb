@@ -248,7 +248,7 @@ Partial Public Class UL_OWClrEntry_Add
             Dim XDoc As New XmlDocument
             ' External DTDs and entities are not resolved while the message XML is loaded.
             XDoc.XmlResolver = Nothing
-            XDoc.LoadXml(StrXML)
+            XDoc.LoadXml(Replace(Replace(Replace(Replace(StrXML, "&AMP;", "&amp;"), "&LT;", "&lt;"), "&GT;", "&gt;"), "&QUOT;", "&quot;"))
             Dim TmpRootEle As XmlNode = XDoc.SelectSingleNode("ERRMSG")
             ' Only direct children of the ERRMSG root are counted. The root must exist, or this
             ' line throws.
@@ -336,7 +336,7 @@ Partial Public Class UL_OWClrEntry_Add
             If ((Action = "E") And (Me.FnGetTagValue(Me.StrRtnErrMsg, "MSGVALUE") = "")) Then
                 Me.FnRetriveFromDs()
             Else
-                StrJscript = "<SCRIPT language='javascript'>FnDispMsg('" & Me.StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrSplMsg & "');"
+                StrJscript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(Me.StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrSplMsg & "');"
                 ' Process messages after a toolbar action hand the screen type to FnAfterTBaction.
                 ' If they came from any other path, the toolbar is left as it is.
                 If AfterTbAction And Me.FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("Process")) Then
