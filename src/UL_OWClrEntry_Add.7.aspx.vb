@@ -416,9 +416,9 @@ Partial Public Class UL_OWClrEntry_Add
                 End If
                 objdt = Nothing
             End If
-            ' The earlier value must still be present in the reloaded list. With no earlier
+            ' An earlier value no longer in the reloaded list selects nothing. With no earlier
             ' selection, the value is "" and the blank "<Select>" item is chosen.
-            ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String"))).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String")))) Then ctrlName.Items.FindByValue(CStr(FnChkDBNull(strSelValue, "String"))).Selected = True
         Catch
             Throw
         End Try
@@ -454,7 +454,7 @@ Partial Public Class UL_OWClrEntry_Add
             ' Index 2 carries the action mode. "C" runs the toolbar in Modify ("M") while ToolTxt
             ' keeps "C". An empty value means Add ("Z"). Any other value is passed through
             ' unchanged.
-            If ArrKeyWrds.Length > 1 Then
+            If ArrKeyWrds.Length > 2 Then
                 KeyValues = ArrKeyWrds(2)
                 Select Case KeyValues
                     Case "C"
@@ -468,7 +468,7 @@ Partial Public Class UL_OWClrEntry_Add
                         Call FnToolbarActions(ToolTxt.Value, True)  'Other Modes
                 End Select
             Else
-                ' With a single part there is no mode, so ToolTxt is set to Add without running
+                ' With fewer than three parts there is no mode, so ToolTxt is set to Add without running
                 ' the toolbar actions.
                 ToolTxt.Value = "Z"
             End If
