@@ -116,6 +116,8 @@ Public Class BillsDepDetailsTests
         Dim IntRows As Integer = Listed(objWeb).Count
         objWeb.Post("", Fields("TextBox1", "1"), "Button1")
         Assert.Equal(1, Listed(objWeb).Count)
+        objWeb.Post("", Fields("TextBox1", "x"), "Button1")
+        Assert.Equal(1, Listed(objWeb).Count)
         objWeb.Post("", Fields("TextBox2", "1"), "Button2")
         Assert.Equal(1, Listed(objWeb).Count)
         Action(objWeb, "L")

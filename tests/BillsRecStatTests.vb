@@ -93,6 +93,10 @@ Public Class BillsRecStatTests
         Assert.Single(Rows(objWeb))
         objWeb.Post("", Fields("Textbox3", "1"), "Button2")
         Assert.Single(Rows(objWeb))
+        Dim StrSecond As String = Rows(objWeb).Keys.Single
+        ' Back to the first page through the pager, with the row's commission box emptied.
+        objWeb.Post(GridSelectTargets(objWeb, "datagrid1").Last, Fields(Rows(objWeb)(StrSecond) & "$Textbox1", ""))
+        Assert.NotEqual(StrSecond, Rows(objWeb).Keys.Single)
         objWeb.Post(GridSelectTargets(objWeb, "datagrid1").First)
         Assert.Equal(Rows(objWeb).Keys.First, objWeb.Field("HDNBRDID_BRS_tInstrAcctLink"))
         objWeb = OpenScreen("OPR1", "M206")
@@ -133,6 +137,7 @@ Public Class BillsRecStatTests
         Action(objWeb, "L")
         Action(objWeb, "Z")
         Assert.Empty(Rows(objWeb))
+        Assert.Equal("", objWeb.Field("TXTBrID"))
         objWeb.Post("btnGetIt", Fields("txtGetIt", "RST/U/BR03/BRS/BRS301/2026-11-18/2026-12-14"))
         Assert.NotEmpty(Rows(objWeb))
         objWeb.Post("BtnClose")
