@@ -897,7 +897,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
 
     Private Function FnShowMsgPage(ByVal Action As String, Optional ByVal AfterTbAction As Boolean = False)
         Try
-            Dim StrFocus, StrEvent, StrMsgComment, StrAlert, strTBScrType As String
+            Dim StrEvent, StrFocus, StrMsgComment, StrAlert, strTBScrType As String
             Dim XDoc As New XmlDocument()
             Dim XnodeParent As XmlNode
             Dim StrScript As String
@@ -906,34 +906,34 @@ Partial Public Class UL_BRSBillsDepDetails_Add
             XnodeParent = XDoc.SelectSingleNode("ERRMSG")
 
             If XnodeParent.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(XDoc, StrAlert, StrEvent, StrFocus)
+                FnMsgBoxSettings(XDoc, StrAlert, StrFocus, StrEvent)
             Else
                 Select Case Action
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
                         StrAlert = "ok"
-                        StrEvent = "ok"
                         StrFocus = "ok"
+                        StrEvent = "ok"
                     Case "C", "A", "E"
                         If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrAlert = "yesno"
-                            StrEvent = "yes"
-                            StrFocus = "no"
+                            StrFocus = "yes"
+                            StrEvent = "no"
                         Else
                             StrAlert = "ok"
-                            StrEvent = "ok"
                             StrFocus = "ok"
+                            StrEvent = "ok"
                         End If
                     Case "CN"
                         If (blnHasChildPage = True) Then
                             StrMsgComment = objTdll.FNReadResource("P039", strlang, "MSG")
                             StrAlert = "yesno"
-                            StrEvent = "yes"
                             StrFocus = "yes"
+                            StrEvent = "yes"
                         Else
                             StrAlert = "ok"
-                            StrEvent = "ok"
                             StrFocus = "ok"
+                            StrEvent = "ok"
                         End If
                 End Select
             End If
@@ -942,7 +942,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                 Call FnRetriveFromDs()
                 Exit Function
             Else
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrAlert + "', 'Alert',true,'" & StrEvent & "','" & StrFocus & "','" & StrMsgComment & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrAlert + "', 'Alert',true,'" & StrFocus & "','" & StrEvent & "','" & StrMsgComment & "');"
             End If
 
             If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then

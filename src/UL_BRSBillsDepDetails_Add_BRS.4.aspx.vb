@@ -313,7 +313,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
     Private Function FnShowMsgPage(ByVal Action As String, Optional ByVal AfterTbAction As Boolean = False)
         Try
-            Dim StrFocus, StrEvent, StrMsgComment, StrAlert, strTBScrType As String
+            Dim StrEvent, StrFocus, StrMsgComment, StrAlert, strTBScrType As String
             Dim XDoc As New XmlDocument()
             Dim XnodeParent As XmlNode
             Dim StrScript As String
@@ -324,25 +324,25 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             ' Settings sent by the server in MSGBOXSET take precedence over the defaults chosen by
             ' action code below.
             If XnodeParent.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(XDoc, StrAlert, StrEvent, StrFocus)
+                FnMsgBoxSettings(XDoc, StrAlert, StrFocus, StrEvent)
             Else
                 Select Case Action 'action perform which ever you want to perform based on action
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
                         StrAlert = "ok"
-                        StrEvent = "ok"
                         StrFocus = "ok"
+                        StrEvent = "ok"
                     Case "C", "A", "E"
                         ' On C, A or E, a BRExceptions message becomes a yes/no prompt, and
                         ' resource P038 is appended to its text.
                         If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrAlert = "yesno"
-                            StrEvent = "yes"
-                            StrFocus = "no"
+                            StrFocus = "yes"
+                            StrEvent = "no"
                         Else
                             StrAlert = "ok"
-                            StrEvent = "ok"
                             StrFocus = "ok"
+                            StrEvent = "ok"
                         End If
                     Case "CN"
                         ' CN asks yes/no only when the page has a child page; otherwise it shows a
@@ -350,12 +350,12 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                         If (blnHasChildPage = True) Then
                             StrMsgComment = objTdll.FNReadResource("P039", strlang, "MSG")
                             StrAlert = "yesno"
-                            StrEvent = "yes"
                             StrFocus = "yes"
+                            StrEvent = "yes"
                         Else
                             StrAlert = "ok"
-                            StrEvent = "ok"
                             StrFocus = "ok"
+                            StrEvent = "ok"
                         End If
                 End Select
             End If
@@ -367,7 +367,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                 Call Me.FnRetriveFromDs()
                 Exit Function
             Else
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrAlert + "', 'Alert',true,'" & StrEvent & "','" & StrFocus & "','" & StrMsgComment & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrAlert + "', 'Alert',true,'" & StrFocus & "','" & StrEvent & "','" & StrMsgComment & "');"
             End If
 
             If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
