@@ -267,13 +267,13 @@ Partial Public Class UL_ECSPrcs_Add
             Response.Redirect("/Includes/TTErrPage.aspx")
         End Try
     End Sub
-    'TT2573-New button is added to do process(Complete)-Authorise-(Active) action immediately
+    'New button is added to do process(Complete)-Authorise-(Active) action immediately
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
-            'TT2782-Check added to check whether any valication failure occured.
+            'Check added to check whether any valication failure occured.
             Dim strErrMsgVal As String = HdnErrMsgvalue.Value
             HdnErrMsgvalue.Value = "-1"
-            'TT2782-If Validation is not success means do not continue GHU process and just exectute Modify process.
+            'If Validation is not success means do not continue GHU process and just exectute Modify process.
             If strErrMsgVal = "1" Then
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
