@@ -604,8 +604,8 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                             CBOInstrStat.Items.FindByValue(FnChkDBNull(drGrd("Instrstat"), "String")).Selected = True
                         End If
                         TTDInstrStatDt.Text = FnChkDBNull(drGrd("InstrStatDt"), "String")
-                        CType(TTNInstrRealzAmt, TextBox).Text = FnChkDBNull(drGrd("InstrRealzAmt"), "String")
-                        CType(TTNCommAmt, TextBox).Text = FnChkDBNull(drGrd("CommAmt"), "String")
+                        TTNInstrRealzAmt.Text = FnChkDBNull(drGrd("InstrRealzAmt"), "String")
+                        TTNCommAmt.Text = FnChkDBNull(drGrd("CommAmt"), "String")
                         FnSetBlnValue(CHKWaiveOthBnkChrg, FnChkDBNull(drGrd("WaiveOthBnkChrg"), "String"))
                         HDNBRDID_BRS_tInstrAcctLink.Value = FnChkDBNull(drGrd("BRDID"), "String")
                     End If

@@ -154,11 +154,11 @@ Partial Class UL_BRSBilRecStatUpd_Add
             End If
             drwDetail = dsFlds.Tables("BRS_tBillsReceivDet").Rows(0)
             drwDetail("DBrID") = DTXTBrID.Text.ToString()
-            drwDetail("BrID") = CType(TXTBrID, TextBox).Text.ToString()
+            drwDetail("BrID") = TXTBrID.Text.ToString()
             drwDetail("DBRSPrdId") = DTXTBRSPrdId.Text.ToString()
-            drwDetail("BRSPrdId") = CType(TXTBRSPrdId, TextBox).Text.ToString()
+            drwDetail("BRSPrdId") = TXTBRSPrdId.Text.ToString()
             drwDetail("DBRSAcctID") = DTXTBRSAcctID.Text.ToString()
-            drwDetail("BRSAcctID") = CType(TXTBRSAcctID, TextBox).Text.ToString()
+            drwDetail("BRSAcctID") = TXTBRSAcctID.Text.ToString()
             drwDetail("InstrStat") = CBOInstrStat.SelectedItem.Value.ToString()
             drwDetail("InstrStatDt") = TTDInstrStatDt.Text.ToString()
             drwDetail("InstrRealzAmt") = TTNInstrRealzAmt.NumericValue
@@ -176,7 +176,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             drwDetail("InstrDepDt") = LBLInstrDepDt.Text.ToString()
             drwDetail("NetTransAmt") = LBLNetTransAmt.Text.ToString()
             drwDetail("TotalChequeAmount") = TTNTotalChequeAmount.NumericValue
-            drwDetail("ToChequeNo") = CType(TTNToChequeNo, TextBox).Text.ToString()
+            drwDetail("ToChequeNo") = TTNToChequeNo.Text.ToString()
 
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 drwComm = dsFlds.Tables("TBLCONTROL").NewRow()
@@ -186,7 +186,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             drwControl("UptoDate") = TTDUptoDate.Text.ToString()
             drwControl("ValueDate") = TTDValueDate.Text.ToString()
             drwControl("OpBrId") = HDNOpBrId.Value.ToString()
-            drwControl("Select ") = CType(TXTSelect, TextBox).Text.ToString()
+            drwControl("Select ") = TXTSelect.Text.ToString()
             drwControl("MultiSelect") = HDNMultiSelect.Value.ToString()
             drwControl("TransDate") = HDNTransDate.Value.ToString()
             drwControl("RealAmt") = HDNRealAmt.Value.ToString()
@@ -267,18 +267,18 @@ Partial Class UL_BRSBilRecStatUpd_Add
             End If
             drwDetail = dsFlds.Tables("BRS_tBillsReceivDet").Rows(0)
             DTXTBrID.Text = FnChkDBNull(drwDetail("DBrID"), "String")
-            CType(TXTBrID, TextBox).Text = FnChkDBNull(drwDetail("BrID"), "String")
+            TXTBrID.Text = FnChkDBNull(drwDetail("BrID"), "String")
             DTXTBRSPrdId.Text = FnChkDBNull(drwDetail("DBRSPrdId"), "String")
-            CType(TXTBRSPrdId, TextBox).Text = FnChkDBNull(drwDetail("BRSPrdId"), "String")
+            TXTBRSPrdId.Text = FnChkDBNull(drwDetail("BRSPrdId"), "String")
             DTXTBRSAcctID.Text = FnChkDBNull(drwDetail("DBRSAcctID"), "String")
-            CType(TXTBRSAcctID, TextBox).Text = FnChkDBNull(drwDetail("BRSAcctID"), "String")
+            TXTBRSAcctID.Text = FnChkDBNull(drwDetail("BRSAcctID"), "String")
             ' A DropDownList throws when more than one item is selected, so the previous selection
             ' is cleared before the stored value is selected.
             CBOInstrStat.ClearSelection()
             CBOInstrStat.Items.FindByValue(FnChkDBNull(drwDetail("InstrStat"), "String")).Selected = True
             TTDInstrStatDt.Text = FnChkDBNull(drwDetail("InstrStatDt"), "String")
-            CType(TTNInstrRealzAmt, TextBox).Text = FnChkDBNull(drwDetail("InstrRealzAmt"), "Double")
-            CType(TTNCommAmt, TextBox).Text = FnChkDBNull(drwDetail("CommAmt"), "Double")
+            TTNInstrRealzAmt.Text = FnChkDBNull(drwDetail("InstrRealzAmt"), "Double")
+            TTNCommAmt.Text = FnChkDBNull(drwDetail("CommAmt"), "Double")
             FnSetBlnValue(CHKWaiveOthBnkChrg, FnChkDBNull(drwDetail("WaiveOthBnkChrg"), "String"))
             LBLOthBnkChrg.Text = FnChkDBNull(drwDetail("OthBnkChrg"), "String")
             LBLInstrNo.Text = FnChkDBNull(drwDetail("InstrNo"), "String")
@@ -289,8 +289,8 @@ Partial Class UL_BRSBilRecStatUpd_Add
             LBLInstrAmt.Text = FnChkDBNull(drwDetail("InstrAmt"), "String")
             LBLInstrDepDt.Text = FnChkDBNull(drwDetail("InstrDepDt"), "String")
             LBLNetTransAmt.Text = FnChkDBNull(drwDetail("NetTransAmt"), "String")
-            CType(TTNTotalChequeAmount, TextBox).Text = FnChkDBNull(drwDetail("TotalChequeAmount"), "Double")
-            CType(TTNToChequeNo, TextBox).Text = FnChkDBNull(drwDetail("ToChequeNo"), "String")
+            TTNTotalChequeAmount.Text = FnChkDBNull(drwDetail("TotalChequeAmount"), "Double")
+            TTNToChequeNo.Text = FnChkDBNull(drwDetail("ToChequeNo"), "String")
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 drwComm = dsFlds.Tables("TBLCONTROL").NewRow()
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drwComm)
@@ -299,7 +299,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             TTDUptoDate.Text = FnChkDBNull(drwControl("UptoDate"), "String")
             TTDValueDate.Text = FnChkDBNull(drwControl("ValueDate"), "String")
             HDNOpBrId.Value = FnChkDBNull(drwControl("OpBrId"), "String")
-            CType(TXTSelect, TextBox).Text = FnChkDBNull(drwControl("Select "), "String")
+            TXTSelect.Text = FnChkDBNull(drwControl("Select "), "String")
             HDNMultiSelect.Value = FnChkDBNull(drwControl("MultiSelect"), "String")
             HDNTransDate.Value = FnChkDBNull(drwControl("TransDate"), "String")
             HDNRealAmt.Value = FnChkDBNull(drwControl("RealAmt"), "String")
@@ -332,7 +332,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             LBLAcctID.Text = FnChkDBNull(drwRef("AcctID"), "String")
             LBLAMT.Text = FnChkDBNull(drwRef("AMT"), "String")
             LBLOprtnID.Text = FnChkDBNull(drwRef("OprtnID"), "String")
-            CType(TTNAcctRealzAmt, TextBox).Text = FnChkDBNull(drwRef("AcctRealzAmt"), "Double")
+            TTNAcctRealzAmt.Text = FnChkDBNull(drwRef("AcctRealzAmt"), "Double")
             MULRemarks.Text = objEncoder.Decode(CStr(FnChkDBNull(drwRef("Remarks"), "String")))
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -380,7 +380,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             ' does not check the index against a page count.
             datagrid1.AllowCustomPaging = True
             datagrid1.CurrentPageIndex = 0
-            CType(TXTSelect, TextBox).Text = ""
+            TXTSelect.Text = ""
             HDNMultiSelect.Value = ""
             HDNRealAmt.Value = ""
             ' An empty string enumerates no characters, so the bind leaves the grid with no rows.
@@ -389,8 +389,8 @@ Partial Class UL_BRSBilRecStatUpd_Add
             HDNGrdValid.Value = ""
             CBOInstrStat.ClearSelection()
             TTDInstrStatDt.Text = ""
-            CType(TTNInstrRealzAmt, TextBox).Text = ""
-            CType(TTNCommAmt, TextBox).Text = ""
+            TTNInstrRealzAmt.Text = ""
+            TTNCommAmt.Text = ""
             ' CType(False, String) yields "False", the unchecked value handed to FnSetBlnValue.
             FnSetBlnValue(CHKWaiveOthBnkChrg, CType(False, String))
             LBLOthBnkChrg.Text = ""
@@ -410,7 +410,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             LBLAcctID.Text = ""
             LBLAMT.Text = ""
             LBLOprtnID.Text = ""
-            CType(TTNAcctRealzAmt, TextBox).Text = ""
+            TTNAcctRealzAmt.Text = ""
             ' Goes through the same Decode call as the restore path.
             MULRemarks.Text = objEncoder.Decode("")
             HDN_HDU_PK_ID.Value = ""
@@ -438,15 +438,15 @@ Partial Class UL_BRSBilRecStatUpd_Add
 
         Try
             DTXTBrID.Text = ""
-            CType(TXTBrID, TextBox).Text = ""
+            TXTBrID.Text = ""
             DTXTBRSPrdId.Text = ""
-            CType(TXTBRSPrdId, TextBox).Text = ""
+            TXTBRSPrdId.Text = ""
             DTXTBRSAcctID.Text = ""
-            CType(TXTBRSAcctID, TextBox).Text = ""
+            TXTBRSAcctID.Text = ""
             TTDUptoDate.Text = ""
             TTDValueDate.Text = ""
-            CType(TTNTotalChequeAmount, TextBox).Text = ""
-            CType(TTNToChequeNo, TextBox).Text = ""
+            TTNTotalChequeAmount.Text = ""
+            TTNToChequeNo.Text = ""
         Catch Exp As Exception
             Throw
         End Try

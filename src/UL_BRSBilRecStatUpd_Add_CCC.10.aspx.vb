@@ -438,8 +438,8 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                             CBOReason.Items.FindByValue(FnChkDBNull(drgridSel.Item("Reason"), "String")).Selected = True
                         End If
                         TTDInstrStatDt.Text = FnChkDBNull(drgridSel.Item("InstrStatDt"), "String")
-                        CType(TTNInstrRealzAmt, TextBox).Text = FnChkDBNull(drgridSel.Item("InstrRealzAmt"), "String")
-                        CType(TTNCommAmt, TextBox).Text = FnChkDBNull(drgridSel.Item("CommAmt"), "String")
+                        TTNInstrRealzAmt.Text = FnChkDBNull(drgridSel.Item("InstrRealzAmt"), "String")
+                        TTNCommAmt.Text = FnChkDBNull(drgridSel.Item("CommAmt"), "String")
                         FnSetBlnValue(CHKWaiveOthBnkChrg, FnChkDBNull(drgridSel.Item("WaiveOthBnkChrg"), "String"))
                         HDNBRDID_BRS_tInstrAcctLink.Value = FnChkDBNull(drgridSel.Item("BRDID"), "String")
                     End If

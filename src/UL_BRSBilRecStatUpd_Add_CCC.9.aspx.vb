@@ -157,15 +157,13 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             End If
             With dsFlds.Tables("BRS_tBillsReceivDet").Rows(0)
                 .Item("DBrID") = DTXTBrID.Text.ToString()
-                ' The CType cast requires TXTBrID to be a TextBox or derived from one; any other
-                ' control type makes the cast throw.
-                .Item("BrID") = CType(TXTBrID, TextBox).Text.ToString()
-                .Item("FrmBrID") = CType(TXTFrmBrID, TextBox).Text.ToString()
-                .Item("ToBrID") = CType(TXTToBrID, TextBox).Text.ToString()
+                .Item("BrID") = TXTBrID.Text.ToString()
+                .Item("FrmBrID") = TXTFrmBrID.Text.ToString()
+                .Item("ToBrID") = TXTToBrID.Text.ToString()
                 .Item("DBRSPrdId") = DTXTBRSPrdId.Text.ToString()
-                .Item("BRSPrdId") = CType(TXTBRSPrdId, TextBox).Text.ToString()
+                .Item("BRSPrdId") = TXTBRSPrdId.Text.ToString()
                 .Item("DBRSAcctID") = DTXTBRSAcctID.Text.ToString()
-                .Item("BRSAcctID") = CType(TXTBRSAcctID, TextBox).Text.ToString()
+                .Item("BRSAcctID") = TXTBRSAcctID.Text.ToString()
                 .Item("InstrStat") = CBOInstrStat.SelectedItem.Value.ToString()
                 .Item("InstrStatDt") = TTDInstrStatDt.Text.ToString()
                 .Item("InstrRealzAmt") = TTNInstrRealzAmt.NumericValue
@@ -184,7 +182,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 .Item("InstrDepDt") = LBLInstrDepDt.Text.ToString()
                 .Item("NetTransAmt") = LBLNetTransAmt.Text.ToString()
                 .Item("TotalChequeAmount") = TTNTotalChequeAmount.NumericValue
-                .Item("ToChequeNo") = CType(TTNToChequeNo, TextBox).Text.ToString()
+                .Item("ToChequeNo") = TTNToChequeNo.Text.ToString()
             End With
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 drwTBLCONTROL = dsFlds.Tables("TBLCONTROL").NewRow()
@@ -196,7 +194,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 .Item("ToDate") = TTDToDate.Text.ToString()
                 .Item("ValueDate") = TTDValueDate.Text.ToString()
                 .Item("OpBrId") = HDNOpBrId.Value.ToString()
-                .Item("Select ") = CType(TXTSelect, TextBox).Text.ToString()
+                .Item("Select ") = TXTSelect.Text.ToString()
                 .Item("MultiSelect") = HDNMultiSelect.Value.ToString()
                 .Item("TransDate") = HDNTransDate.Value.ToString()
                 .Item("RealAmt") = HDNRealAmt.Value.ToString()
@@ -267,13 +265,13 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 ' Every value passes through FnChkDBNull before the cast. This is because unsaved
                 ' fields hold DBNull from FnInitDataset.
                 DTXTBrID.Text = CType(FnChkDBNull(.Item("DBrID"), "String"), String)
-                CType(TXTBrID, TextBox).Text = CType(FnChkDBNull(.Item("BrID"), "String"), String)
-                CType(TXTFrmBrID, TextBox).Text = CType(FnChkDBNull(.Item("FrmBrID"), "String"), String)
-                CType(TXTToBrID, TextBox).Text = CType(FnChkDBNull(.Item("ToBrID"), "String"), String)
+                TXTBrID.Text = CType(FnChkDBNull(.Item("BrID"), "String"), String)
+                TXTFrmBrID.Text = CType(FnChkDBNull(.Item("FrmBrID"), "String"), String)
+                TXTToBrID.Text = CType(FnChkDBNull(.Item("ToBrID"), "String"), String)
                 DTXTBRSPrdId.Text = CType(FnChkDBNull(.Item("DBRSPrdId"), "String"), String)
-                CType(TXTBRSPrdId, TextBox).Text = CType(FnChkDBNull(.Item("BRSPrdId"), "String"), String)
+                TXTBRSPrdId.Text = CType(FnChkDBNull(.Item("BRSPrdId"), "String"), String)
                 DTXTBRSAcctID.Text = CType(FnChkDBNull(.Item("DBRSAcctID"), "String"), String)
-                CType(TXTBRSAcctID, TextBox).Text = CType(FnChkDBNull(.Item("BRSAcctID"), "String"), String)
+                TXTBRSAcctID.Text = CType(FnChkDBNull(.Item("BRSAcctID"), "String"), String)
                 ' Previous selections are cleared before one item is marked. A DropDownList throws
                 ' when more than one item is marked as selected.
                 CBOInstrStat.ClearSelection()
@@ -281,8 +279,8 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 TTDInstrStatDt.Text = CType(FnChkDBNull(.Item("InstrStatDt"), "String"), String)
                 ' Double columns are cast to String, so the text shows the default numeric
                 ' formatting rather than the format the user typed.
-                CType(TTNInstrRealzAmt, TextBox).Text = CType(FnChkDBNull(.Item("InstrRealzAmt"), "Double"), String)
-                CType(TTNCommAmt, TextBox).Text = CType(FnChkDBNull(.Item("CommAmt"), "Double"), String)
+                TTNInstrRealzAmt.Text = CType(FnChkDBNull(.Item("InstrRealzAmt"), "Double"), String)
+                TTNCommAmt.Text = CType(FnChkDBNull(.Item("CommAmt"), "Double"), String)
                 ' Reason is set through Text, while InstrStat is set by marking the matched item.
                 ' Both are read back on save from SelectedItem.Value.
                 CBOReason.Text = CType(FnChkDBNull(.Item("Reason"), "String"), String)
@@ -296,8 +294,8 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 LBLInstrAmt.Text = CType(FnChkDBNull(.Item("InstrAmt"), "String"), String)
                 LBLInstrDepDt.Text = CType(FnChkDBNull(.Item("InstrDepDt"), "String"), String)
                 LBLNetTransAmt.Text = CType(FnChkDBNull(.Item("NetTransAmt"), "String"), String)
-                CType(TTNTotalChequeAmount, TextBox).Text = CType(FnChkDBNull(.Item("TotalChequeAmount"), "Double"), String)
-                CType(TTNToChequeNo, TextBox).Text = CType(FnChkDBNull(.Item("ToChequeNo"), "String"), String)
+                TTNTotalChequeAmount.Text = CType(FnChkDBNull(.Item("TotalChequeAmount"), "Double"), String)
+                TTNToChequeNo.Text = CType(FnChkDBNull(.Item("ToChequeNo"), "String"), String)
             End With
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 Dim drwTBLCONTROL As DataRow = dsFlds.Tables("TBLCONTROL").NewRow()
@@ -309,7 +307,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 TTDToDate.Text = CType(FnChkDBNull(.Item("ToDate"), "String"), String)
                 TTDValueDate.Text = CType(FnChkDBNull(.Item("ValueDate"), "String"), String)
                 HDNOpBrId.Value = CType(FnChkDBNull(.Item("OpBrId"), "String"), String)
-                CType(TXTSelect, TextBox).Text = CType(FnChkDBNull(.Item("Select "), "String"), String)
+                TXTSelect.Text = CType(FnChkDBNull(.Item("Select "), "String"), String)
                 HDNMultiSelect.Value = CType(FnChkDBNull(.Item("MultiSelect"), "String"), String)
                 HDNTransDate.Value = CType(FnChkDBNull(.Item("TransDate"), "String"), String)
                 HDNRealAmt.Value = CType(FnChkDBNull(.Item("RealAmt"), "String"), String)
@@ -345,7 +343,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 LBLAcctID.Text = CType(FnChkDBNull(.Item("AcctID"), "String"), String)
                 LBLAMT.Text = CType(FnChkDBNull(.Item("AMT"), "String"), String)
                 LBLOprtnID.Text = CType(FnChkDBNull(.Item("OprtnID"), "String"), String)
-                CType(TTNAcctRealzAmt, TextBox).Text = CType(FnChkDBNull(.Item("AcctRealzAmt"), "Double"), String)
+                TTNAcctRealzAmt.Text = CType(FnChkDBNull(.Item("AcctRealzAmt"), "Double"), String)
                 ' Remarks is decoded here because the save encodes it with the same objEncoder.
                 ' The two calls must stay paired, or the text will come back still encoded or be
                 ' decoded twice.

@@ -393,11 +393,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             For intI = 3 To intLength Step 1
                 Select Case intI
                     Case 3
-                        DirectCast(TXTBrID, TextBox).Text = StrValue(3).ToString
+                        TXTBrID.Text = StrValue(3).ToString
                     Case 4
-                        DirectCast(TXTBRSPrdId, TextBox).Text = StrValue(4).ToString
+                        TXTBRSPrdId.Text = StrValue(4).ToString
                     Case 5
-                        DirectCast(TXTBRSAcctID, TextBox).Text = StrValue(5).ToString
+                        TXTBRSAcctID.Text = StrValue(5).ToString
                     Case 6
                         TTDUptoDate.Text = StrValue(6).ToString()
                     Case 7

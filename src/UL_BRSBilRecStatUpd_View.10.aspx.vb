@@ -133,11 +133,11 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             End If
             drwDetail = dsFlds.Tables("BRS_tBillsReceivDet").Rows(0)
             drwDetail("DBrID") = DTXTBrID.Text.ToString()
-            drwDetail("BrID") = CType(TXTBrID, TextBox).Text.ToString()
+            drwDetail("BrID") = TXTBrID.Text.ToString()
             drwDetail("DBRSPrdId") = DTXTBRSPrdId.Text.ToString()
-            drwDetail("BRSPrdId") = CType(TXTBRSPrdId, TextBox).Text.ToString()
+            drwDetail("BRSPrdId") = TXTBRSPrdId.Text.ToString()
             drwDetail("DBRSAcctID") = DTXTBRSAcctID.Text.ToString()
-            drwDetail("BRSAcctID") = CType(TXTBRSAcctID, TextBox).Text.ToString()
+            drwDetail("BRSAcctID") = TXTBRSAcctID.Text.ToString()
             drwDetail("InstrStat") = VLBInstrStat.Text.ToString()
             drwDetail("InstrStatDt") = VLBInstrStatDt.Text.ToString()
             drwDetail("InstrRealzAmt") = Val(VLBInstrRealzAmt.Text)
@@ -230,11 +230,11 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             End If
             drwDetail = dsFlds.Tables("BRS_tBillsReceivDet").Rows(0)
             DTXTBrID.Text = FnChkDBNull(drwDetail("DBrID"), "String")
-            CType(TXTBrID, TextBox).Text = FnChkDBNull(drwDetail("BrID"), "String")
+            TXTBrID.Text = FnChkDBNull(drwDetail("BrID"), "String")
             DTXTBRSPrdId.Text = FnChkDBNull(drwDetail("DBRSPrdId"), "String")
-            CType(TXTBRSPrdId, TextBox).Text = FnChkDBNull(drwDetail("BRSPrdId"), "String")
+            TXTBRSPrdId.Text = FnChkDBNull(drwDetail("BRSPrdId"), "String")
             DTXTBRSAcctID.Text = FnChkDBNull(drwDetail("DBRSAcctID"), "String")
-            CType(TXTBRSAcctID, TextBox).Text = FnChkDBNull(drwDetail("BRSAcctID"), "String")
+            TXTBRSAcctID.Text = FnChkDBNull(drwDetail("BRSAcctID"), "String")
             VLBInstrStat.Text = FnChkDBNull(drwDetail("InstrStat"), "String")
             VLBInstrStatDt.Text = FnChkDBNull(drwDetail("InstrStatDt"), "String")
             VLBInstrRealzAmt.Text = FnChkDBNull(drwDetail("InstrRealzAmt"), "Double")
@@ -374,9 +374,9 @@ Partial Public Class UL_BRSBilRecStatUpd_View
         Try
             DTXTBrID.Text = ""
             DTXTBRSPrdId.Text = ""
-            CType(TXTBRSPrdId, TextBox).Text = ""
+            TXTBRSPrdId.Text = ""
             DTXTBRSAcctID.Text = ""
-            CType(TXTBRSAcctID, TextBox).Text = ""
+            TXTBRSAcctID.Text = ""
             TTDUptoDate.Text = ""
         Catch
             Throw

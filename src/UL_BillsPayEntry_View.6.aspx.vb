@@ -35,9 +35,9 @@ Partial Public Class UL_BillsPayEntry_View
             ' row when BRS_tBillsPayableDet is empty. Without it Rows(0) would throw on a fresh
             ' dataset.
             dtrBRS_tBillsPayableDet = dsFlds.Tables("BRS_tBillsPayableDet").Rows(0)
-            dtrBRS_tBillsPayableDet.Item("BrID") = CType(TXTBrID, TextBox).Text.ToString
-            dtrBRS_tBillsPayableDet.Item("BRSPrdID") = CType(TXTBRSPrdID, TextBox).Text.ToString
-            dtrBRS_tBillsPayableDet.Item("BRSAcctId") = CType(TXTBRSAcctId, TextBox).Text.ToString
+            dtrBRS_tBillsPayableDet.Item("BrID") = TXTBrID.Text.ToString
+            dtrBRS_tBillsPayableDet.Item("BRSPrdID") = TXTBRSPrdID.Text.ToString
+            dtrBRS_tBillsPayableDet.Item("BRSAcctId") = TXTBRSAcctId.Text.ToString
             dtrBRS_tBillsPayableDet.Item("BRDID") = VLBBRDID.Text.ToString
             dtrBRS_tBillsPayableDet.Item("InstrTypCd") = VLBInstrTypCd.Text.ToString
             dtrBRS_tBillsPayableDet.Item("InstrNo") = VLBInstrNo.Text.ToString
@@ -55,8 +55,8 @@ Partial Public Class UL_BillsPayEntry_View
             ' totals XML, the deleted rows and the record count. Its row is handled through the
             ' dtrTblOMTask variable.
             dtrTblOMTask = dsFlds.Tables("TBLCONTROL").Rows(0)
-            dtrTblOMTask.Item("FrmDt") = CType(BPAFrmDt, TextBox).Text.ToString
-            dtrTblOMTask.Item("ToDt") = CType(BPAToDt, TextBox).Text.ToString
+            dtrTblOMTask.Item("FrmDt") = BPAFrmDt.Text.ToString
+            dtrTblOMTask.Item("ToDt") = BPAToDt.Text.ToString
             dtrTblOMTask.Item("PayDet_GrdXml") = GRDPayDet.GetGridXml
             dtrTblOMTask.Item("PayDet_TotXml") = GRDPayDet.GetTotXml
             dtrTblOMTask.Item("PayDet_DelRows") = GRDPayDet.GetDelRows
@@ -128,9 +128,9 @@ Partial Public Class UL_BillsPayEntry_View
             If dsFlds.Tables("BRS_tBillsPayableDet").Rows.Count <= 0 Then dtrFrmRow = dsFlds.Tables("BRS_tBillsPayableDet").NewRow() : dsFlds.Tables("BRS_tBillsPayableDet").Rows.Add(dtrFrmRow)
             dtrBRS_tBillsPayableDet = dsFlds.Tables("BRS_tBillsPayableDet").Rows(0)
 
-            CType(TXTBrID, TextBox).Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BrID"), "String")
-            CType(TXTBRSPrdID, TextBox).Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BRSPrdID"), "String")
-            CType(TXTBRSAcctId, TextBox).Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BRSAcctId"), "String")
+            TXTBrID.Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BrID"), "String")
+            TXTBRSPrdID.Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BRSPrdID"), "String")
+            TXTBRSAcctId.Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BRSAcctId"), "String")
             VLBBRDID.Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("BRDID"), "String")
             VLBInstrTypCd.Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("InstrTypCd"), "String")
             VLBInstrNo.Text = FnChkDBNull(dtrBRS_tBillsPayableDet.Item("InstrNo"), "String")
@@ -144,8 +144,8 @@ Partial Public Class UL_BillsPayEntry_View
 
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then dtrControl = dsFlds.Tables("TBLCONTROL").NewRow() : dsFlds.Tables("TBLCONTROL").Rows.Add(dtrControl)
             dtrTblOMTask = dsFlds.Tables("TBLCONTROL").Rows(0)
-            CType(BPAFrmDt, TextBox).Text = FnChkDBNull(dtrTblOMTask.Item("FrmDt"), "String")
-            CType(BPAToDt, TextBox).Text = FnChkDBNull(dtrTblOMTask.Item("ToDt"), "String")
+            BPAFrmDt.Text = FnChkDBNull(dtrTblOMTask.Item("FrmDt"), "String")
+            BPAToDt.Text = FnChkDBNull(dtrTblOMTask.Item("ToDt"), "String")
             GRDPayDet.GetGridXml = FnChkDBNull(dtrTblOMTask.Item("PayDet_GrdXml"), "String")
             GRDPayDet.GetTotXml = FnChkDBNull(dtrTblOMTask.Item("PayDet_TotXml"), "String")
             GRDPayDet.GetDelRows = FnChkDBNull(dtrTblOMTask.Item("PayDet_DelRows"), "String")
@@ -238,10 +238,10 @@ Partial Public Class UL_BillsPayEntry_View
     Public Function FnClearKeyCtls()
         Try
             ' TXTBrID is not cleared here and keeps its value.
-            CType(TXTBRSPrdID, TextBox).Text = ""
-            CType(TXTBRSAcctId, TextBox).Text = ""
-            CType(BPAFrmDt, TextBox).Text = ""
-            CType(BPAToDt, TextBox).Text = ""
+            TXTBRSPrdID.Text = ""
+            TXTBRSAcctId.Text = ""
+            BPAFrmDt.Text = ""
+            BPAToDt.Text = ""
         Catch
             Throw
         End Try

@@ -128,9 +128,9 @@ Partial Class UL_clrRetnMark_Add
                 dsFlds.Tables("BRS_tOWClrEntrydtl").Rows.Add(drNewRow)
             End If
             Dim dr1 As DataRow = dsFlds.Tables("BRS_tOWClrEntrydtl").Rows(0)
-            dr1("BRID") = CType(TXTBRID, TextBox).Text.ToString()
-            dr1("InstrNo") = CType(TXTInstrNo, TextBox).Text.ToString()
-            dr1("TxnAmount") = CType(TXTTxnAmount, TextBox).Text.ToString()
+            dr1("BRID") = TXTBRID.Text.ToString()
+            dr1("InstrNo") = TXTInstrNo.Text.ToString()
+            dr1("TxnAmount") = TXTTxnAmount.Text.ToString()
             dr1("ReturnDate") = TTDReturnDate.Text.ToString()
             dr1("ReturnReason") = CBOReturnReason.SelectedItem.Value.ToString()
             If dsFlds.Tables("BRS_tOWClrEntryHdr").Rows.Count <= 0 Then
@@ -150,14 +150,14 @@ Partial Class UL_clrRetnMark_Add
                 dsFlds.Tables("BRS_tOBanks").Rows.Add(drNewRow)
             End If
             Dim dr8 As DataRow = dsFlds.Tables("BRS_tOBanks").Rows(0)
-            dr8("BnkID") = CType(TXTBnkID, TextBox).Text.ToString()
+            dr8("BnkID") = TXTBnkID.Text.ToString()
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 drNewRow = dsFlds.Tables("TBLCONTROL").NewRow()
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drNewRow)
             End If
             Dim dr3 As DataRow = dsFlds.Tables("TBLCONTROL").Rows(0)
-            dr3("returncharge") = CType(TXTreturncharge, TextBox).Text.ToString()
-            dr3("remarks") = CType(TXTremarks, TextBox).Text.ToString()
+            dr3("returncharge") = TXTreturncharge.Text.ToString()
+            dr3("remarks") = TXTremarks.Text.ToString()
             dr3("hidden") = HDNhidden.Value.ToString()
             dr3("DataGrid1") = btnHidden.Value.ToString()
             dr3("GenNum") = HDNGenNum.Value.ToString()
@@ -192,9 +192,9 @@ Partial Class UL_clrRetnMark_Add
                 dsFlds.Tables("BRS_tOWClrEntrydtl").Rows.Add(drNewRow)
             End If
             Dim dr1 As DataRow = dsFlds.Tables("BRS_tOWClrEntrydtl").Rows(0)
-            CType(TXTBRID, TextBox).Text = FnChkDBNull(dr1("BRID"), "String")
-            CType(TXTInstrNo, TextBox).Text = FnChkDBNull(dr1("InstrNo"), "String")
-            CType(TXTTxnAmount, TextBox).Text = FnChkDBNull(dr1("TxnAmount"), "String")
+            TXTBRID.Text = FnChkDBNull(dr1("BRID"), "String")
+            TXTInstrNo.Text = FnChkDBNull(dr1("InstrNo"), "String")
+            TXTTxnAmount.Text = FnChkDBNull(dr1("TxnAmount"), "String")
             TTDReturnDate.Text = FnChkDBNull(dr1("ReturnDate"), "String")
             CBOReturnReason.ClearSelection()
             CBOReturnReason.Items.FindByValue(FnChkDBNull(dr1("ReturnReason"), "String")).Selected = True
@@ -219,15 +219,15 @@ Partial Class UL_clrRetnMark_Add
                 dsFlds.Tables("BRS_tOBanks").Rows.Add(drNewRow)
             End If
             Dim dr8 As DataRow = dsFlds.Tables("BRS_tOBanks").Rows(0)
-            CType(TXTBnkID, TextBox).Text = FnChkDBNull(dr8("BnkID"), "String")
+            TXTBnkID.Text = FnChkDBNull(dr8("BnkID"), "String")
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 Dim drNewRow As DataRow
                 drNewRow = dsFlds.Tables("TBLCONTROL").NewRow()
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drNewRow)
             End If
             Dim dr3 As DataRow = dsFlds.Tables("TBLCONTROL").Rows(0)
-            CType(TXTreturncharge, TextBox).Text = FnChkDBNull(dr3("returncharge"), "String")
-            CType(TXTremarks, TextBox).Text = FnChkDBNull(dr3("remarks"), "String")
+            TXTreturncharge.Text = FnChkDBNull(dr3("returncharge"), "String")
+            TXTremarks.Text = FnChkDBNull(dr3("remarks"), "String")
             HDNhidden.Value = FnChkDBNull(dr3("hidden"), "String")
             btnHidden.Value = FnChkDBNull(dr3("DataGrid1"), "String")
             If (FnChkDBNull(dr3("DataGrid1"), "String")) <> ("") Then
@@ -272,7 +272,7 @@ Partial Class UL_clrRetnMark_Add
             datagrid1.DataMember = Nothing
             datagrid1.DataBind()
             CBOReturnReason.ClearSelection()
-            CType(TXTremarks, TextBox).Text = ""
+            TXTremarks.Text = ""
             HDNhidden.Value = ""
             btnHidden.Value = ""
             HDN_HDU_PK_ID.Value = ""
@@ -294,9 +294,9 @@ Partial Class UL_clrRetnMark_Add
         Try
             TTDLodgementdate.Text = ""
             CBODescr.ClearSelection()
-            CType(TXTInstrNo, TextBox).Text = ""
-            CType(TXTBnkID, TextBox).Text = ""
-            CType(TXTTxnAmount, TextBox).Text = ""
+            TXTInstrNo.Text = ""
+            TXTBnkID.Text = ""
+            TXTTxnAmount.Text = ""
         Catch
             Throw
         End Try
