@@ -56,104 +56,104 @@ Partial Class UL_BRSBilRecStatUpd_Add
 #Region "Procedure For Initialising the enterprise variable value"
     Private Sub procInitEntVar()
         Try
-            ReDim ColnEntVar(23)
-            ColnEntVar(0) = New Collection
-            ColnEntVar(0).Add(Session("evUsrId"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(0).Add("evUsrId", "NAME", Nothing, Nothing)
+            ReDim ColnEntVar(enumColnEntVar.Cnt - 1)
+            ColnEntVar(enumColnEntVar.evUsrId) = New Collection
+            ColnEntVar(enumColnEntVar.evUsrId).Add(Session("evUsrId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evUsrId).Add("evUsrId", "NAME", Nothing, Nothing)
 
-            ColnEntVar(1) = New Collection
-            ColnEntVar(1).Add(Session("evJobRole"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(1).Add("evJobRole", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evJobRole) = New Collection
+            ColnEntVar(enumColnEntVar.evJobRole).Add(Session("evJobRole"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evJobRole).Add("evJobRole", "NAME", Nothing, Nothing)
 
-            ColnEntVar(2) = New Collection
-            ColnEntVar(2).Add(Session("evLogDt"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(2).Add("evLogDt", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evLogDt) = New Collection
+            ColnEntVar(enumColnEntVar.evLogDt).Add(Session("evLogDt"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evLogDt).Add("evLogDt", "NAME", Nothing, Nothing)
 
-            ColnEntVar(3) = New Collection
-            ColnEntVar(3).Add(Session("evLogTime"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(3).Add("evLogTime", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evLogTime) = New Collection
+            ColnEntVar(enumColnEntVar.evLogTime).Add(Session("evLogTime"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME", Nothing, Nothing)
 
-            ColnEntVar(4) = New Collection
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(4).Add("evMnuId", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evMnuId) = New Collection
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME", Nothing, Nothing)
 
-            ColnEntVar(5) = New Collection
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(5).Add("evScrId", "NAME", Nothing, Nothing)
-
-
-            ColnEntVar(6) = New Collection
-            ColnEntVar(6).Add("Z", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(6).Add("evOprtnTag", "NAME", Nothing, Nothing)
-
-            ColnEntVar(7) = New Collection
-            ColnEntVar(7).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(7).Add("evRecStatus", "NAME", Nothing, Nothing)
-
-            ColnEntVar(8) = New Collection
-            ColnEntVar(8).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(8).Add("evTaskName", "NAME", Nothing, Nothing)
-
-            ColnEntVar(9) = New Collection
-            ColnEntVar(9).Add(Session("evBrId"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(9).Add("evBrId", "NAME", Nothing, Nothing)
-
-            ColnEntVar(10) = New Collection
-            ColnEntVar(10).Add(Session("evBrName"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(10).Add("evBrName", "NAME", Nothing, Nothing)
-
-            ColnEntVar(11) = New Collection
-            ColnEntVar(11).Add(Session("evBusnsDt"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(11).Add("evBusnsDt", "NAME", Nothing, Nothing)
-
-            ColnEntVar(12) = New Collection
-            ColnEntVar(12).Add(Session("evBrCyId"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(12).Add("evBrCyId", "NAME", Nothing, Nothing)
-
-            ColnEntVar(13) = New Collection
-            ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(13).Add("evBrDefLangId", "NAME", Nothing, Nothing)
-
-            ColnEntVar(14) = New Collection
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(14).Add("evAccessRights", "NAME", Nothing, Nothing)
-
-            ColnEntVar(15) = New Collection
-            ColnEntVar(15).Add(Session("evDateTime"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(15).Add("evDateTime", "NAME", Nothing, Nothing)
-
-            ColnEntVar(16) = New Collection
-            ColnEntVar(16).Add(Session("evUsrBrwLang"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(16).Add("evUsrBrwLang", "NAME", Nothing, Nothing)
-
-            ColnEntVar(17) = New Collection
-            ColnEntVar(17).Add(Session.SessionID, "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(17).Add("evGenUniqueID", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evScrId) = New Collection
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME", Nothing, Nothing)
 
 
-            ColnEntVar(18) = New Collection
-            ColnEntVar(18).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(18).Add("evOMSplValue", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
+            ColnEntVar(enumColnEntVar.evOprtnTag).Add("Z", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evOprtnTag).Add("evOprtnTag", "NAME", Nothing, Nothing)
 
-            ColnEntVar(19) = New Collection
-            ColnEntVar(19).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(19).Add("evOMSessionValue", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evRecStatus) = New Collection
+            ColnEntVar(enumColnEntVar.evRecStatus).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evRecStatus).Add("evRecStatus", "NAME", Nothing, Nothing)
 
-            ColnEntVar(20) = New Collection
-            ColnEntVar(20).Add(Session("evCmpName"), "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(20).Add("evCmpName", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evTaskName) = New Collection
+            ColnEntVar(enumColnEntVar.evTaskName).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evTaskName).Add("evTaskName", "NAME", Nothing, Nothing)
 
-            ColnEntVar(21) = New Collection
-            ColnEntVar(21).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(21).Add("evRecModifiedStatus", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBrId) = New Collection
+            ColnEntVar(enumColnEntVar.evBrId).Add(Session("evBrId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBrId).Add("evBrId", "NAME", Nothing, Nothing)
 
-            ColnEntVar(22) = New Collection
-            ColnEntVar(22).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(22).Add("evModifiedBy", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBrName) = New Collection
+            ColnEntVar(enumColnEntVar.evBrName).Add(Session("evBrName"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBrName).Add("evBrName", "NAME", Nothing, Nothing)
 
-            ColnEntVar(23) = New Collection
-            ColnEntVar(23).Add("", "INNERTEXT", Nothing, Nothing)
-            ColnEntVar(23).Add("evModifiedDate", "NAME", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBusnsDt) = New Collection
+            ColnEntVar(enumColnEntVar.evBusnsDt).Add(Session("evBusnsDt"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBusnsDt).Add("evBusnsDt", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evBrCyId) = New Collection
+            ColnEntVar(enumColnEntVar.evBrCyId).Add(Session("evBrCyId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBrCyId).Add("evBrCyId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evBrDefLangId) = New Collection
+            ColnEntVar(enumColnEntVar.evBrDefLangId).Add(Session("evBrDefLangId"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evDateTime) = New Collection
+            ColnEntVar(enumColnEntVar.evDateTime).Add(Session("evDateTime"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evDateTime).Add("evDateTime", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evUsrBrwLang) = New Collection
+            ColnEntVar(enumColnEntVar.evUsrBrwLang).Add(Session("evUsrBrwLang"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evUsrBrwLang).Add("evUsrBrwLang", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evGenUniqueID) = New Collection
+            ColnEntVar(enumColnEntVar.evGenUniqueID).Add(Session.SessionID, "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evGenUniqueID).Add("evGenUniqueID", "NAME", Nothing, Nothing)
+
+
+            ColnEntVar(enumColnEntVar.evOMSplValue) = New Collection
+            ColnEntVar(enumColnEntVar.evOMSplValue).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evOMSplValue).Add("evOMSplValue", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evOMSessionValue) = New Collection
+            ColnEntVar(enumColnEntVar.evOMSessionValue).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evOMSessionValue).Add("evOMSessionValue", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evCmpName) = New Collection
+            ColnEntVar(enumColnEntVar.evCmpName).Add(Session("evCmpName"), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evCmpName).Add("evCmpName", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus) = New Collection
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus).Add("evRecModifiedStatus", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evModifiedBy) = New Collection
+            ColnEntVar(enumColnEntVar.evModifiedBy).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evModifiedBy).Add("evModifiedBy", "NAME", Nothing, Nothing)
+
+            ColnEntVar(enumColnEntVar.evModifiedDate) = New Collection
+            ColnEntVar(enumColnEntVar.evModifiedDate).Add("", "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evModifiedDate).Add("evModifiedDate", "NAME", Nothing, Nothing)
         Catch ex As Exception
             Throw
         End Try

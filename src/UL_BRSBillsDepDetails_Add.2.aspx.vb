@@ -126,125 +126,125 @@ Partial Public Class UL_BRSBillsDepDetails_Add
             ColnEntVar = New Collection(23) {}
 
             'User Id
-            ColnEntVar(0) = New Collection()
-            ColnEntVar(0).Add(Session("evUsrId"), "INNERTEXT")
-            ColnEntVar(0).Add("evUsrId", "NAME")
+            ColnEntVar(enumColnEntVar.evUsrId) = New Collection()
+            ColnEntVar(enumColnEntVar.evUsrId).Add(Session("evUsrId"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evUsrId).Add("evUsrId", "NAME")
 
             'Job Role
-            ColnEntVar(1) = New Collection()
-            ColnEntVar(1).Add(Session("evJobRole"), "INNERTEXT")
-            ColnEntVar(1).Add("evJobRole", "NAME")
+            ColnEntVar(enumColnEntVar.evJobRole) = New Collection()
+            ColnEntVar(enumColnEntVar.evJobRole).Add(Session("evJobRole"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evJobRole).Add("evJobRole", "NAME")
 
             'Log Date
-            ColnEntVar(2) = New Collection()
-            ColnEntVar(2).Add(Session("evLogDt"), "INNERTEXT")
-            ColnEntVar(2).Add("evLogDt", "NAME")
+            ColnEntVar(enumColnEntVar.evLogDt) = New Collection()
+            ColnEntVar(enumColnEntVar.evLogDt).Add(Session("evLogDt"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evLogDt).Add("evLogDt", "NAME")
 
             'Log Time
-            ColnEntVar(3) = New Collection()
-            ColnEntVar(3).Add(Session("evLogTime"), "INNERTEXT")
-            ColnEntVar(3).Add("evLogTime", "NAME")
+            ColnEntVar(enumColnEntVar.evLogTime) = New Collection()
+            ColnEntVar(enumColnEntVar.evLogTime).Add(Session("evLogTime"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             'Menu Id
-            ColnEntVar(4) = New Collection()
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
-            ColnEntVar(4).Add("evMnuId", "NAME")
+            ColnEntVar(enumColnEntVar.evMnuId) = New Collection()
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             'Screen Id
-            ColnEntVar(5) = New Collection()
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
-            ColnEntVar(5).Add("evScrId", "NAME")
+            ColnEntVar(enumColnEntVar.evScrId) = New Collection()
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             'Operation Tag
-            ColnEntVar(6) = New Collection()
-            ColnEntVar(6).Add("Z", "INNERTEXT")
-            ColnEntVar(6).Add("evOprtnTag", "NAME")
+            ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection()
+            ColnEntVar(enumColnEntVar.evOprtnTag).Add("Z", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evOprtnTag).Add("evOprtnTag", "NAME")
 
 
             'Record Status
-            ColnEntVar(7) = New Collection()
-            ColnEntVar(7).Add("", "INNERTEXT")
-            ColnEntVar(7).Add("evRecStatus", "NAME")
+            ColnEntVar(enumColnEntVar.evRecStatus) = New Collection()
+            ColnEntVar(enumColnEntVar.evRecStatus).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evRecStatus).Add("evRecStatus", "NAME")
 
             'Task Name
-            ColnEntVar(8) = New Collection()
-            ColnEntVar(8).Add("", "INNERTEXT")
-            ColnEntVar(8).Add("evTaskName", "NAME")
+            ColnEntVar(enumColnEntVar.evTaskName) = New Collection()
+            ColnEntVar(enumColnEntVar.evTaskName).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evTaskName).Add("evTaskName", "NAME")
 
             'Branch Id
-            ColnEntVar(9) = New Collection()
-            ColnEntVar(9).Add(Session("evBrId"), "INNERTEXT")
-            ColnEntVar(9).Add("evBrId", "NAME")
+            ColnEntVar(enumColnEntVar.evBrId) = New Collection()
+            ColnEntVar(enumColnEntVar.evBrId).Add(Session("evBrId"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evBrId).Add("evBrId", "NAME")
 
             'Branch Name
-            ColnEntVar(10) = New Collection()
-            ColnEntVar(10).Add(Session("evBrName"), "INNERTEXT")
-            ColnEntVar(10).Add("evBrName", "NAME")
+            ColnEntVar(enumColnEntVar.evBrName) = New Collection()
+            ColnEntVar(enumColnEntVar.evBrName).Add(Session("evBrName"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evBrName).Add("evBrName", "NAME")
 
             'Business Date
-            ColnEntVar(11) = New Collection()
-            ColnEntVar(11).Add(Session("evBusnsDt"), "INNERTEXT")
-            ColnEntVar(11).Add("evBusnsDt", "NAME")
+            ColnEntVar(enumColnEntVar.evBusnsDt) = New Collection()
+            ColnEntVar(enumColnEntVar.evBusnsDt).Add(Session("evBusnsDt"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evBusnsDt).Add("evBusnsDt", "NAME")
 
             'Branch country Id
-            ColnEntVar(12) = New Collection()
-            ColnEntVar(12).Add(Session("evBrCyId"), "INNERTEXT")
-            ColnEntVar(12).Add("evBrCyId", "NAME")
+            ColnEntVar(enumColnEntVar.evBrCyId) = New Collection()
+            ColnEntVar(enumColnEntVar.evBrCyId).Add(Session("evBrCyId"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evBrCyId).Add("evBrCyId", "NAME")
 
             'Default language Id
-            ColnEntVar(13) = New Collection()
-            ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT")
-            ColnEntVar(13).Add("evBrDefLangId", "NAME")
+            ColnEntVar(enumColnEntVar.evBrDefLangId) = New Collection()
+            ColnEntVar(enumColnEntVar.evBrDefLangId).Add(Session("evBrDefLangId"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             'Access Rights
-            ColnEntVar(14) = New Collection()
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
-            ColnEntVar(14).Add("evAccessRights", "NAME")
+            ColnEntVar(enumColnEntVar.evAccessRights) = New Collection()
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             'Date Time
-            ColnEntVar(15) = New Collection()
-            ColnEntVar(15).Add(Session("evDateTime"), "INNERTEXT")
-            ColnEntVar(15).Add("evDateTime", "NAME")
+            ColnEntVar(enumColnEntVar.evDateTime) = New Collection()
+            ColnEntVar(enumColnEntVar.evDateTime).Add(Session("evDateTime"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evDateTime).Add("evDateTime", "NAME")
 
             'User Browser Language 
-            ColnEntVar(16) = New Collection()
-            ColnEntVar(16).Add(Session("evUsrBrwLang"), "INNERTEXT")
-            ColnEntVar(16).Add("evUsrBrwLang", "NAME")
+            ColnEntVar(enumColnEntVar.evUsrBrwLang) = New Collection()
+            ColnEntVar(enumColnEntVar.evUsrBrwLang).Add(Session("evUsrBrwLang"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evUsrBrwLang).Add("evUsrBrwLang", "NAME")
 
             'SessionId 
-            ColnEntVar(17) = New Collection()
-            ColnEntVar(17).Add(Session.SessionID, "INNERTEXT")
-            ColnEntVar(17).Add("evGenUniqueID", "NAME")
+            ColnEntVar(enumColnEntVar.evGenUniqueID) = New Collection()
+            ColnEntVar(enumColnEntVar.evGenUniqueID).Add(Session.SessionID, "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evGenUniqueID).Add("evGenUniqueID", "NAME")
 
             'OM Speical Value 
-            ColnEntVar(18) = New Collection()
-            ColnEntVar(18).Add("", "INNERTEXT")
-            ColnEntVar(18).Add("evOMSplValue", "NAME")
+            ColnEntVar(enumColnEntVar.evOMSplValue) = New Collection()
+            ColnEntVar(enumColnEntVar.evOMSplValue).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evOMSplValue).Add("evOMSplValue", "NAME")
 
             'OM Session Value
-            ColnEntVar(19) = New Collection()
-            ColnEntVar(19).Add("", "INNERTEXT")
-            ColnEntVar(19).Add("evOMSessionValue", "NAME")
+            ColnEntVar(enumColnEntVar.evOMSessionValue) = New Collection()
+            ColnEntVar(enumColnEntVar.evOMSessionValue).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evOMSessionValue).Add("evOMSessionValue", "NAME")
 
             'Company Name
-            ColnEntVar(20) = New Collection()
-            ColnEntVar(20).Add(Session("evCmpName"), "INNERTEXT")
-            ColnEntVar(20).Add("evCmpName", "NAME")
+            ColnEntVar(enumColnEntVar.evCmpName) = New Collection()
+            ColnEntVar(enumColnEntVar.evCmpName).Add(Session("evCmpName"), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evCmpName).Add("evCmpName", "NAME")
 
             'OM - Record Modified Status
-            ColnEntVar(21) = New Collection()
-            ColnEntVar(21).Add("", "INNERTEXT")
-            ColnEntVar(21).Add("evRecModifiedStatus", "NAME")
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus) = New Collection()
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus).Add("evRecModifiedStatus", "NAME")
 
             'OM - Modified By
-            ColnEntVar(22) = New Collection()
-            ColnEntVar(22).Add("", "INNERTEXT")
-            ColnEntVar(22).Add("evModifiedBy", "NAME")
+            ColnEntVar(enumColnEntVar.evModifiedBy) = New Collection()
+            ColnEntVar(enumColnEntVar.evModifiedBy).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evModifiedBy).Add("evModifiedBy", "NAME")
 
             'OM - Modified Date
-            ColnEntVar(23) = New Collection()
-            ColnEntVar(23).Add("", "INNERTEXT")
-            ColnEntVar(23).Add("evModifiedDate", "NAME")
+            ColnEntVar(enumColnEntVar.evModifiedDate) = New Collection()
+            ColnEntVar(enumColnEntVar.evModifiedDate).Add("", "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evModifiedDate).Add("evModifiedDate", "NAME")
         Catch
             Throw
         End Try

@@ -160,107 +160,107 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
     Private Sub procInitEntVar()
 
         Try
-            ReDim ColnEntVar(23) ''number of fields in the page
-            ColnEntVar(0) = New Collection
-            ColnEntVar(0).Add(Session("evUsrId"), "INNERTEXT") ''UserId
-            ColnEntVar(0).Add("evUsrId", "NAME")
+            ReDim ColnEntVar(enumColnEntVar.Cnt - 1) ''number of fields in the page
+            ColnEntVar(enumColnEntVar.evUsrId) = New Collection
+            ColnEntVar(enumColnEntVar.evUsrId).Add(Session("evUsrId"), "INNERTEXT") ''UserId
+            ColnEntVar(enumColnEntVar.evUsrId).Add("evUsrId", "NAME")
 
-            ColnEntVar(1) = New Collection
-            ColnEntVar(1).Add(Session("evJobRole"), "INNERTEXT") ''UserRole
-            ColnEntVar(1).Add("evJobRole", "NAME")
+            ColnEntVar(enumColnEntVar.evJobRole) = New Collection
+            ColnEntVar(enumColnEntVar.evJobRole).Add(Session("evJobRole"), "INNERTEXT") ''UserRole
+            ColnEntVar(enumColnEntVar.evJobRole).Add("evJobRole", "NAME")
 
-            ColnEntVar(2) = New Collection
-            ColnEntVar(2).Add(Session("evLogDt"), "INNERTEXT") ''LoginDate
-            ColnEntVar(2).Add("evLogDt", "NAME")
+            ColnEntVar(enumColnEntVar.evLogDt) = New Collection
+            ColnEntVar(enumColnEntVar.evLogDt).Add(Session("evLogDt"), "INNERTEXT") ''LoginDate
+            ColnEntVar(enumColnEntVar.evLogDt).Add("evLogDt", "NAME")
 
-            ColnEntVar(3) = New Collection
-            ColnEntVar(3).Add(Session("evLogTime"), "INNERTEXT") ''LoginTime
-            ColnEntVar(3).Add("evLogTime", "NAME")
+            ColnEntVar(enumColnEntVar.evLogTime) = New Collection
+            ColnEntVar(enumColnEntVar.evLogTime).Add(Session("evLogTime"), "INNERTEXT") ''LoginTime
+            ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
-            ColnEntVar(4) = New Collection
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT") ''Module Id
-            ColnEntVar(4).Add("evMnuId", "NAME")
-
-
-            ColnEntVar(5) = New Collection
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT") ''Screen Id 
-            ColnEntVar(5).Add("evScrId", "NAME")
-
-            ColnEntVar(6) = New Collection
-            ColnEntVar(6).Add("Z", "INNERTEXT") ''OprtnTag (either M,Z or V)
-            ColnEntVar(6).Add("evOprtnTag", "NAME")
+            ColnEntVar(enumColnEntVar.evMnuId) = New Collection
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT") ''Module Id
+            ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
 
-            ColnEntVar(7) = New Collection
-            ColnEntVar(7).Add("", "INNERTEXT") ''RecStatus
-            ColnEntVar(7).Add("evRecStatus", "NAME")
+            ColnEntVar(enumColnEntVar.evScrId) = New Collection
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT") ''Screen Id 
+            ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
-            ColnEntVar(8) = New Collection
-            ColnEntVar(8).Add("", "INNERTEXT") ''TaskName
-            ColnEntVar(8).Add("evTaskName", "NAME")
-
-            ColnEntVar(9) = New Collection
-            ColnEntVar(9).Add(Session("evBrId"), "INNERTEXT") ''Branch Id
-            ColnEntVar(9).Add("evBrId", "NAME")
-
-            ColnEntVar(10) = New Collection
-            ColnEntVar(10).Add(Session("evBrName"), "INNERTEXT") ''Branch Name
-            ColnEntVar(10).Add("evBrName", "NAME")
-
-            ColnEntVar(11) = New Collection
-            ColnEntVar(11).Add(Session("evBusnsDt"), "INNERTEXT") ''Business Date
-            ColnEntVar(11).Add("evBusnsDt", "NAME")
-
-            ColnEntVar(12) = New Collection
-            ColnEntVar(12).Add(Session("evBrCyId"), "INNERTEXT") ''Currency
-            ColnEntVar(12).Add("evBrCyId", "NAME")
-
-            ColnEntVar(13) = New Collection
-            ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT") ''Branch Default Lang
-            ColnEntVar(13).Add("evBrDefLangId", "NAME")
-
-            ColnEntVar(14) = New Collection
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT") ''Access Rights 
-            ColnEntVar(14).Add("evAccessRights", "NAME")
-
-            ColnEntVar(15) = New Collection
-            ColnEntVar(15).Add(Session("evDateTime"), "INNERTEXT") ''DATE and Time
-            ColnEntVar(15).Add("evDateTime", "NAME")
-
-            ColnEntVar(16) = New Collection
-            ColnEntVar(16).Add(Session("evUsrBrwLang"), "INNERTEXT") ''Browser Language
-            ColnEntVar(16).Add("evUsrBrwLang", "NAME")
-
-            ColnEntVar(17) = New Collection
-            ColnEntVar(17).Add(Session.SessionID, "INNERTEXT") ''GenUniqueID
-            ColnEntVar(17).Add("evGenUniqueID", "NAME")
-
-            ColnEntVar(18) = New Collection
-            ColnEntVar(18).Add("", "INNERTEXT") ''Used only for OM_MainForm Manager to build link values
-            ColnEntVar(18).Add("evOMSplValue", "NAME")
-
-            ColnEntVar(19) = New Collection
-            ColnEntVar(19).Add("", "INNERTEXT") ''Used only for OM_MainForm Manager to build link values
-            ColnEntVar(19).Add("evOMSessionValue", "NAME")
-
-            ColnEntVar(20) = New Collection
-            ColnEntVar(20).Add(Session("evCmpName"), "INNERTEXT") ''Company Name
-            ColnEntVar(20).Add("evCmpName", "NAME")
+            ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
+            ColnEntVar(enumColnEntVar.evOprtnTag).Add("Z", "INNERTEXT") ''OprtnTag (either M,Z or V)
+            ColnEntVar(enumColnEntVar.evOprtnTag).Add("evOprtnTag", "NAME")
 
 
+            ColnEntVar(enumColnEntVar.evRecStatus) = New Collection
+            ColnEntVar(enumColnEntVar.evRecStatus).Add("", "INNERTEXT") ''RecStatus
+            ColnEntVar(enumColnEntVar.evRecStatus).Add("evRecStatus", "NAME")
+
+            ColnEntVar(enumColnEntVar.evTaskName) = New Collection
+            ColnEntVar(enumColnEntVar.evTaskName).Add("", "INNERTEXT") ''TaskName
+            ColnEntVar(enumColnEntVar.evTaskName).Add("evTaskName", "NAME")
+
+            ColnEntVar(enumColnEntVar.evBrId) = New Collection
+            ColnEntVar(enumColnEntVar.evBrId).Add(Session("evBrId"), "INNERTEXT") ''Branch Id
+            ColnEntVar(enumColnEntVar.evBrId).Add("evBrId", "NAME")
+
+            ColnEntVar(enumColnEntVar.evBrName) = New Collection
+            ColnEntVar(enumColnEntVar.evBrName).Add(Session("evBrName"), "INNERTEXT") ''Branch Name
+            ColnEntVar(enumColnEntVar.evBrName).Add("evBrName", "NAME")
+
+            ColnEntVar(enumColnEntVar.evBusnsDt) = New Collection
+            ColnEntVar(enumColnEntVar.evBusnsDt).Add(Session("evBusnsDt"), "INNERTEXT") ''Business Date
+            ColnEntVar(enumColnEntVar.evBusnsDt).Add("evBusnsDt", "NAME")
+
+            ColnEntVar(enumColnEntVar.evBrCyId) = New Collection
+            ColnEntVar(enumColnEntVar.evBrCyId).Add(Session("evBrCyId"), "INNERTEXT") ''Currency
+            ColnEntVar(enumColnEntVar.evBrCyId).Add("evBrCyId", "NAME")
+
+            ColnEntVar(enumColnEntVar.evBrDefLangId) = New Collection
+            ColnEntVar(enumColnEntVar.evBrDefLangId).Add(Session("evBrDefLangId"), "INNERTEXT") ''Branch Default Lang
+            ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
+
+            ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT") ''Access Rights 
+            ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
+
+            ColnEntVar(enumColnEntVar.evDateTime) = New Collection
+            ColnEntVar(enumColnEntVar.evDateTime).Add(Session("evDateTime"), "INNERTEXT") ''DATE and Time
+            ColnEntVar(enumColnEntVar.evDateTime).Add("evDateTime", "NAME")
+
+            ColnEntVar(enumColnEntVar.evUsrBrwLang) = New Collection
+            ColnEntVar(enumColnEntVar.evUsrBrwLang).Add(Session("evUsrBrwLang"), "INNERTEXT") ''Browser Language
+            ColnEntVar(enumColnEntVar.evUsrBrwLang).Add("evUsrBrwLang", "NAME")
+
+            ColnEntVar(enumColnEntVar.evGenUniqueID) = New Collection
+            ColnEntVar(enumColnEntVar.evGenUniqueID).Add(Session.SessionID, "INNERTEXT") ''GenUniqueID
+            ColnEntVar(enumColnEntVar.evGenUniqueID).Add("evGenUniqueID", "NAME")
+
+            ColnEntVar(enumColnEntVar.evOMSplValue) = New Collection
+            ColnEntVar(enumColnEntVar.evOMSplValue).Add("", "INNERTEXT") ''Used only for OM_MainForm Manager to build link values
+            ColnEntVar(enumColnEntVar.evOMSplValue).Add("evOMSplValue", "NAME")
+
+            ColnEntVar(enumColnEntVar.evOMSessionValue) = New Collection
+            ColnEntVar(enumColnEntVar.evOMSessionValue).Add("", "INNERTEXT") ''Used only for OM_MainForm Manager to build link values
+            ColnEntVar(enumColnEntVar.evOMSessionValue).Add("evOMSessionValue", "NAME")
+
+            ColnEntVar(enumColnEntVar.evCmpName) = New Collection
+            ColnEntVar(enumColnEntVar.evCmpName).Add(Session("evCmpName"), "INNERTEXT") ''Company Name
+            ColnEntVar(enumColnEntVar.evCmpName).Add("evCmpName", "NAME")
 
 
-            ColnEntVar(21) = New Collection
-            ColnEntVar(21).Add("", "INNERTEXT") ''DntCare
-            ColnEntVar(21).Add("evRecModifiedStatus", "NAME")
 
-            ColnEntVar(22) = New Collection
-            ColnEntVar(22).Add("", "INNERTEXT") ''DntCare
-            ColnEntVar(22).Add("evModifiedBy", "NAME")
 
-            ColnEntVar(23) = New Collection
-            ColnEntVar(23).Add("", "INNERTEXT") ''DntCare
-            ColnEntVar(23).Add("evModifiedDate", "NAME")
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus) = New Collection
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus).Add("", "INNERTEXT") ''DntCare
+            ColnEntVar(enumColnEntVar.evRecModifiedStatus).Add("evRecModifiedStatus", "NAME")
+
+            ColnEntVar(enumColnEntVar.evModifiedBy) = New Collection
+            ColnEntVar(enumColnEntVar.evModifiedBy).Add("", "INNERTEXT") ''DntCare
+            ColnEntVar(enumColnEntVar.evModifiedBy).Add("evModifiedBy", "NAME")
+
+            ColnEntVar(enumColnEntVar.evModifiedDate) = New Collection
+            ColnEntVar(enumColnEntVar.evModifiedDate).Add("", "INNERTEXT") ''DntCare
+            ColnEntVar(enumColnEntVar.evModifiedDate).Add("evModifiedDate", "NAME")
         Catch
             Throw
         End Try

@@ -116,7 +116,7 @@ Partial Class UL_BillsPayEntry_View
         Try
             Dim i As Integer
 
-            ReDim ColnEntVar(23)
+            ReDim ColnEntVar(enumColnEntVar.Cnt - 1)
 
             'User ID
             i = 0
