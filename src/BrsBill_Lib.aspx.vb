@@ -250,7 +250,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             Me.ViewState("FocusToCtrl") = Nothing
             ' Drops the parent toolbar action stored in Session under the screen id (segment 2 of
             ' the hidden query value) plus "PrntTlBarAXN".
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             Me.ViewState("OMTaskGroup") = Nothing
 
             FnChangeColValues("evTaskName", "", False)
@@ -362,10 +362,10 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim strMenuPath As String
         Dim strAcronym As String
         Try
-            strModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScreenId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strAcronym = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strScreenId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strAcronym = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             strMsg = FnRetValues()
             If strMsg <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim(), False)
@@ -491,7 +491,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim nodesgrp As XmlNodeList
         Dim strgrp As String
         Try
-            strgrp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strgrp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             For idx = 0 To DView.Count - 1
                 strXpath = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView(idx)("Name")), strgrp.Length + 2) & "']/PageCtlName"
                 ' Names with no matching Table node are skipped. Only the first PageCtlCaption
@@ -519,9 +519,9 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             If Request.QueryString("MID") <> "" Then
                 MenuName = Request.QueryString("MID")
             Else
-                MenuName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                MenuName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
-            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), MenuName, Session("evJobRole"))
+            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), MenuName, Session("evJobRole"))
             ds.DataSetName = "menubars"
             If ds.Tables.Count > 0 Then
                 ds.Tables(0).TableName = "menus"
@@ -596,7 +596,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As XmlDocument)
         Dim strModuleId As String
         Try
-            strModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' Each caption comes from FnAsgnCaptn with a default text, a control key and a
             ' resource read under "<module id>_<key>". For module id M, the branch caption is read
             ' from "M_BrID".

@@ -38,17 +38,17 @@ Partial Public Class UL_IW_EntryScreen_Add
             ' The hidden field holds the page's routing values by position: 1 screen code, 2 menu
             ' page code, 3 parent tab code, 4 ACR. They are sent back as MID, SCR, MPT and ACR
             ' when redirecting to the entry page.
-            strScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strMnuPgCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strParPageTabCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strACRVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strMnuPgCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strParPageTabCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strACRVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Select Case Action
                 Case "F"
                     ' The audit row is written before the action runs, so it is recorded even if
                     ' the action later throws. Only the date is stored, formatted with
                     ' Global_asax.DateFormat.
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Draft")
 
                     ' In view mode the action is not run here. It is handed to the entry page
                     ' instead. The session key made from the menu page code plus "CALLED" tells
@@ -80,7 +80,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 ' View never redirects and always runs in place, whatever the current tag is.
                 Case "V"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "View")
                     FnChangeColValues("evOprtnTag", Action, False)
 
                     ProcMainPgOpenAction()
@@ -88,7 +88,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "D"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Delete")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "D")
@@ -108,7 +108,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                     End If
 
                 Case "N"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Add")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "N")
                         FnChangeColValues("evOprtnTag", Action)
@@ -126,7 +126,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "M"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "M")
                         FnChangeColValues("evOprtnTag", Action)
@@ -147,7 +147,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 ' done just above.
                 Case "Z"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Cancel")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
 
@@ -174,7 +174,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "C"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Confirm")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "C")
@@ -193,7 +193,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "A"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "A")
                         FnChangeColValues("evOprtnTag", Action)
@@ -213,7 +213,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "R"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Reject")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "R")
@@ -234,7 +234,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 ' ProcClearAction runs with the previous tag still set.
                 Case "L"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Clear")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
 
@@ -255,13 +255,13 @@ Partial Public Class UL_IW_EntryScreen_Add
                 ' ProcPrintAction runs, then the saved tag is put back.
                 Case "P"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Print")
                     FnChangeColValues("evOprtnTag", Action)
                     ProcPrintAction()
                     FnChangeColValues("evOprtnTag", ViewState("PreTBAction"))
 
                 Case "H"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "H")
@@ -281,7 +281,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "G"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "G")
@@ -300,7 +300,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
                 Case "U"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "U")
@@ -321,7 +321,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 ' only in the in-place branch.
                 Case "E"
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Execute")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strMnuPgCode & "CALLED", "E")

@@ -28,10 +28,10 @@ Partial Class UL_ECSPrcs_Add
             ' These four values are read by position from the hidden query-string field and used
             ' only to rebuild the edit page URL. Position 1 is also the screen identifier passed
             ' to each audit call.
-            Dim strMID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strSCRCDEV As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim strMID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strSCRCDEV As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim strMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Select Case Action
                 Case "F"
@@ -40,7 +40,7 @@ Partial Class UL_ECSPrcs_Add
                         ' if the action then fails. Only the date is logged, formatted with
                         ' Global_asax.DateFormat, not the time. blnFrmShowMsg True skips this so a
                         ' repeated call after a message is not logged twice.
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
                     ' From view mode no action runs here. The requested code is stored in session
                     ' under the screen code plus "CALLED", the tag is switched, and the edit page
@@ -68,14 +68,14 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "V"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
                     ' View never redirects. It always reopens the main page in place.
                     FnChangeColValues("evOprtnTag", Action)
                     ProcMainPgOpenAction()
                 Case "D"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "D")
@@ -95,7 +95,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "N"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "N")
@@ -118,7 +118,7 @@ Partial Class UL_ECSPrcs_Add
                     ' therefore takes effect on both the redirect and the in-place Modify paths.
                     FnGridProperty(2)
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "M")
@@ -138,7 +138,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "Z"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "Z")
@@ -172,7 +172,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "C"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "C")
@@ -192,7 +192,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "A"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "A")
@@ -212,7 +212,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "R"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "R")
@@ -231,7 +231,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "L"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
 
                     If (FnRtnColValue("evOprtnTag") = "V") Then
@@ -253,7 +253,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "P"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     FnChangeColValues("evOprtnTag", Action)
                     ProcPrintAction()
@@ -262,7 +262,7 @@ Partial Class UL_ECSPrcs_Add
                     FnChangeColValues("evOprtnTag", Me.ViewState("PreTBAction"))
                 Case "H"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "H")
@@ -282,7 +282,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "G"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "G")
@@ -303,7 +303,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "U"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "U")
@@ -323,7 +323,7 @@ Partial Class UL_ECSPrcs_Add
                     End If
                 Case "E"
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRCDEV + "CALLED", "E")

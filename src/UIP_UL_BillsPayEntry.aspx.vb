@@ -29,16 +29,16 @@ Partial Public Class UL_BillsPayEntry_View
         Try
             'to keep the Screen Name and the Screen Type
             ''Page Postback so all the controls loose thier values
-            Dim strPageQryStrVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strLastPageQryStrVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strMenuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim strPageQryStrVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strLastPageQryStrVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim strMenuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             ''''''''''''''''''''''''''''FOR GETDRAFT ACTION '''''''''''''''''''''''''''''''''
             If ToolTxt.Value.Trim = "G" Then
                 'Audit Trail
                 If blnFrmShowMsg = False Then
                     'Call the Audit Trail
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 ''''''''''''AutoGetDraft(Getting Draft with out user action)'''''''''
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -63,7 +63,7 @@ Partial Public Class UL_BillsPayEntry_View
                 'Audit Trail
                 If blnFrmShowMsg = False Then
                     'Call the Audit Trail
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 '''''''''''''AutoGetHistory(Getting History with out user action)''''''''''''''''''
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -90,7 +90,7 @@ Partial Public Class UL_BillsPayEntry_View
                 'Audit Trail
                 If blnFrmShowMsg = False Then
                     'Call the Audit Trail
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -122,7 +122,7 @@ Partial Public Class UL_BillsPayEntry_View
             Dim key As String
             key = Request.Form("txtGetIt").ToUpper
             Dim Row As New Collection
-            Row = objUIFunctions.FnGetItCommon(key, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            Row = objUIFunctions.FnGetItCommon(key, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(Row) Then
                 SetFocus("txtGetIt")
                 Exit Function
@@ -390,25 +390,25 @@ Partial Public Class UL_BillsPayEntry_View
             If Not Request.QueryString("MID") = "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") + "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(strStoreQryStr, 1) + "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(strStoreQryStr, EnumHdrEntities.MENUID) + "|"
             End If
             If Not Request.QueryString("SCR") = "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("SCR") + "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(strStoreQryStr, 2) + "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(strStoreQryStr, EnumHdrEntities.SCRID) + "|"
             End If
             If Not Request.QueryString("MPT") = "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("MPT") + "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(strStoreQryStr, 3) + "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(strStoreQryStr, EnumHdrEntities.MENUPATH) + "|"
             End If
             If Not Request.QueryString("ACR") = "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(strStoreQryStr, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(strStoreQryStr, EnumHdrEntities.ACCESSRIGHTS)
             End If
-            If Not FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) = "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If Not FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) = "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw

@@ -96,7 +96,7 @@ Partial Public Class UL_clrRetnMark_Add
 			'UNIQUEID creation.
 			Session("UNQID") = Session.SessionID
 			'CALLING USER DEFINED FUNCTION FOR GENERATING MENU
-			Dim arrMenuString() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now().Date, Global_asax.DateFormat) + "  " + Now().TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+			Dim arrMenuString() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now().Date, Global_asax.DateFormat) + "  " + Now().TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
 			'If the User is not authorized to write in this procedure then show notification message & Disable the Toolbar & Data entry fields
 			If arrMenuString(0) <> "-1" Then
 				'On IsPostBack it will clear the control,On First PostBack the Control variable will be blank. 
@@ -175,7 +175,7 @@ Partial Public Class UL_clrRetnMark_Add
 				'to save the grid schema  into the view state for preserving the value across postback values
 				ViewState("StrDetXmlSchema") = StrDetXmlSchema
 				' The audit record is written once per screen open, not on postbacks.
-				objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now().Date, Global_asax.DateFormat), "PageLoad")
+				objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now().Date, Global_asax.DateFormat), "PageLoad")
 
 				Dim ldatLodginDate As String = Format(TTDLodgementdate.Text, Global_asax.DateFormat)
 				' Fills the clearing type and return reason lists before view mode can select
@@ -200,7 +200,7 @@ Partial Public Class UL_clrRetnMark_Add
 						' Parent-scoped keys are prefixed with the second part of the hidden
 						' query value. With no saved parent toolbar action there is nothing to
 						' restore, and the storage saves at the end are skipped.
-						Dim strParentTlBarAXN As String = Session(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+						Dim strParentTlBarAXN As String = Session(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
 						If strParentTlBarAXN = "" Then
 							Exit Sub
 						End If
@@ -210,10 +210,10 @@ Partial Public Class UL_clrRetnMark_Add
 						' The parent's dataset is staged in Session("Dsflds"). It is read back
 						' into dsFlds after the toolbar action and then removed, so the second
 						' FnRetriveFromDs reads the restored dataset.
-						Session("Dsflds") = Session(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+						Session("Dsflds") = Session(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
 						FnExecuteTask(False)
 						FnRetriveFromDs()
-						ToolTxt.Value = Session(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+						ToolTxt.Value = Session(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
 						FnToolbarActions(ToolTxt.Value, True)
 						dsFlds = Session("Dsflds")
 						Session.Remove("Dsflds")
@@ -288,7 +288,7 @@ Partial Public Class UL_clrRetnMark_Add
 	''' <remarks></remarks>
 	Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
 		Try
-			Dim StrPrntSessId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+			Dim StrPrntSessId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 			'Revoke all the session variables once the page is rendered
 			If Not IsPostBack Then
 				' The parent's one-time keys are removed after the first render, so a later
@@ -588,7 +588,7 @@ Partial Public Class UL_clrRetnMark_Add
 					End If
 					ViewState.Item("IsFromPostBack") = "False"
 					Dim GetSessVar As String
-					GetSessVar = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+					GetSessVar = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 					Session(GetSessVar + "EntColl") = Nothing
 					Session(GetSessVar + "Dsflds") = Nothing
 					Exit Sub

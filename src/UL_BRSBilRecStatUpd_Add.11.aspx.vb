@@ -33,10 +33,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             ' Positions 1 to 4 of the hidden query string value hold the menu id, screen id, menu
             ' partner id and ACR id. These feed every redirect below, so their order has to match
             ' the order in which they were stored.
-            pstrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) ''Retrieving Current Menu Id
-            pstrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) ''Retrieving Screen Name
-            pstrMenuPartnerId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            pstrAcrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            pstrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) ''Retrieving Current Menu Id
+            pstrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) ''Retrieving Screen Name
+            pstrMenuPartnerId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            pstrAcrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             strTBValue = Action
             Select Case strTBValue
                     '! Case : Draft !
@@ -45,7 +45,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         ' Each audit row records today's date only, formatted with
                         ' Global_asax.DateFormat. The time of day is dropped. The menu id is read
                         ' again from position 1 of the hidden value.
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Draft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Draft")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -74,7 +74,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "V"
                     '! Case : View !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "View")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "View")
                     End If
                     FnChangeColValues("evOprtnTag", Action, False)
                     ProcMainPgOpenAction()
@@ -82,7 +82,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "D"
                     '! Case : Delete !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Delete")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -108,7 +108,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                     '! Case : Add !
 
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Add")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -132,7 +132,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                     '! Case : Edit !
                     FnGridProperty(2)
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Modify")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -157,7 +157,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                     '! Case : Cancel !
                     'Stage When System Returns a Warning-Starts
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Cancel")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
                     ' Cancel differs from the other actions. In view mode, only a non-child page
                     ' redirects, and it exits before the final storage calls. A child page in view
@@ -190,7 +190,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                     '! Case : Confirm !
                     FnGridUpdate()
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Confirm")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -214,7 +214,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "A"
                     '! Case : Approval !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Approval")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -237,7 +237,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "R"
                     '! Case : Reject !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Reject")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -259,7 +259,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "L"
                     '! Case : Clear !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Clear")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Clear")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -281,7 +281,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "P"
                     '! Case : Print !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Print")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     ' Print has no view-mode redirect. The tag holds "P" only while
                     ' ProcPrintAction runs and is then set back to the single character saved in
@@ -292,7 +292,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "H"
                     '! Case : GetHistory !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "History")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "History")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -315,7 +315,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "G"
                     '! Case : GetDraft !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "GetDraft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -338,7 +338,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "U"
                     '! Case : GetUnauthorised !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 
@@ -360,7 +360,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Case "E"
                     '! Case : Execute !
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Execute")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     'Stage When System Returns a Warning-Starts
                     If FnRtnColValue("evOprtnTag") = "V" Then 'new method to check 

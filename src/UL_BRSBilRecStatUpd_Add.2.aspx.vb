@@ -62,7 +62,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             FnGridProperty(1)
             Session("UNQID") = Session.SessionID
 
-            Dim strRtnArray() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay().ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            Dim strRtnArray() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay().ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' Any first element other than "-1" means the menu check failed, and the second
             ' element holds the message. The first request shows it. The postback from the message
             ' page then goes up, because the flag was set on that first request.
@@ -122,7 +122,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 Format(TTDUptoDate.Text, Global_asax.DateFormat)
                 Format(TTDValueDate.Text, Global_asax.DateFormat)
                 FnFillcombo(CBOInstrStat, "Stat")
@@ -145,7 +145,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                         ' The prefix is the second value in HdnPageQryStrVal. Page_PreRender
                         ' removes this PrntTlBarAXN key on first load, so it must be read here in
                         ' Page_Load, before PreRender runs.
-                        sPrntBtnTriggered = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        sPrntBtnTriggered = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         If sPrntBtnTriggered = "" Then
                             Exit Sub
                         Else
@@ -155,10 +155,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                             ' Session("Dsflds") briefly holds the parent's dataset while the task
                             ' and toolbar action run. It is then moved into dsFlds and removed, so
                             ' it is not left behind for later requests.
-                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                             FnExecuteTask(False)
                             FnRetriveFromDs()
-                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             FnToolbarActions(ToolTxt.Value, True)
                             dsFlds = Session("Dsflds")
                             Session.Remove("Dsflds")
@@ -217,7 +217,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
     Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim strJSTest As String, strOLD As String
-            strOLD = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strOLD = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not IsPostBack Then
                 If Not (Session(strOLD & "PrntTlBarAXN") Is Nothing) Then
                     Session.Remove(strOLD & "PrntTlBarAXN")
@@ -357,7 +357,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     If IsChildPage Then Session("BtnTriggered") = "BtnUp"
                     ViewState("IsFromPostBack") = "False"
                     Dim sOldPage As String
-                    sOldPage = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    sOldPage = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                     Session.Item(sOldPage & "EntColl") = Nothing
                     Session.Item(sOldPage & "Dsflds") = Nothing
                     Exit Sub
@@ -410,10 +410,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     Dim UserID, GroupID, SceneId, CorpId As String
                     ' Positions 1 to 4 of HdnPageQryStrVal map to the MID, SCR, MPT and ACR query
                     ' keys of the add page.
-                    UserID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-                    SceneId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    GroupID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-                    CorpId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+                    UserID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+                    SceneId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+                    GroupID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+                    CorpId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
                     ' Passing False leaves the response running, so no ThreadAbortException
                     ' reaches the Catch and the user is not sent to the error page.

@@ -74,11 +74,11 @@ Partial Class UL_BRSBilRecStatUpd_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME", Nothing, Nothing)
 
 
@@ -115,7 +115,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -174,7 +174,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
         Try
 
             dsGetMnu = New DataSet
-            dsGetMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsGetMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If (dsGetMnu.Tables.Count > 0) AndAlso dsGetMnu.Tables(0).Rows.Count > 0 Then
                 drGetMnu = dsGetMnu.Tables(0).Rows(0)
                 StrOutput = HdnPageQryStrVal.Value
@@ -187,7 +187,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
                 If StrMnusTyp = "M" Then
                     StrUpCode = StrLnkStr
                 Else
-                    StrUpCode = StrLnkStr & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrUpCode = StrLnkStr & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrOutput
                 drGetMnu = Nothing
@@ -213,7 +213,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
 
         Try
             dsGetMnu = New DataSet
-            dsGetMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsGetMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If (dsGetMnu.Tables.Count > 0) AndAlso dsGetMnu.Tables(0).Rows.Count > 0 Then
                 drGetMnu = dsGetMnu.Tables(0).Rows(0)
                 strOutput = HdnPageQryStrVal.Value
@@ -226,7 +226,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
                 If StrMnusTyp = "M" Then
                     StrUpCode = StrLnkStr
                 Else
-                    StrUpCode = StrLnkStr & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrUpCode = StrLnkStr & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = strOutput
                 drGetMnu = Nothing
@@ -244,7 +244,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
         Dim strMId As String
 
         Try
-            strMId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strMId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strMId + "EntColl") Is Nothing Then
                 Session.Add(strMId + "EntColl", ColnEntVar)
             Else
@@ -268,7 +268,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
         Dim strScrId As String
 
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrId + "EntColl") Is Nothing Then
                 ColnEntVar = Session(strScrId + "EntColl")
             Else
@@ -285,7 +285,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
         Dim strScrId As String
 
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrId + "Dsflds") Is Nothing Then
                 Session.Add(strScrId + "Dsflds", dsFlds)
             Else
@@ -302,7 +302,7 @@ Partial Class UL_BRSBilRecStatUpd_Add
         Dim strScrId As String
 
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrId + "Dsflds") Is Nothing Then
                 dsFlds = Session(strScrId + "Dsflds")
             End If
@@ -334,9 +334,9 @@ Partial Class UL_BRSBilRecStatUpd_Add
 #Region "Assigning entervalues to control"
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

@@ -88,7 +88,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             ViewState("ClrNonKeyFlds") = True
             ViewState("FocusToCtrl") = Nothing
             'Added to close all open tasks in a page when Cancel/Close button is clicked
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             ' The task group is dropped so no task menu is rebuilt from the cancelled record.
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
@@ -204,10 +204,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim EntityList As String
             Dim ValDtDt As String
 
-            PrdCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            BrnCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            EntityList = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            ValDtDt = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            PrdCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            BrnCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            EntityList = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            ValDtDt = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             RetVal = FnRetValues()
             If RetVal <> "-1" Then
@@ -352,7 +352,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim strXPath As String
             Dim strModulePath As String
 
-            strModulePath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strModulePath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             For i = 0 To DView.Count - 1
 
@@ -395,12 +395,12 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             If Request.QueryString("MID") <> "" Then
                 PageId = Request.QueryString("MID")
             Else
-                PageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                PageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             'Appending current date and time in the User Id as it is used for checking Active sessions
             'Appending StrToolTxt as to get all child tasks of parent task clicked by user
-            DsTmp = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), PageId, Session("evJobRole"))
+            DsTmp = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), PageId, Session("evJobRole"))
 
             ' The DataSet name becomes the root element of the XML from GetXml.
             DsTmp.DataSetName = "menubars"
@@ -500,7 +500,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
         Try
             ' Part 1 of the hidden page value is the prefix for every resource key, giving keys
             ' such as the prefix followed by _BrID.
-            strModule = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strModule = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             strPgTitle = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(strModule & "_PGCaption", strlang, "CAPTION"))
             ' An empty page caption falls back to the product name from the data layer.

@@ -31,10 +31,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim strClkdTBVal As String
             ' Positions 1 to 4 of the hidden query-string value feed MID, SCR, MPT and ACR in the
             ' redirect URLs, in that order.
-            strPgMstLnkIdVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScrIdVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMnuPosVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strClkdTBVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strPgMstLnkIdVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strScrIdVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strMnuPosVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strClkdTBVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Select Case Action
                 Case "F" 'Draft
@@ -42,7 +42,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     ' No audit row is written when the caller passes blnFrmShowMsg as True. Only
                     ' the date is formatted into the audit entry, so the time of day is not
                     ' recorded.
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Draft")
 
                     ' In view mode the action is not run on this page. It is recorded under the
                     ' screen id plus "CALLED", the tag is switched, the state is saved, and the
@@ -79,7 +79,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 ' View never redirects. It always reopens the main page and rebinds the grid.
                 Case "V" 'VIEW
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "View")
 
                     FnChangeColValues("evOprtnTag", Action, False)
                     ProcMainPgOpenAction()
@@ -87,7 +87,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "D" 'Delete
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "D")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -105,7 +105,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "N" 'Add
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Add")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         'Set the Toolbar Value to ADD
@@ -128,7 +128,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     ' This runs before the audit and the view-mode check, so it also happens when
                     ' the request is redirected.
                     FnGridProperty(GridOperation.Modify)
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "M")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -149,7 +149,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 ' through to the child handling below.
                 Case "Z" 'Cancel
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Cancel")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "Z")
@@ -180,7 +180,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     ' The grid is updated before the view-mode check, so pending grid edits are
                     ' applied even when the user is redirected instead of confirming here.
                     FnGridUpdate()
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Confirm")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "C")
@@ -199,7 +199,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "A" 'Approval
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Approval")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "A")
@@ -218,7 +218,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "R" 'Reject
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Reject")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "R")
@@ -239,7 +239,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 ' ProcClearAction.
                 Case "L" 'Clear
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         'Set the Toolbar Value to CLEAR
                         Session.Add(strScrIdVal & "CALLED", "L")
@@ -259,7 +259,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 ' and is then set back, so a print does not replace the current mode.
                 Case "P" 'Print
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Print")
 
                     FnChangeColValues("evOprtnTag", Action, False)
                     ProcPrintAction()
@@ -269,7 +269,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "H" 'History
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "H")
@@ -291,7 +291,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "G" 'GetDraft
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "G")
@@ -313,7 +313,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 Case "U" 'Unauthorised
 
                     ' The audit label here is "GetUnauthorised", not "Unauthorised".
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "U")
@@ -334,7 +334,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
 
                 Case "E" 'Execute
 
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Execute")
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(strScrIdVal & "CALLED", "E")

@@ -26,13 +26,13 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim StrMenuPath As String 'Menu Path Name.
             Dim StrAccessRights As String 'USER Access Rights Persent in the Screen.
 
-            StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrRtsrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            StrRtsrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            StrMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            StrAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If ToolTxt.Value.Trim = "G" Then 'Get Draft
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrRtsrId & "CALLED", "G")
@@ -52,7 +52,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 End If
             ElseIf ToolTxt.Value.Trim = "H" Then 'Getting History.
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrRtsrId & "CALLED", "H")
@@ -72,7 +72,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                 End If
             ElseIf ToolTxt.Value.Trim = "U" Then 'Getting Unauthorized.
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrRtsrId & "CALLED", "U")
@@ -101,7 +101,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim strlob As String = Request.Form("txtGetIt").ToUpper
             Dim dictResult As New Collection
 
-            dictResult = objUIFunctions.FnGetItCommon(strlob, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            dictResult = objUIFunctions.FnGetItCommon(strlob, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
 
             If IsNothing(dictResult) Then SetFocus("txtGetIt") : Exit Function
             Session("BtnTriggered") = "btnGetIt"

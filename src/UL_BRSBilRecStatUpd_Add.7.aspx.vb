@@ -51,32 +51,32 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHDnOldValue, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.MENUID) & "|"
             End If
 
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.SCRID) & "|"
             End If
 
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.MENUPATH) & "|"
             End If
 
 
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
             ' The fourth slot is copied to HdnStrTag only when it is non-empty, so an empty
             ' ACR leaves the earlier tag in place.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
         Catch
@@ -156,7 +156,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
         Try
             Dim strParentKey As String
 
-            strParentKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strParentKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             ' Both session entries under the parent screen key must exist. The operation tag
             ' is set before the key values are restored from the CALLED string.

@@ -83,7 +83,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
             Dim strfuncteststatus As String()
 
-            strfuncteststatus = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), _
+            strfuncteststatus = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), _
                                 Format(Now.Date, Global_asax.DateFormat) _
                                 & "  " & ((Now).TimeOfDay.ToString), Session("evBrId"), Session("evJobRole"), StrErrMsg)
 
@@ -153,7 +153,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
                 ' The audit entry is written only on first load, not on postbacks.
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                 ' Format the Date Field with Screen Formating Option
                 Dim strTDUptoDate As String = Format(TTDUptoDate.Text, Global_asax.DateFormat)
@@ -181,7 +181,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         Dim FncCalledPgNew As String
                         Session.Remove("PrntIDs")
                         'to check request from a child page
-                        FncCalledPgNew = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                        FncCalledPgNew = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "PrntTlBarAXN")
                         If FncCalledPgNew = "" Then
                             Exit Sub
                         End If
@@ -193,11 +193,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         ' Session("Dsflds") briefly holds the caller's dataset so FnExecuteTask
                         ' can see it. It is then copied back into dsFlds and removed, so it does
                         ' not leak into later requests.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
 
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
 
                         dsFlds = Session("Dsflds")
@@ -269,7 +269,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
             Dim FncScrPreRenScr_4 As String
             Dim strCallID As String
-            strCallID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strCallID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not IsPostBack Then
 
                 ' Page_Load reads these caller keys before PreRender removes them on first load,

@@ -51,7 +51,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
                     ViewState("IsFromPostBack") = "False"
 
-                    StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                     Session(StrForPageId + "EntColl") = Nothing
                     Session(StrForPageId + "Dsflds") = Nothing
 
@@ -104,10 +104,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                     FnChangeToPreTBAction()
                     ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
 
-                    strmenuid = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-                    strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    straccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-                    strMPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+                    strmenuid = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+                    strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+                    straccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+                    strMPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
                     Response.Redirect(StrAddPageName & "?ACR=" & strMPath & "&MID=" & strmenuid & "&SCR=" & strScrId & "&MPT=" & straccessRights & "&SCRTYP=" & StrScrType, False)
 
@@ -176,11 +176,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -216,7 +216,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -269,7 +269,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             Dim strhdnValue As System.Web.UI.HtmlControls.HtmlInputHidden
 
             'menu id and screen id are taken from the page's hidden field, not from the session
-            dsup = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsup = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsup.Tables.Count > 0 AndAlso dsup.Tables(0).Rows.Count > 0 Then
                 dr = dsup.Tables(0).Rows(0)
 
@@ -290,7 +290,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 If strMenuType = "M" Then
                     strFullLink = strLink
                 Else
-                    strFullLink = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strFullLink = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 HdnPageQryStrVal.Value = strTemp
@@ -315,7 +315,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             Dim strscript As String
             Dim strhdnValue As System.Web.UI.HtmlControls.HtmlInputHidden
 
-            dsup = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsup = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsup.Tables.Count > 0 AndAlso dsup.Tables(0).Rows.Count > 0 Then
                 dr = dsup.Tables(0).Rows(0)
 
@@ -335,7 +335,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 If strMenuType = "M" Then
                     strFullLink = strLink
                 Else
-                    strFullLink = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strFullLink = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 HdnPageQryStrVal.Value = strTemp
@@ -352,7 +352,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     Private Sub AsgnEntColintoStorage()
         Try
             Dim StrForPageId As String
-            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrForPageId + "EntColl") Is Nothing Then
                 Session.Add(StrForPageId + "EntColl", ColnEntVar)
             Else
@@ -366,7 +366,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     Private Sub GetEntColFrmStorage()
         Try
             Dim StrForPageId As String
-            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(StrForPageId + "EntColl") Is Nothing Then
                 ColnEntVar = Session(StrForPageId + "EntColl")
             Else
@@ -380,7 +380,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim StrForPageId As String
-            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrForPageId + "Dsflds") Is Nothing Then
                 Session.Add(StrForPageId + "Dsflds", dsFlds)
             Else
@@ -394,7 +394,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     Private Sub GetDsfldsFrmSession()
         Try
             Dim StrForPageId As String
-            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrForPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(StrForPageId + "Dsflds") Is Nothing Then
                 dsFlds = Session(StrForPageId + "Dsflds")
             End If

@@ -12,9 +12,9 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
             ' Positions 1, 2 and 3 of the hidden query-string value are the menu id, the screen id
             ' and the menu path text; ProcMainPgOpenAction also reads position 4.
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -245,7 +245,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             ViewState.Item("FocusToCtrl") = Nothing
             ' The session key is the screen id followed by "PrntTlBarAXN", so this clears only
             ' this screen's saved parent toolbar action.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             ViewState.Item("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -346,10 +346,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     Private Sub ProcMainPgOpenAction()
         Try
             Dim strMenuId, StrSubMenuId, strPrgTitle, strParamQryStr As String
-            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrSubMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strPrgTitle = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strParamQryStr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            StrSubMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strPrgTitle = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strParamQryStr = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             Dim StrResult As Object
             StrResult = FnRetValues()
             If StrResult <> "-1" Then
@@ -462,7 +462,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim StrFirstName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim StrFirstName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intCnt As Integer
             Dim strXmlNodes As XmlNodeList
@@ -494,11 +494,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             If Request.QueryString("MID") <> "" Then
                 strPrnMenu = Request.QueryString("MID")
             Else
-                strPrnMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                strPrnMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
             ' The first argument is built from the user id, screen id, current date, two spaces
             ' and the time of day.
-            objDs = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString(), StrToolTxt, Session("evUsrId"), strPrnMenu, Session("evJobRole"))
+            objDs = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString(), StrToolTxt, Session("evUsrId"), strPrnMenu, Session("evJobRole"))
             objDs.DataSetName = "menubars"
             If objDs.Tables.Count > 0 Then
                 objDs.Tables(0).TableName = "menus"

@@ -32,7 +32,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             ' The page id has to be read first, because every resource key below and the
             ' product-name fallback are built from it. It is the item at position 1 of the hidden
             ' field's value.
-            strPgId = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strPgId = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             'Page Caption Name 
 

@@ -7,14 +7,14 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMntPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim StrAcsRgts As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim StrMntPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim StrAcsRgts As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             If ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -37,7 +37,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 End If
             ElseIf ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -60,7 +60,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                 End If
             ElseIf ToolTxt.Value.Trim = "U" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -92,7 +92,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
             Dim StrID As String
             StrID = Request.Form("txtGetIt").ToUpper
             Dim objColLoad As New Collection
-            objColLoad = objUIFunctions.FnGetItCommon(StrID, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            objColLoad = objUIFunctions.FnGetItCommon(StrID, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(objColLoad) Then
                 Call SetFocus("txtGetIt")
                 Exit Function

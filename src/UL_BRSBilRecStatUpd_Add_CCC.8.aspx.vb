@@ -34,21 +34,21 @@ Partial Class UL_BRSBilRecStatUpd_Add_CCC
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(strOldPageQryStr, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(strOldPageQryStr, EnumHdrEntities.MENUID) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 objHTML = HdnPageQryStrVal
                 objHTML.Value = objHTML.Value & Request.QueryString("SCR") & "|"
             Else
                 objHTML = HdnPageQryStrVal
-                objHTML.Value = objHTML.Value & FnRetPageHdnVal(strOldPageQryStr, 2) & "|"
+                objHTML.Value = objHTML.Value & FnRetPageHdnVal(strOldPageQryStr, EnumHdrEntities.SCRID) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 objHTML = HdnPageQryStrVal
                 objHTML.Value = objHTML.Value & Request.QueryString("MPT") & "|"
             Else
                 objHTML = HdnPageQryStrVal
-                objHTML.Value = objHTML.Value & FnRetPageHdnVal(strOldPageQryStr, 3) & "|"
+                objHTML.Value = objHTML.Value & FnRetPageHdnVal(strOldPageQryStr, EnumHdrEntities.MENUPATH) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 objHTML = HdnPageQryStrVal
@@ -57,11 +57,11 @@ Partial Class UL_BRSBilRecStatUpd_Add_CCC
                 objHTML.Value = objHTML.Value & Request.QueryString("ACR")
             Else
                 objHTML = HdnPageQryStrVal
-                objHTML.Value = objHTML.Value & FnRetPageHdnVal(strOldPageQryStr, 4)
+                objHTML.Value = objHTML.Value & FnRetPageHdnVal(strOldPageQryStr, EnumHdrEntities.ACCESSRIGHTS)
             End If
             ' HdnStrTag keeps its previous value when the fourth part is empty.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw
@@ -139,7 +139,7 @@ Partial Class UL_BRSBilRecStatUpd_Add_CCC
     Private Function FnGetItAction()
         Try
             Dim StrCalleType As String
-            StrCalleType = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrCalleType = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' StrCalleType is the second part (SCR) of the page value. Both session keys must
             ' exist, and the operation tag is set before the key fields are loaded and the toolbar
             ' action runs.

@@ -108,7 +108,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             rtnval = objSecurity.FuncisMnuValid _
               (CType(Session("UNQID"), String), _
               CType(Session("evUsrId"), String), _
-              FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), _
+              FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), _
               Format(Now().Date, Global_asax.DateFormat) & "  " & Now().TimeOfDay.ToString, _
               CType(Session("evBrId"), String), _
               CType(Session("evJobRole"), String), StrErrMsg)
@@ -180,7 +180,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
                 '/ Added for insert auditing
-                objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now().Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now().Date, Global_asax.DateFormat), "PageLoad")
                 '/ Added for insert auditing
 
                 Format(TTDUptoDate.Text, Global_asax.DateFormat)
@@ -203,7 +203,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         Session.Remove("PrntIDs")
                         ' The key is the child page id (hidden value, part 2) followed by
                         ' "PrntTlBarAXN". Page_PreRender removes it after this first load.
-                        Dim strParentPgTBAXN As String = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), String)
+                        Dim strParentPgTBAXN As String = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN"), String)
                         ' With no stored parent action, this leaves Page_Load before the storage
                         ' calls at its end.
                         If strParentPgTBAXN = "" Then
@@ -214,10 +214,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         GetDsfldsFrmSession()
                         ' The dataset saved under the child id prefix is exposed as "Dsflds" for
                         ' the task and toolbar steps, then read back into dsFlds and removed.
-                        Session("Dsflds") = Session("" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session("" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), String)
+                        ToolTxt.Value = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN"), String)
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = CType(Session.Item("Dsflds"), DataSet)
                         Session.Remove("Dsflds")
@@ -288,7 +288,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
 
             Dim ChildPgId As String
             Dim s As String
-            ChildPgId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            ChildPgId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' On first load, the parent action and CALLED keys for this child id are cleared, so
             ' they apply to one load only.
             If Not IsPostBack Then

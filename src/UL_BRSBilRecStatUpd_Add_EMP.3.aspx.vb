@@ -40,7 +40,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                     ProcBtnUp()
                     If IsChildPage Then Session("BtnTriggered") = "BtnUp"
                     ViewState("IsFromPostBack") = "False"
-                    Dim StrPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    Dim StrPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                     Session(StrPageKey & "EntColl") = Nothing
                     Session(StrPageKey & "Dsflds") = Nothing
 
@@ -83,10 +83,10 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                     FnRecModifyStatus(True)
                     FnChangeToPreTBAction()
                     ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
-                    strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-                    StrScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    StrMpath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-                    StrAccessRight = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+                    strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+                    StrScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+                    StrMpath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+                    StrAccessRight = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
                     Response.Redirect(StrAddPageName & "?ACR=" & StrAccessRight & "&MID=" & strMnuId & "&SCR=" & StrScrCode & "&MPT=" & StrMpath & "&SCRTYP=" & StrScrType, False)
                 Else
@@ -155,11 +155,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -195,7 +195,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
             '''---------- changed the element position from 9 to 15 since we added a new element, br_id at 9th position
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -240,7 +240,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
     Private Sub ProcBtnUp()
         Try
             Dim Dsup As New DataSet
-            Dsup = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            Dsup = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             Dim UpHref, ReqdLink, StrFrmHDNValue, StrMnuType, strjs As String
             If Dsup.Tables.Count > 0 AndAlso Dsup.Tables(0).Rows.Count > 0 Then
                 Dim UpDr As DataRow = Dsup.Tables(0).Rows(0)
@@ -256,7 +256,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 If StrMnuType = "M" Then
                     ReqdLink = UpHref
                 Else
-                    ReqdLink = UpHref & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    ReqdLink = UpHref & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrFrmHDNValue
                 UpDr = Nothing
@@ -273,7 +273,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
     Private Sub ProcBtnClose()
         Try
             Dim Dsup As New DataSet
-            Dsup = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            Dsup = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             Dim UpHref, ReqdLink, StrFrmHDNValue, StrMnuType, strjs As String
             If Dsup.Tables.Count > 0 AndAlso Dsup.Tables(0).Rows.Count > 0 Then
                 Dim UpDr As DataRow = Dsup.Tables(0).Rows(0)
@@ -289,7 +289,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                 If StrMnuType = "M" Then
                     ReqdLink = UpHref
                 Else
-                    ReqdLink = UpHref & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    ReqdLink = UpHref & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrFrmHDNValue
                 UpDr = Nothing
@@ -307,7 +307,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
         Try
             Dim ListKey As String
 
-            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(ListKey & "EntColl") Is Nothing Then
                 Session.Add(ListKey & "EntColl", ColnEntVar)
             Else
@@ -322,7 +322,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
         Try
             Dim ListKey As String
 
-            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(ListKey & "EntColl") IsNot Nothing Then
                 ColnEntVar = Session(ListKey & "EntColl")
             Else
@@ -336,7 +336,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
         Try
             Dim ListKey As String
 
-            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(ListKey & "Dsflds") Is Nothing Then
                 Session.Add(ListKey & "Dsflds", dsFlds)
             Else
@@ -351,7 +351,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
         Try
             Dim ListKey As String
 
-            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            ListKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(ListKey & "Dsflds") IsNot Nothing Then
                 dsFlds = Session(ListKey & "Dsflds")
             End If

@@ -31,9 +31,9 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
 
             ' Fields 1, 2 and 3 of the hidden query-string value are the menu ID, the screen ID
             ' and the menu path; other methods here read the same positions.
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             ' A missing session item adds nothing to the text, so with no bank or branch name the
             ' cell shows only "-".
             tdBankName.InnerText = Session.Item("evBnkName") & "-" & Session.Item("evBrName")
@@ -411,7 +411,7 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
             ViewState("FocusToCtrl") = Nothing
             'Clear any task group in the session in the case while save and print the
             'focus should not be set on parent menu page
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "PrntTlBarAXN") = Nothing
             ' The task group is dropped before the controls are cleared, and evTaskName is blanked
             ' along with it.
             ViewState("OMTaskGroup") = Nothing
@@ -559,10 +559,10 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
             Dim MainMenu As String
             Dim strErrMsg As Object
 
-            MenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Screen_ID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            MenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            MainMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            MenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Screen_ID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            MenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            MainMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             strErrMsg = FnRetValues()
             If strErrMsg <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim(), False)
@@ -732,7 +732,7 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
 
-        Dim StrDetail As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim StrDetail As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
         Try
             Dim XNodeList As XmlNodeList, XNode As XmlNode
@@ -778,13 +778,13 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
             If Request.QueryString("MID") <> "" Then
                 MainMenu = Request.QueryString("MID")
             Else
-                MainMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                MainMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             tDate = Now()
             ' The first argument joins the user ID, the screen ID, the date in
             ' Global_asax.DateFormat, two spaces and the current time of day.
-            ObjDataSet = ObjOmMgr.FnGetChildMnuDetl(Session.Item("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(tDate.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString(), StrToolTxt, Session.Item("evUsrId"), MainMenu, Session.Item("evJobRole"))
+            ObjDataSet = ObjOmMgr.FnGetChildMnuDetl(Session.Item("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(tDate.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString(), StrToolTxt, Session.Item("evUsrId"), MainMenu, Session.Item("evJobRole"))
             ObjDataSet.DataSetName = "menubars"
 
             If ObjDataSet.Tables.Count > 0 Then

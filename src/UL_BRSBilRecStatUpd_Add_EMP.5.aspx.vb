@@ -14,7 +14,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
 
             ' Every resource key below starts with this page ID. If it were "P1", the Branch ID
             ' caption would be read from "P1_BrID" and the title from "P1_PGCaption".
-            StrPgID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrPgID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             '#####################################################
             'Page Caption

@@ -9,16 +9,16 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
             Dim StrMenuValue, StrScrValue, StrAcsValue As String
-            StrMenuValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) '-- Menu Value from  HdnPageQryStrVal
-            StrScrValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) '-- Screen Value from HdnPageQryStrVal
+            StrMenuValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) '-- Menu Value from  HdnPageQryStrVal
+            StrScrValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) '-- Screen Value from HdnPageQryStrVal
             Dim StrMPValue As String
-            StrMPValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3) '-- MultiPage Value from HdnPageQryStrVal
-            StrAcsValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) '-- Access Rights Value from  HdnPageQryStrVal
+            StrMPValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH) '-- MultiPage Value from HdnPageQryStrVal
+            StrAcsValue = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) '-- Access Rights Value from  HdnPageQryStrVal
             Select Case ToolTxt.Value.Trim()
                 Case "G" '-- On Get Draft
                     ' The audit row is skipped when this runs from the message path, so one
                     ' toolbar press is never audited twice.
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     ' In view mode the action runs on the add page. This page only sets the flag,
                     ' stores state and redirects.
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -44,7 +44,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         AsgnDsfldsintoSession()
                     End If
                 Case "H" '-- On Get History
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrValue & "CALLED", "H")                                '-- Setting Flag at front end that the Screen is called because of Get History
                         FnChangeColValues("evOprtnTag", "H")
@@ -62,7 +62,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         AsgnDsfldsintoSession()
                     End If
                 Case "U" '-- On Get Un Authorized
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrValue & "CALLED", "U")                                '-- Setting Flag at front end that the Screen is called because of Get Un Authorized
                         FnChangeColValues("evOprtnTag", "U")
@@ -92,7 +92,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             Dim strSelectedMenu As String
             StrGetIt = Request.Form.Item("txtGetIt").ToUpper
             ColGetIt = New Collection
-            ColGetIt = objUIFunctions.FnGetItCommon(StrGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session.Item("evUsrId"), Session.Item("evJobRole"))
+            ColGetIt = objUIFunctions.FnGetItCommon(StrGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session.Item("evUsrId"), Session.Item("evJobRole"))
             If IsNothing(ColGetIt) = False Then
                 Session.Item("BtnTriggered") = "btnGetIt"
                 ' -1 is how VB stores True as a number.

@@ -43,31 +43,31 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = CStr(Request.QueryString("MID")) & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrValuetoHdnCtrl, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrValuetoHdnCtrl, EnumHdrEntities.MENUID) & "|"
             End If
 
             ''CHECK FOR SCR ID  QUERY STRING'
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value += CStr(Request.QueryString("SCR")) & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrValuetoHdnCtrl, 2) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrValuetoHdnCtrl, EnumHdrEntities.SCRID) & "|"
             End If
             ''CHECK FOR MENU PATH  QUERY STRING'
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value += CStr(Request.QueryString("MPT")) & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrValuetoHdnCtrl, 3) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrValuetoHdnCtrl, EnumHdrEntities.MENUPATH) & "|"
             End If
             ''CHECK FOR ACTION  QUERY STRING'
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value += CStr(Request.QueryString("ACR"))
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrValuetoHdnCtrl, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrValuetoHdnCtrl, EnumHdrEntities.ACCESSRIGHTS)
             End If
             ' HdnStrTag is only replaced when the action position is non-empty. Otherwise it keeps
             ' its earlier value.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw
@@ -154,7 +154,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
         Try
             ' Both session keys are prefixed with the screen ID, which is position 2 of the hidden
             ' value. Nothing is applied unless both keys exist.
-            Dim tempQstr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim tempQstr = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If (Not Session(tempQstr & "PrntTlBarAXN") Is Nothing) Then
                 If (Not Session(tempQstr & "CALLED") Is Nothing) Then
                     FnChangeColValues("evOprtnTag", Session(tempQstr & "PrntTlBarAXN"), False)

@@ -110,7 +110,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                     Session("BtnTriggered") = "BtnUp"
                 End If
                 Me.ViewState("IsFromPostBack") = "False"
-                Dim StrScrId As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                Dim StrScrId As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(StrScrId & "EntColl") = Nothing
                 Session(StrScrId & "Dsflds") = Nothing
                 Exit Sub
@@ -218,11 +218,11 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -259,7 +259,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -307,7 +307,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
     Private Sub ProcBtnUp()
         Try
             Dim dsUpMenuDet As New DataSet
-            dsUpMenuDet = ObjOmMgr.FnGetUpMenuDetl(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Date.Now.TimeOfDay.ToString, Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsUpMenuDet = ObjOmMgr.FnGetUpMenuDetl(Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Date.Now.TimeOfDay.ToString, Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsUpMenuDet.Tables.Count > 0 AndAlso dsUpMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim drUpMenuDet As DataRow
                 drUpMenuDet = dsUpMenuDet.Tables(0).Rows(0)
@@ -322,7 +322,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                 If StrMnuType = "M" Then
                     StrFileUrl = StrMnuLink
                 Else
-                    StrFileUrl = StrMnuLink + "?ACR=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrFileUrl = StrMnuLink + "?ACR=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = sTmpHdnPageQryStrVal
                 drUpMenuDet = Nothing

@@ -12,7 +12,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strMnuDt As String
             Dim strMnuType As String
             Dim StrHdnQryType As String
-            dsMenuDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMenuDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim DRow As DataRow
                 ' Assumes the first table has at least one row; Rows(0) throws on an empty table.
@@ -34,7 +34,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                 If strMnuType = "M" Then
                     strMnuDt = strMnuLnk
                 Else
-                    strMnuDt = strMnuLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strMnuDt = strMnuLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 ' Restores this page's own query value once the link is built.
                 HdnPageQryStrVal.Value = StrHdnQryType
@@ -56,7 +56,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strSesName As String
             ' Session keys are prefixed with the screen id so each screen keeps its own stored
             ' collection.
-            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strSesName & "EntColl") Is Nothing Then
                 Session.Add(strSesName & "EntColl", ColnEntVar)
             Else
@@ -71,7 +71,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
     Private Sub GetEntColFrmStorage()
         Try
             Dim strSesName As String
-            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' When nothing is stored yet, the collection is initialised fresh.
             If Session(strSesName & "EntColl") Is Nothing Then
                 procInitEntVar()
@@ -86,7 +86,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim strSesName As String
-            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strSesName & "Dsflds") Is Nothing Then
                 Session.Add(strSesName & "Dsflds", dsFlds)
             Else
@@ -100,7 +100,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
     Private Sub GetDsfldsFrmSession()
         Try
             Dim strSesName As String
-            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSesName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' When nothing is stored, dsFlds keeps its current value.
             If Not Session(strSesName & "Dsflds") Is Nothing Then
                 dsFlds = Session(strSesName & "Dsflds")
@@ -133,9 +133,9 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -369,7 +369,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
             Me.ViewState("FocusToCtrl") = Nothing
             ' Drops the toolbar action stored for this screen.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             Me.ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "")
             FnClearCtls()
@@ -474,10 +474,10 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strMPGMPT As String
             Dim strMPGACR As String
             Dim strOutput As Object
-            strMPGMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strMPGSCRID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMPGMPT = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strMPGACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMPGMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strMPGSCRID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strMPGMPT = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strMPGACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             strOutput = FnRetValues()
             If strOutput <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim)
@@ -616,7 +616,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strXpth As String
             Dim NLXMLDesc As XmlNodeList
             Dim xmlNode As XmlNode
-            Dim strTblGrdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strTblGrdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             For intCnt = 0 To DView.Count - 1
                 strXpth = "DETAIL/Table[PageCtlName='" & Mid(DView(intCnt).Item("Name"), strTblGrdPrefix.Length + 2) & "']/PageCtlName"
                 xmlNode = xmlDoc.SelectSingleNode(strXpth)

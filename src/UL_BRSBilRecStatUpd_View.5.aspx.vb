@@ -21,12 +21,12 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             If Request.QueryString("MID") <> "" Then
                 MnuId = Request.QueryString("MID")
             Else
-                MnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                MnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             ' The first argument joins the user ID, the second hidden value, today's date and the
             ' time of day, separated by two spaces.
-            DSMnu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), MnuId, Session("evJobRole"))
+            DSMnu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), MnuId, Session("evJobRole"))
             DSMnu.DataSetName = "menubars"
 
             If DSMnu.Tables.Count > 0 Then
@@ -117,7 +117,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As Xml.XmlDocument)
         Try
             ' For a menu ID of "M1" the remarks lookup key is "M1_Remarks".
-            Dim IntMnuID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim IntMnuID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "Bills Receivable Status Updation", "PGCaption", _
             objTdll.FNReadResource(IntMnuID & "_PGCaption", strlang, "CAPTION"))

@@ -46,10 +46,10 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
             ' Positions 1 to 4 of the hidden query value are passed on as MID, SCR, MPT and ACR in
             ' every redirect below. The parameter names must stay matched to these positions.
-            strUniqueId = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            strScrId = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            strScrPurpose = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            strScrActRefNum = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            strUniqueId = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strScrId = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strScrPurpose = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strScrActRefNum = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Select Case Action
 
@@ -59,7 +59,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                         ' the action throws. Only the calendar date is logged, formatted with
                         ' Global_asax.DateFormat. Calls with blnFrmShowMsg set to True write no
                         ' audit row.
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
 
                     ' In view mode an editing action leaves this page for the add page. In any
@@ -90,7 +90,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "V"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
                     ' View never redirects, whatever the current tag is.
                     Me.FnChangeColValues("evOprtnTag", Action, False)
@@ -98,7 +98,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "D"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "D")
@@ -117,7 +117,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "N"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "N")
@@ -136,7 +136,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "M"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "M")
@@ -157,7 +157,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                     If Not blnFrmShowMsg Then
                         ' Cancel is written to the audit trail as "Cancel", though its letter is
                         ' Z.
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
 
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
@@ -186,7 +186,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "C"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "C")
@@ -205,7 +205,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "A"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "A")
@@ -224,7 +224,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "R"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "R")
@@ -243,7 +243,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "L"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
 
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
@@ -264,7 +264,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "P"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     Me.FnChangeColValues("evOprtnTag", Action, False)
                     Me.ProcPrintAction()
@@ -273,7 +273,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                     Me.FnChangeColValues("evOprtnTag", CStr(Me.ViewState("PreTBAction")), False)
                 Case "H"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "H")
@@ -292,7 +292,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "G"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "G")
@@ -311,7 +311,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
 
                 Case "U"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "U")
@@ -329,7 +329,7 @@ Partial Public Class UL_BRSBilRecStatUpd_View
                     End If
                 Case "E"
                     If Not blnFrmShowMsg Then
-                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                        Me.objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add((strScrId & "CALLED"), "E")

@@ -5,13 +5,13 @@ Partial Class UL_BRSBilRecStatUpd_View
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
             Dim StrMnuId, StrScrId, StrMnuPath, StrAcr As String
-            StrMnuId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            StrScrId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            StrMnuPath = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            StrAcr = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            StrMnuId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            StrScrId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            StrMnuPath = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            StrAcr = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If Me.ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "G")
@@ -31,7 +31,7 @@ Partial Class UL_BRSBilRecStatUpd_View
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "H")
@@ -51,7 +51,7 @@ Partial Class UL_BRSBilRecStatUpd_View
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "U" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "U")
@@ -79,7 +79,7 @@ Partial Class UL_BRSBilRecStatUpd_View
             Dim StrKey As String
             Dim objGetItRetVal As New Collection
             StrKey = Request.Form("txtGetIt").ToUpper
-            objGetItRetVal = objUIFunctions.FnGetItCommon(StrKey, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            objGetItRetVal = objUIFunctions.FnGetItCommon(StrKey, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(objGetItRetVal) Then
                 SetFocus("txtGetIt")
                 Exit Function

@@ -54,7 +54,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
                 End If
                 ViewState("IsFromPostBack") = "False"
                 Dim temp As String
-                temp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                temp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(temp & "EntColl") = Nothing
                 Session(temp & "Dsflds") = Nothing
                 Exit Sub
@@ -184,12 +184,12 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
 
             '4.
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             '5.
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
 
@@ -237,7 +237,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
 
             '14.
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             '15.
@@ -296,7 +296,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
             Dim curRow As DataRow
             Dim temp As String
 
-            ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 curRow = ds.Tables(0).Rows(0)
                 temp = HdnPageQryStrVal.Value
@@ -310,7 +310,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
                 If MnuCode = "M" Then
                     sDispLink = sRecLink
                 Else
-                    sDispLink = sRecLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    sDispLink = sRecLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = temp
                 curRow = Nothing
@@ -335,7 +335,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
             Dim curRow As DataRow
             Dim temp As String
 
-            ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 curRow = ds.Tables(0).Rows(0)
                 temp = HdnPageQryStrVal.Value
@@ -348,7 +348,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
                 If MnuCode = "M" Then
                     sDispLink = sRecLink
                 Else
-                    sDispLink = sRecLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    sDispLink = sRecLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = temp
                 curRow = Nothing
@@ -367,7 +367,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
         Try
 
             Dim currscrid As String
-            currscrid = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            currscrid = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(currscrid & "EntColl") Is Nothing Then
                 Session.Add(currscrid & "EntColl", ColnEntVar)
             Else
@@ -383,7 +383,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
         Try
 
             Dim currscrid As String
-            currscrid = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            currscrid = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Session(currscrid & "EntColl") Is Nothing Then
                 procInitEntVar()
@@ -398,7 +398,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim currscrid As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim currscrid As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Session(currscrid & "Dsflds") Is Nothing Then
                 Session.Add(currscrid & "Dsflds", dsFlds)
@@ -412,7 +412,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim currscrid As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim currscrid As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(currscrid & "Dsflds") Is Nothing Then
                 dsFlds = Session(currscrid & "Dsflds")
             End If
@@ -442,9 +442,9 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

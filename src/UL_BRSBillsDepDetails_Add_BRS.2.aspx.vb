@@ -215,7 +215,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             Me.ViewState("FocusToCtrl") = Nothing
             ' The session key is built from the screen ID in the second segment of
             ' HdnPageQryStrVal. Another screen's saved toolbar action is left alone.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "PrntTlBarAXN") = Nothing
             Me.ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -311,10 +311,10 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     Private Sub ProcMainPgOpenAction()
         Try
-            Dim PageID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim ScrID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim ParentID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim PK As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim PageID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim ScrID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim ParentID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim PK As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             Dim ErrVal
             ErrVal = FnRetValues()
             If ErrVal <> "-1" Then
@@ -428,7 +428,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     'Replace caption from the collection
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim strPgeCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strPgeCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim Ictr As Integer
             Dim xmlNDPageCtl As System.Xml.XmlNode
@@ -467,12 +467,12 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             If Request.QueryString("MID") <> "" Then 'For Querystring
                 ScrID = Request.QueryString("MID")
             Else
-                ScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                ScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
             ' The menu lookup key joins user ID, screen ID, the date in Global_asax.DateFormat,
             ' two spaces and the time of day. At 10:15:30.5 the time part reads
             ' "10:15:30.5000000", so two calls in the same request get different keys.
-            CHDds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), ScrID, Session("evJobRole"))
+            CHDds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), ScrID, Session("evJobRole"))
             CHDds.DataSetName = "menubars"
             If CHDds.Tables.Count > 0 Then
                 CHDds.Tables(0).TableName = "menus"
@@ -543,7 +543,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As System.Xml.XmlDocument)
         Try
-            Dim strPageId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strPageId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' Each caption is built from three things: the English default text, the control key,
             ' and the resource named page ID + "_" + key. For page P1 the key "BrID" reads the
             ' resource "P1_BrID".

@@ -40,10 +40,10 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim strMenuId As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strScrID As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strMPath As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim strACR As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim strMenuId As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strScrID As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim strMPath As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim strACR As String = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             ' Only G (draft), H (history) and U (unauthorised) are handled here; any other toolbar
             ' code does nothing.
@@ -51,7 +51,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                 If blnFrmShowMsg <> True Then
                     ' An audit row is written only for a direct toolbar click; calls made with
                     ' blnFrmShowMsg True skip it.
-                    objAudTrl.FnCallFrmUIInsertAudit(CStr(Session("UNQID")), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(CStr(Session("UNQID")), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
 
@@ -84,7 +84,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
             ElseIf ToolTxt.Value.Trim = "H" Then
                 If blnFrmShowMsg <> True Then
-                    objAudTrl.FnCallFrmUIInsertAudit(CStr(Session("UNQID")), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(CStr(Session("UNQID")), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
 
 
@@ -113,7 +113,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
             ElseIf ToolTxt.Value.Trim = "U" Then
                 If blnFrmShowMsg <> True Then
-                    objAudTrl.FnCallFrmUIInsertAudit(CStr(Session("UNQID")), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(CStr(Session("UNQID")), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
 
@@ -166,7 +166,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             dscollection = New Collection
 
             'This will get New Collection Which will consist of ('Field Name') ,('Menu ID'), ('Screen ID'), ('Mode'), ('ACR') & (Screen Acronym)  
-            dscollection = objUIFunctions.FnGetItCommon(strAccRuleResult, Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            dscollection = objUIFunctions.FnGetItCommon(strAccRuleResult, Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
 
             ' Nothing means the typed code did not resolve to a screen; focus goes back to the box
             ' and nothing else changes.

@@ -50,32 +50,32 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") + "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrTempHdnVal, 1) + "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrTempHdnVal, EnumHdrEntities.MENUID) + "|"
             End If
 
             '--- SET SCR Id 
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("SCR") + "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrTempHdnVal, 2) + "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrTempHdnVal, EnumHdrEntities.SCRID) + "|"
             End If
             '--- Set Parent Transaction Id 
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("MPT") + "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrTempHdnVal, 3) + "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrTempHdnVal, EnumHdrEntities.MENUPATH) + "|"
             End If
 
             '--- Set Account Code 
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrTempHdnVal, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrTempHdnVal, EnumHdrEntities.ACCESSRIGHTS)
             End If
             ' HdnStrTag is only overwritten when an account code is present, so an empty code
             ' leaves the earlier tag in place.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
         Catch
@@ -163,7 +163,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     ''' </summary>
     Private Function FnGetItAction()
         Try
-            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrId & "PrntTlBarAXN") IsNot Nothing Then
                 If Session(strScrId & "CALLED") IsNot Nothing Then
                     FnChangeColValues("evOprtnTag", Session(strScrId & "PrntTlBarAXN"), False)

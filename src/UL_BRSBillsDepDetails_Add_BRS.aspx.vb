@@ -75,7 +75,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
             'If funcId is valid then proceed else redirect to Error Page
 
             Dim strResult() As String
-            strResult = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            strResult = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' "-1" means the function is allowed; any other result shows strResult(1) as the
             ' message instead of loading the screen.
             If strResult(0) <> "-1" Then
@@ -159,7 +159,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
 
                     'Insert into Audit table Begin
 
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                     'Insert into Audit table End
 
@@ -183,7 +183,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                             ' The session keys are prefixed with the second part of
                             ' HdnPageQryStrVal. An empty value exits early, which also skips
                             ' storing the entity columns and dataset at the end.
-                            Dim strPrntToolTxt As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            Dim strPrntToolTxt As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             If strPrntToolTxt = "" Then
                                 Exit Sub
                             Else
@@ -196,10 +196,10 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                                 ' The parent's dataset is copied into a temporary
                                 ' Session("Dsflds") for the task and toolbar run, then taken into
                                 ' dsFlds and removed.
-                                Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                                Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                                 FnExecuteTask(False)
                                 FnRetriveFromDs()
-                                ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                                ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                                 FnToolbarActions(ToolTxt.Value, True)
                                 dsFlds = Session("Dsflds")
                                 Session.Remove("Dsflds")
@@ -280,7 +280,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
         Try
 
             Dim strParPgQrystr As String
-            strParPgQrystr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strParPgQrystr = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Not IsPostBack Then
 

@@ -42,11 +42,11 @@ Partial Public Class UL_BRSPosting_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -82,7 +82,7 @@ Partial Public Class UL_BRSPosting_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -131,7 +131,7 @@ Partial Public Class UL_BRSPosting_Add
         Try
             Dim DsMenu As New DataSet
             Dim strLnk, strUpAcr, StrMnuRt, strScript, StrRtQry As String
-            DsMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            DsMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If DsMenu.Tables.Count > 0 AndAlso DsMenu.Tables(0).Rows.Count > 0 Then
                 Dim drLnk As DataRow = DsMenu.Tables(0).Rows(0)
                 StrRtQry = HdnPageQryStrVal.Value
@@ -144,7 +144,7 @@ Partial Public Class UL_BRSPosting_Add
                 If StrMnuRt = "M" Then
                     strUpAcr = strLnk
                 Else
-                    strUpAcr = strLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strUpAcr = strLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrRtQry
 
@@ -161,7 +161,7 @@ Partial Public Class UL_BRSPosting_Add
         Try
             Dim DsMenu As New DataSet
             Dim strLnk, strUpAcr, StrMnuRt, strScript, StrRtQry As String
-            DsMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            DsMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If DsMenu.Tables.Count > 0 AndAlso DsMenu.Tables(0).Rows.Count > 0 Then
                 Dim drLnk As DataRow = DsMenu.Tables(0).Rows(0)
                 StrRtQry = HdnPageQryStrVal.Value
@@ -174,7 +174,7 @@ Partial Public Class UL_BRSPosting_Add
                 If StrMnuRt = "M" Then
                     strUpAcr = strLnk
                 Else
-                    strUpAcr = strLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strUpAcr = strLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrRtQry
 
@@ -190,7 +190,7 @@ Partial Public Class UL_BRSPosting_Add
 
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strPageKey & "EntColl") Is Nothing Then
                 Session.Add(strPageKey & "EntColl", ColnEntVar)
             Else
@@ -203,7 +203,7 @@ Partial Public Class UL_BRSPosting_Add
 
     Private Sub GetEntColFrmStorage()
         Try
-            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strPageKey & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strPageKey & "EntColl")
             Else
@@ -216,7 +216,7 @@ Partial Public Class UL_BRSPosting_Add
 
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strPageKey & "Dsflds") Is Nothing Then
                 Session.Add(strPageKey & "Dsflds", dsFlds)
             Else
@@ -229,7 +229,7 @@ Partial Public Class UL_BRSPosting_Add
 
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strPageKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strPageKey & "Dsflds") Is Nothing Then
                 dsFlds = Session(strPageKey & "Dsflds")
             End If
@@ -259,9 +259,9 @@ Partial Public Class UL_BRSPosting_Add
     Private Sub ProcAsgnEntValues()
         '*Procedure to assign entry level variable values
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
 
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")

@@ -42,7 +42,7 @@ Partial Public Class UL_BRSPosting_Add
             Me.ViewState("FocusToCtrl") = Nothing
             ' The session key is prefixed with the page name from segment 2, so each page keeps
             ' its own parent toolbar action.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             Me.ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -155,10 +155,10 @@ Partial Public Class UL_BRSPosting_Add
             Dim intResult As Object
             ' Segments 1 to 4 of the hidden query value go out as MID, SCR, MPT and ACR. Each is
             ' URL-encoded so separators inside a value cannot split the query string.
-            intMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            PrevPageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrParam = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            intMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            PrevPageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            StrParam = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             intResult = FnRetValues()
             ' On failure DoLdCMenu is set to "N" and the page does not redirect.
             If intResult <> "-1" Then
@@ -288,7 +288,7 @@ Partial Public Class UL_BRSPosting_Add
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Dim PGCTLNAME As String
         Try
-            PGCTLNAME = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            PGCTLNAME = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             Dim Btn_Indx As Integer
             Dim NODELIST As XmlNodeList
@@ -326,11 +326,11 @@ Partial Public Class UL_BRSPosting_Add
             If Request.QueryString("MID") <> "" Then
                 StrMID = Request.QueryString("MID")
             Else
-                StrMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                StrMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
             ' The first argument joins the user id, the page name, today's date in the application
             ' date format, two spaces and the time of day.
-            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), StrMID, Session("evJobRole"))
+            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), StrMID, Session("evJobRole"))
             ds.DataSetName = "menubars"
             If ds.Tables.Count > 0 Then
                 ds.Tables(0).TableName = "menus"
@@ -408,7 +408,7 @@ Partial Public Class UL_BRSPosting_Add
         Try
             ' Segment 1 of the hidden value prefixes every resource key. If it is "M1", the branch
             ' caption is read from "M1_BrID".
-            PGCaption = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            PGCaption = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' Each label receives a default caption, the field key and the localized text read for
             ' the current language.
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "BRS Posting", "PGCaption", objTdll.FNReadResource(PGCaption & "_PGCaption", strlang, "CAPTION"))

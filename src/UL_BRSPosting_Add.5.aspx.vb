@@ -20,16 +20,16 @@ Partial Class UL_BRSPosting_Add
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
 
-            Dim strPageQueryStr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strPageQueryStr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             Dim StrScrTxnMode As String
-            Dim strScrnId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrScrTxnMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim StrAcesRght As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim strScrnId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            StrScrTxnMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim StrAcesRght As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             If ToolTxt.Value.Trim = "G" Then
 
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
 
@@ -61,7 +61,7 @@ Partial Class UL_BRSPosting_Add
             ElseIf ToolTxt.Value.Trim = "H" Then
 
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -84,7 +84,7 @@ Partial Class UL_BRSPosting_Add
             ElseIf ToolTxt.Value.Trim = "U" Then
 
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -124,7 +124,7 @@ Partial Class UL_BRSPosting_Add
 
             Dim CollScrPrp As New Collection
 
-            CollScrPrp = objUIFunctions.FnGetItCommon(StrGetScrArg, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            CollScrPrp = objUIFunctions.FnGetItCommon(StrGetScrArg, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
 
             ' When the lookup finds no screen, focus returns to the shortcut box and nothing else
             ' changes.

@@ -37,7 +37,7 @@ Partial Public Class UL_BRSPosting_Add
             End If
             Session("UNQID") = Session.SessionID
 
-            Dim strRtnArray() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay().ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            Dim strRtnArray() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay().ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' The first denied request shows the message; the acknowledgement goes up.
             If strRtnArray(0) <> "-1" Then
                 If ViewState("IsFromPostBack") = "True" Then
@@ -80,7 +80,7 @@ Partial Public Class UL_BRSPosting_Add
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 FnFillcombo(CBOInstrStat, "Stat")
 
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
@@ -95,16 +95,16 @@ Partial Public Class UL_BRSPosting_Add
                         Session.Remove("BtnTriggered")
                         Session.Remove("PrntIDs")
                         Dim sPrntBtnTriggered As String
-                        sPrntBtnTriggered = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        sPrntBtnTriggered = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         If sPrntBtnTriggered = "" Then Exit Sub
                         ' Replays the action the parent screen asked for on its stored record.
                         FnChangeColValues("evOprtnTag", sPrntBtnTriggered, False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -153,7 +153,7 @@ Partial Public Class UL_BRSPosting_Add
     Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim strJSTest As String, strOLD As String
-            strOLD = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strOLD = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not IsPostBack Then
                 If Not (Session(strOLD & "PrntTlBarAXN") Is Nothing) Then
                     Session.Remove(strOLD & "PrntTlBarAXN")
@@ -317,7 +317,7 @@ Partial Public Class UL_BRSPosting_Add
                 End If
                 ViewState("IsFromPostBack") = "False"
                 Dim strScrID As String
-                strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(strScrID & "EntColl") = Nothing
                 Session(strScrID & "Dsflds") = Nothing
                 Exit Sub
@@ -385,29 +385,29 @@ Partial Public Class UL_BRSPosting_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHDnOldValue, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.MENUID) & "|"
             End If
 
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.SCRID) & "|"
             End If
 
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.MENUPATH) & "|"
             End If
 
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrHDnOldValue, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw
@@ -432,7 +432,7 @@ Partial Public Class UL_BRSPosting_Add
     Private Function FnGetItAction()
         Try
             Dim strParentKey As String
-            strParentKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strParentKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strParentKey & "PrntTlBarAXN") Is Nothing Then
                 If Not Session(strParentKey & "CALLED") Is Nothing Then
                     FnChangeColValues("evOprtnTag", Session(strParentKey & "PrntTlBarAXN"), False)

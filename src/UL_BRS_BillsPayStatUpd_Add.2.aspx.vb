@@ -64,7 +64,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                         Session("BtnTriggered") = "BtnUp"
                     End If
                     ViewState("IsFromPostBack") = "False"
-                    strSrId = CStr(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2))
+                    strSrId = CStr(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID))
                     Session(strSrId & "EntColl") = Nothing
                     Session(strSrId & "Dsflds") = Nothing
                     Exit Sub
@@ -178,12 +178,12 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT") ''Module Id
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT") ''Module Id
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT") ''Screen Id 
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT") ''Screen Id 
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -220,7 +220,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT") ''Access Rights 
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT") ''Access Rights 
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -277,7 +277,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Dim strScrAction1 As String
         Try
             ds = New DataSet
-            ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 objRow = ds.Tables(0).Rows(0)
                 strSaveHdnPageQryStr = HdnPageQryStrVal.Value
@@ -290,7 +290,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                 If strType = "M" Then
                     strReturn = strScrAction
                 Else
-                    strScrAction1 = strScrAction + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strScrAction1 = strScrAction + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                     strReturn = strScrAction1
                 End If
                 HdnPageQryStrVal.Value = strSaveHdnPageQryStr
@@ -314,7 +314,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Dim strScrAction1 As String
         Try
             ds = New DataSet
-            ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 objRow = ds.Tables(0).Rows(0)
                 strSaveHdnPageQryStr = HdnPageQryStrVal.Value
@@ -327,7 +327,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                 If strType = "M" Then
                     strReturn = strScrAction
                 Else
-                    strScrAction1 = strScrAction + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strScrAction1 = strScrAction + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                     strReturn = strScrAction1
                 End If
                 HdnPageQryStrVal.Value = strSaveHdnPageQryStr
@@ -346,7 +346,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Dim strSrId As String
 
         Try
-            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Session(strSrId & "EntColl") Is Nothing Then
                 Session.Add(strSrId & "EntColl", ColnEntVar)
@@ -361,7 +361,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
     Private Sub GetEntColFrmStorage()
         Dim strSrId As String
         Try
-            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Not Session(strSrId & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strSrId & "EntColl")
@@ -378,7 +378,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Dim strSrId As String
 
         Try
-            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Session(strSrId & "Dsflds") Is Nothing Then
                 Session.Add(strSrId & "Dsflds", dsFlds)
@@ -395,7 +395,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Dim strSrId As String
 
         Try
-            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strSrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
 
             If Not Session(strSrId & "Dsflds") Is Nothing Then

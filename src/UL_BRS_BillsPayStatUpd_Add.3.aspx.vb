@@ -22,9 +22,9 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Try
             ' Positions 1, 2 and 3 of the packed hidden query value are the menu id, screen id and
             ' menu path. Position 4 holds the action.
-            Me.HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Me.HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Me.tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Me.HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Me.HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Me.tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             ' The bank and branch names are joined with "-".
             Me.tdBankName.InnerText = Session.Item("evBnkName") & "-" & Session.Item("evBrName")
             Me.LBLCmpName.Text = Session.Item("evCmpName")
@@ -291,7 +291,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
 
             ' The session key is the screen id followed by "PrntTlBarAXN", so only this screen's
             ' saved toolbar action is removed.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             Me.ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()                        'Clear the ctls of detail table
@@ -403,10 +403,10 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
     '(Add/Edit) on this (Main) Page open if (add/edit event for detail table) execute successfully then redirect to corresponding screen
     Private Sub ProcMainPgOpenAction()         'Applicable for Parent Detl pan
         Try
-            Dim StrMId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)       'Variable to hold menu id
-            Dim StrCurrScr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)   'Variable to hold screen id
-            Dim StrMenuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)  'Variable to hold Menu Path
-            Dim StrAction As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)    'Variable to hold Action From Querry String
+            Dim StrMId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)       'Variable to hold menu id
+            Dim StrCurrScr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)   'Variable to hold screen id
+            Dim StrMenuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)  'Variable to hold Menu Path
+            Dim StrAction As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)    'Variable to hold Action From Querry String
             Dim objAddRetVal As Object = FnRetValues()                'Instantiating the action return value 
             If objAddRetVal <> "-1" Then
                 FnShowMsgPage(Me.ToolTxt.Value.Trim, False)        'Show Error Message
@@ -550,7 +550,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
 
     'assign the caption to the pagectl element from label table element
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim _prefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim _prefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
 
             Dim PageCtlName As String
@@ -584,11 +584,11 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             If Request.QueryString("MID") <> "" Then                       'To Check For The Screen Id
                 StrMID = Request.QueryString("MID")                        'Screen ID Is Extracted From Request.QueryString("MID") Query String
             Else
-                StrMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)        'Screen ID Is Extracted From hdnPgQueryStr Hidden Ctrl
+                StrMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)        'Screen ID Is Extracted From hdnPgQueryStr Hidden Ctrl
             End If
             ' The first argument joins the user id, the screen id, today's date in
             ' Global_asax.DateFormat, two spaces and the time of day into one string.
-            DsMnuDetl = ObjOmMgr.FnGetChildMnuDetl(CType(Session.Item("evUsrId") + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Format(Now().Date, Global_asax.DateFormat) + "  " + Now().TimeOfDay.ToString, String), StrToolTxt, Session.Item("evUsrId"), StrMID, Session.Item("evJobRole")) 'Function Call To Retrieve Menu Details
+            DsMnuDetl = ObjOmMgr.FnGetChildMnuDetl(CType(Session.Item("evUsrId") + FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now().Date, Global_asax.DateFormat) + "  " + Now().TimeOfDay.ToString, String), StrToolTxt, Session.Item("evUsrId"), StrMID, Session.Item("evJobRole")) 'Function Call To Retrieve Menu Details
             DsMnuDetl.DataSetName = "menubars"
             If DsMnuDetl.Tables.Count > 0 Then
                 DsMnuDetl.Tables(0).TableName = "menus"

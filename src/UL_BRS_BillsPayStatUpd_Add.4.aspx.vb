@@ -18,7 +18,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
         Try
             ' This prefix starts every resource key below. For example, a prefix of "P" makes the
             ' branch key "P_BrID".
-            Dim strCaptn As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
+            Dim strCaptn As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' The resource lookup is an argument, so it always runs before FnAsgnCaptn, even when
             ' the layout document already has an entry for the field. In each call, the third
             ' argument equals the suffix of the resource key. A new label needs both changed

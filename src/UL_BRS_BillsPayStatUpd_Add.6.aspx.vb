@@ -27,13 +27,13 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             Dim StrPageName As String
             Dim StrMnuPath As String
 
-            StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScreenId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrPageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            StrScreenId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            StrPageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             If ToolTxt.Value.Trim() = "G" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
 
                 ' In "V" mode the action is not run here. The letter is stored under ScreenId &
                 ' "CALLED", and the add page is reopened with the same menu, screen, path and page
@@ -61,7 +61,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
 
             ElseIf ToolTxt.Value.Trim() = "H" Then
 
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreenId & "CALLED", "H")
@@ -81,7 +81,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                 End If
 
             ElseIf ToolTxt.Value.Trim() = "U" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreenId & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U")
@@ -116,7 +116,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             ' The shortcut is matched in upper case.
             CheckGetItValues = CType(Request.Form("txtGetIt"), String).ToUpper
             Dim MyCollnObj As New Collection
-            MyCollnObj = objUIFunctions.FnGetItCommon(CheckGetItValues, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            MyCollnObj = objUIFunctions.FnGetItCommon(CheckGetItValues, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             ' Nothing means the shortcut did not resolve to a screen, so focus goes back to the
             ' input box.
             If IsNothing(MyCollnObj) Then

@@ -41,7 +41,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             Session("UNQID") = Session.SessionID
             Dim strNxtScreen() As String
             strNxtScreen = objSecurity.FuncisMnuValid(Session("UNQID"), _
-                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
+                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
                             Session("evJobRole"), StrErrMsg)
             ' "-1" = menu allowed; otherwise element 1 holds the message.
             If strNxtScreen(0) <> "-1" Then
@@ -85,7 +85,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                     StrDetXmlSchema = dsFlds.GetXmlSchema()
                     objOMan.ScrXmlSchema = StrDetXmlSchema
                     ViewState("StrDetXmlSchema") = StrDetXmlSchema
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                     ' Instrument status list (Issued, Paid, ...).
                     FnFillcombo(CBOInstrStat, "PAYSTAT")
                     If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
@@ -99,15 +99,15 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
                             Dim prevScreen As String
                             Session.Remove("BtnTriggered")
                             Session.Remove("PrntIDs")
-                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             If prevScreen = "" Then Exit Sub
                             FnChangeColValues("evOprtnTag", prevScreen, False)
                             GetEntColFrmStorage()
                             GetDsfldsFrmSession()
-                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                             FnExecuteTask(False)
                             FnRetriveFromDs()
-                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             FnToolbarActions(ToolTxt.Value, True)
                             dsFlds = Session("Dsflds")
                             Session.Remove("Dsflds")
@@ -159,7 +159,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
     Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim StrPrevList As String
-            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' The parent keys are read by Page_Load on the first load only.
             If Not Page.IsPostBack Then
                 If Session(StrPrevList & "PrntTlBarAXN") Is Nothing = False Then
@@ -243,26 +243,26 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPageQryStr, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.MENUID) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.SCRID) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.MENUPATH) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw
@@ -317,7 +317,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
     Private Function FnGetItAction()
         Dim strPrimaryKey As String
         Try
-            strPrimaryKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strPrimaryKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strPrimaryKey & "PrntTlBarAXN") IsNot Nothing Then
                 If Session(strPrimaryKey & "CALLED") IsNot Nothing Then
                     FnChangeColValues("evOprtnTag", Session(strPrimaryKey & "PrntTlBarAXN"), False)

@@ -33,7 +33,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     ProcBtnUp()
                     If IsChildPage = True Then Session("BtnTriggered") = "BtnUp"
                     Me.ViewState("IsFromPostBack") = "False"
-                    Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                     Session(StrSesEvScrId & "EntColl") = Nothing
                     Session(StrSesEvScrId & "Dsflds") = Nothing
                     Exit Sub
@@ -136,11 +136,11 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -176,7 +176,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -229,7 +229,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim StrPageHdnValueTemp As String
         Try
             dsTopMenu = New DataSet
-            dsTopMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsTopMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsTopMenu.Tables.Count > 0 AndAlso dsTopMenu.Tables(0).Rows.Count > 0 Then
                 With dsTopMenu.Tables(0).Rows(0)
                     StrPageHdnValueTemp = HdnPageQryStrVal.Value
@@ -242,7 +242,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     If StrScrPntMnuType = "M" Then
                         StrLinkVal = HrefLinkUp
                     Else
-                        StrLinkVal = HrefLinkUp + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        StrLinkVal = HrefLinkUp + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                     End If
                     HdnPageQryStrVal.Value = StrPageHdnValueTemp
                 End With
@@ -262,7 +262,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim StrPageHdnValueTemp As String
         Try
             dsTopMenu = New DataSet
-            dsTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsTopMenu.Tables.Count > 0 AndAlso dsTopMenu.Tables(0).Rows.Count > 0 Then
                 With dsTopMenu.Tables(0).Rows(0)
                     StrPageHdnValueTemp = HdnPageQryStrVal.Value
@@ -275,7 +275,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     If StrScrPntMnuType = "M" Then
                         StrLinkVal = HrefLinkUp
                     Else
-                        StrLinkVal = HrefLinkUp + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        StrLinkVal = HrefLinkUp + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                     End If
                     HdnPageQryStrVal.Value = StrPageHdnValueTemp
                 End With
@@ -289,7 +289,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     End Sub
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrSesEvScrId & "EntColl") Is Nothing Then
                 Session.Add(StrSesEvScrId & "EntColl", ColnEntVar)
             Else
@@ -301,7 +301,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     End Sub
     Private Sub GetEntColFrmStorage()
         Try
-            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrSesEvScrId & "EntColl") IsNot Nothing Then
                 ColnEntVar = Session(StrSesEvScrId & "EntColl")
             Else
@@ -313,7 +313,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     End Sub
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrSesEvScrId & "Dsflds") Is Nothing Then
                 Session.Add(StrSesEvScrId & "Dsflds", dsFlds)
             Else
@@ -326,7 +326,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     End Sub
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrSesEvScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrSesEvScrId & "Dsflds") IsNot Nothing Then
                 dsFlds = Session(StrSesEvScrId & "Dsflds")
             End If
@@ -351,9 +351,9 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     End Sub
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

@@ -27,17 +27,17 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
 
             ' Positions 1 to 4 of the hidden value hold the menu, screen, MPT and ACR values that
             ' every redirect below passes on unchanged.
-            Dim strMNUID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim strMNUID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim strMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             Select Case Action
                 Case "F" 'REVFORM
                     If (Not blnFrmShowMsg) Then
                         ' Only the date is recorded, in Global_asax.DateFormat, so two actions on
                         ' the same day carry the same date. The menu ID is read again here rather
                         ' than taken from strMNUID.
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
 
                     ' In view mode ("V") the action moves to the entry page by redirect. In any
@@ -71,7 +71,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "V" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
 
                     '< To reflect the REvForm Changes in Case "New" >
@@ -80,7 +80,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     ProcMainPgOpenAction() 'Set the Main Page Layout Read Only and DB Row is Not Locked Based on ReadOnly Parameter
                 Case "D" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
 
                     If (FnRtnColValue("evOprtnTag") = "V") Then
@@ -102,7 +102,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "N" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
 
                     If (FnRtnColValue("evOprtnTag") = "V") Then
@@ -124,7 +124,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "M" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "M")
@@ -149,7 +149,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                 ' back through ProcBtnUp.
                 Case "Z" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "Z")
@@ -182,7 +182,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "C" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "C")
@@ -202,7 +202,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "A" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "A")
@@ -225,7 +225,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "R" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "R")
@@ -248,7 +248,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
 
                 Case "L" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "L")
@@ -272,7 +272,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                 ' Print has no view-mode redirect and always runs on this page.
                 Case "P"
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     ' The tag is set to "P" only while ProcPrintAction runs.
                     FnChangeColValues("evOprtnTag", Action)
@@ -285,7 +285,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
 
                 Case "H" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "H")
@@ -307,7 +307,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "G" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "G")
@@ -329,7 +329,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                     End If
                 Case "U" 'REVFORM
                     If (Not blnFrmShowMsg) Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     If (FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strSCRID & "CALLED", "U")
@@ -352,7 +352,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                 Case "E"
                     'EXECUTE
                     If Not blnFrmShowMsg Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
 
                     If (FnRtnColValue("evOprtnTag") = "V") Then

@@ -18,15 +18,15 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
     ''' </summary>
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim PageMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) ' Page Menu Id
-            Dim ScreenName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) ' ScreenName
-            Dim MultiPageNo As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3) ' Multiple Page No, Default is 1
-            Dim AcronymCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) ' Acronym Code
+            Dim PageMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) ' Page Menu Id
+            Dim ScreenName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) ' ScreenName
+            Dim MultiPageNo As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH) ' Multiple Page No, Default is 1
+            Dim AcronymCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) ' Acronym Code
 
 
             If ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
                 ' In view mode the action moves to StrAddPageName with state kept in Session.
@@ -60,7 +60,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
 
             ElseIf ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
 
 
@@ -90,7 +90,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                 'G / F /G ACTION PERFORMED ON A CUSTOMER UNAUTHORISED INFORMATION
 
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -127,7 +127,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             Dim GetItTxt As String = Request.Form("txtGetIt").ToUpper
 
             Dim GetItResult As Collection = New Collection
-            GetItResult = objUIFunctions.FnGetItCommon(GetItTxt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            GetItResult = objUIFunctions.FnGetItCommon(GetItTxt, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
 
             ' No match from FnGetItCommon leaves the page as it is and puts focus back on the code
             ' box.

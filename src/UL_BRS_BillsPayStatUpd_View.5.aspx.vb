@@ -18,28 +18,28 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPageQryStr, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.MENUID) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.SCRID) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.MENUPATH) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 ' ACR is the last field, so no trailing "|" is added here.
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(StrPageQryStr, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
             ' An empty fourth field leaves HdnStrTag as it was rather than clearing it.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw
@@ -132,7 +132,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Try
             ' Session entries for the calling page are keyed by the screen code, which is the
             ' second field of the hidden value.
-            strPrimaryKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strPrimaryKey = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strPrimaryKey & "PrntTlBarAXN") IsNot Nothing Then
                 ' Both entries must exist; otherwise no action or key values are restored.
                 If Session(strPrimaryKey & "CALLED") IsNot Nothing Then

@@ -47,7 +47,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
             End If
 
             Session("UNQID") = Session.SessionID
-            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
 
             ' "-1" = menu allowed; a refused replay goes up a level.
             If Not strchk(0) = "-1" Then
@@ -101,7 +101,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     ProcViewPgOpenAction()
@@ -115,17 +115,17 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
                         Session.Remove("BtnTriggered")
                         Session.Remove("PrntIDs")
                         ' Replay of the parent's toolbar action; none stored means nothing to do.
-                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         If SessPTBarAction = "" Then
                             Exit Sub
                         End If
                         FnChangeColValues("evOprtnTag", SessPTBarAction, False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -179,7 +179,7 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim ScriptString As String
         Dim SessCaller As String
         Try
-            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not IsPostBack Then
                 ' Page_Load has read these keys on the first load.
                 If Not Session(SessCaller & "PrntTlBarAXN") Is Nothing Then Session.Remove(SessCaller & "PrntTlBarAXN")

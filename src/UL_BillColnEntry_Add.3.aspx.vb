@@ -25,7 +25,7 @@ Partial Public Class UL_BillColnEntry_Add
             Dim dsMenuDetl As New DataSet
             ' The first argument joins the screen id, the user id and the time of day, so it
             ' differs on every call even for the same user and screen.
-            dsMenuDetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMenuDetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMenuDetl.Tables.Count > 0 AndAlso dsMenuDetl.Tables(0).Rows.Count > 0 Then
                 Dim rowMenu As DataRow = dsMenuDetl.Tables(0).Rows(0)
                 Dim strPageQryStrVal As String
@@ -51,7 +51,7 @@ Partial Public Class UL_BillColnEntry_Add
                 If strMnuType = "M" Then
                     strOpenLink = strLink
                 Else
-                    strOpenLink = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strOpenLink = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 '---Revering back to Existing Value
@@ -69,7 +69,7 @@ Partial Public Class UL_BillColnEntry_Add
 
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' Session keys are prefixed with the screen id (position 2), so each screen keeps its
             ' own collection and screens opened in the same session do not overwrite each other.
             If Session(strKey & "EntColl") Is Nothing Then
@@ -83,7 +83,7 @@ Partial Public Class UL_BillColnEntry_Add
     End Sub
     Private Sub GetEntColFrmStorage()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strKey & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strKey & "EntColl")
             Else
@@ -97,7 +97,7 @@ Partial Public Class UL_BillColnEntry_Add
     End Sub
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strKey & "Dsflds") Is Nothing Then
                 Session.Add(strKey & "Dsflds", dsFlds)
             Else
@@ -109,7 +109,7 @@ Partial Public Class UL_BillColnEntry_Add
     End Sub
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' When nothing is stored, dsFlds keeps whatever value it already has.
             If Not Session(strKey & "Dsflds") Is Nothing Then
                 dsFlds = Session(strKey & "Dsflds")
@@ -140,9 +140,9 @@ Partial Public Class UL_BillColnEntry_Add
     End Sub
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -401,7 +401,7 @@ Partial Public Class UL_BillColnEntry_Add
             Me.ViewState("FocusToCtrl") = Nothing
             ' Removing this screen's saved parent toolbar action makes the next request start
             ' without it.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             Me.ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -521,10 +521,10 @@ Partial Public Class UL_BillColnEntry_Add
         Dim STRACR As String
         Dim retval As Object
         Try
-            MID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            SCRID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            STRMPTH = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            STRACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            MID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            SCRID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            STRMPTH = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            STRACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             retval = FnRetValues()
             If retval <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
@@ -667,7 +667,7 @@ Partial Public Class UL_BillColnEntry_Add
 
 #Region "Fn to Assign captions to controls based on their name"
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strParTxtBox As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strParTxtBox As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intCnt As Integer
             Dim xmlNodeList As XmlNodeList

@@ -28,11 +28,11 @@ Partial Public Class UL_BillColnEntry_Add
             If Not Request.QueryString("MID") = "" Then
                 strPgId = Request.QueryString("MID")
             Else
-                strPgId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                strPgId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
             ' The first argument joins the user id, position 2 of the hidden field, today's date
             ' in Global_asax.DateFormat, two spaces and the time of day.
-            Menudataset = ObjOmMgr.FnGetChildMnuDetl(CStr(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString), StrToolTxt, Session("evUsrId"), strPgId, Session("evJobRole"))
+            Menudataset = ObjOmMgr.FnGetChildMnuDetl(CStr(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString), StrToolTxt, Session("evUsrId"), strPgId, Session("evJobRole"))
 
             Menudataset.DataSetName = "menubars"
 
@@ -142,7 +142,7 @@ Partial Public Class UL_BillColnEntry_Add
 
             ' Unlike the menu, this takes the page id only from the hidden field and never from
             ' MID.
-            Dim strPgId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strPgId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             ' Resource keys are the page id plus "_" plus the field key, e.g. page id "P1" gives
             ' "P1_PGCaption".

@@ -17,13 +17,13 @@ Partial Public Class UL_BillColnEntry_Add
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim StrMnuId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            Dim MptMode As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            Dim StrAccRights As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            Dim StrMnuId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim MptMode As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim StrAccRights As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If Me.ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "G")
@@ -43,7 +43,7 @@ Partial Public Class UL_BillColnEntry_Add
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "H")
@@ -63,7 +63,7 @@ Partial Public Class UL_BillColnEntry_Add
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "U" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScrId & "CALLED", "U")
@@ -91,7 +91,7 @@ Partial Public Class UL_BillColnEntry_Add
         Try
             Dim GetValue As String = Request.Form("txtGetIt").ToUpper()
             Dim ReturnCol As New Collection
-            ReturnCol = objUIFunctions.FnGetItCommon(GetValue, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            ReturnCol = objUIFunctions.FnGetItCommon(GetValue, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(ReturnCol) Then
                 SetFocus("txtGetIt")
                 Exit Function

@@ -96,7 +96,7 @@ Partial Class UL_BillsPayEntry_Add
                     Session("BtnTriggered") = "BtnUp"
                 End If
                 ViewState("IsFromPostBack") = "False"
-                StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(StrHit & "EntColl") = Nothing
                 Session(StrHit & "Dsflds") = Nothing
             Else
@@ -214,10 +214,10 @@ Partial Class UL_BillsPayEntry_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add(Session("evLogTime"), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
             ColnEntVar(enumColnEntVar.evOprtnTag).Add("Z", "INNERTEXT")
@@ -244,7 +244,7 @@ Partial Class UL_BillsPayEntry_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add(Session("evBrDefLangId"), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
             ColnEntVar(enumColnEntVar.evDateTime).Add(Session("evDateTime"), "INNERTEXT")
@@ -284,7 +284,7 @@ Partial Class UL_BillsPayEntry_Add
         Try
             Dim StrQryStr As String
             Dim dsMenuDet As New DataSet()
-            dsMenuDet = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMenuDet = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim drMenuDet As DataRow = dsMenuDet.Tables(0).Rows(0)
                 Dim strPrevPgQryStr As String
@@ -300,7 +300,7 @@ Partial Class UL_BillsPayEntry_Add
                 If strUpMnuType = "M" Then
                     StrQryStr = strHdnQryStrVal
                 Else
-                    StrQryStr = strHdnQryStrVal + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrQryStr = strHdnQryStrVal + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 HdnPageQryStrVal.Value = strPrevPgQryStr
@@ -318,7 +318,7 @@ Partial Class UL_BillsPayEntry_Add
         Try
             Dim StrQryStr As String
             Dim dsMenuDet As New DataSet()
-            dsMenuDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMenuDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 Dim drMenuDet As DataRow = dsMenuDet.Tables(0).Rows(0)
                 Dim strPrevPgQryStr As String
@@ -335,7 +335,7 @@ Partial Class UL_BillsPayEntry_Add
                 If strUpMnuType = "M" Then
                     StrQryStr = strHdnQryStrVal
                 Else
-                    StrQryStr = strHdnQryStrVal + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrQryStr = strHdnQryStrVal + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 HdnPageQryStrVal.Value = strPrevPgQryStr
@@ -357,7 +357,7 @@ Partial Class UL_BillsPayEntry_Add
             'Adding Entitycollection variable into session for future use
 
             Dim StrHit As String
-            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Session(StrHit & "EntColl") Is Nothing Then
                 Session.Add(StrHit & "EntColl", ColnEntVar)
@@ -376,7 +376,7 @@ Partial Class UL_BillsPayEntry_Add
     Private Sub GetEntColFrmStorage()
         Try
             Dim StrHit As String
-            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
 
             If Not Session(StrHit & "EntColl") Is Nothing Then
@@ -397,7 +397,7 @@ Partial Class UL_BillsPayEntry_Add
             'Adding Entitycollection variable into session for future use
 
             Dim StrHit As String
-            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(StrHit & "Dsflds") Is Nothing Then
                 Session.Add(StrHit & "Dsflds", dsFlds)
             Else
@@ -412,7 +412,7 @@ Partial Class UL_BillsPayEntry_Add
     Private Sub GetDsfldsFrmSession()
         Try
             Dim StrHit As String
-            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrHit = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(StrHit & "Dsflds") Is Nothing Then
                 dsFlds = CType(Session(StrHit & "Dsflds"), DataSet)
             End If

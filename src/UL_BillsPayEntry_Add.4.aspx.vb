@@ -26,9 +26,9 @@ Partial Public Class UL_BillsPayEntry_Add
         Try
             ' Parts 1 to 4 of the hidden value are menu id, screen id, menu path and the ACR
             ' value, as also sent at the redirect below.
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -240,7 +240,7 @@ Partial Public Class UL_BillsPayEntry_Add
             ViewState("ClrNonKeyFlds") = True
             ViewState("FocusToCtrl") = Nothing
             ' The session key is the screen id (part 2 of the hidden value) plus PrntTlBarAXN.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -339,10 +339,10 @@ Partial Public Class UL_BillsPayEntry_Add
             Dim PrmScrName As String
             Dim PrmMnuName As String
             Dim PrmMnuId As String
-            PrmMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            PrmScrName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            PrmMnuName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            PrmAcrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            PrmMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            PrmScrName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            PrmMnuName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            PrmAcrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             Dim result As Object = FnRetValues()
             If result <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
@@ -476,7 +476,7 @@ Partial Public Class UL_BillsPayEntry_Add
             Dim xPath As String
             Dim cnt As Integer
             Dim CtlName As String
-            Dim strCName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strCName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             For cnt = 0 To DView.Count - 1
                 CtlName = Mid(DView(cnt)("Name"), strCName.Length + 2)
                 xPath = "DETAIL/Table[PageCtlName='" & CtlName & "']/PageCtlName"
@@ -505,12 +505,12 @@ Partial Public Class UL_BillsPayEntry_Add
             If Request.QueryString.Item("MID") <> "" Then
                 MnuID = Request.QueryString.Item("MID")
             Else
-                MnuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                MnuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             ' The first argument joins user id, screen id, the formatted date, two spaces and the
             ' time of day.
-            dsMenu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), MnuID, Session("evJobRole"))
+            dsMenu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), MnuID, Session("evJobRole"))
 
             dsMenu.DataSetName = "menubars"
             If dsMenu.Tables.Count > 0 Then

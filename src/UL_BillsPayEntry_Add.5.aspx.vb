@@ -15,7 +15,7 @@ Partial Public Class UL_BillsPayEntry_Add
         Try
             ' The value FnRetPageHdnVal returns for index 1 of the hidden field becomes the prefix
             ' of every resource key below.
-            Dim strqrystr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strqrystr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             ' Each resource key is the prefix, an underscore and the same suffix given as the
             ' second argument, so renaming a suffix means changing both places. With a prefix of

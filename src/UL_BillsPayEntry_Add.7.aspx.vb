@@ -9,13 +9,13 @@ Partial Public Class UL_BillsPayEntry_Add
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim ModId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim MntPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim MntRts As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim ModId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim MntPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim MntRts As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If ToolTxt.Value.Trim = "G" Then
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(ScrId & "CALLED", "G")
@@ -34,7 +34,7 @@ Partial Public Class UL_BillsPayEntry_Add
                 AsgnEntColintoStorage()
                 AsgnDsfldsintoSession()
             ElseIf ToolTxt.Value.Trim = "H" Then ''If History
-                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(ScrId & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H")
@@ -53,7 +53,7 @@ Partial Public Class UL_BillsPayEntry_Add
                 AsgnEntColintoStorage()
                 AsgnDsfldsintoSession()
             ElseIf ToolTxt.Value.Trim = "U" Then
-                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(ScrId & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U")
@@ -83,7 +83,7 @@ Partial Public Class UL_BillsPayEntry_Add
             Dim StrGetFld As String = Request.Form.Item("txtGetIt").ToUpper
             Dim HasCnf As New Collection
             Dim HdnPrevValue As String
-            HasCnf = objUIFunctions.FnGetItCommon(StrGetFld, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            HasCnf = objUIFunctions.FnGetItCommon(StrGetFld, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(HasCnf) Then
                 SetFocus("txtGetIt")
                 Exit Function

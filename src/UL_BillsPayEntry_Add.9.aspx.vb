@@ -41,7 +41,7 @@ Partial Public Class UL_BillsPayEntry_Add
             Session("UNQID") = Session.SessionID
             Dim strNxtScreen() As String
             strNxtScreen = objSecurity.FuncisMnuValid(Session("UNQID"), _
-                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
+                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
                             Session("evJobRole"), StrErrMsg)
             ' "-1" = menu allowed; otherwise element 1 holds the message.
             If strNxtScreen(0) <> "-1" Then
@@ -85,7 +85,7 @@ Partial Public Class UL_BillsPayEntry_Add
                     StrDetXmlSchema = dsFlds.GetXmlSchema()
                     objOMan.ScrXmlSchema = StrDetXmlSchema
                     ViewState("StrDetXmlSchema") = StrDetXmlSchema
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                     FnFillcombo(CBOInstrTypCd, "INSTRTYP")
                     If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                         ProcViewPgOpenAction()
@@ -98,15 +98,15 @@ Partial Public Class UL_BillsPayEntry_Add
                             Dim prevScreen As String
                             Session.Remove("BtnTriggered")
                             Session.Remove("PrntIDs")
-                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             If prevScreen = "" Then Exit Sub
                             FnChangeColValues("evOprtnTag", prevScreen, False)
                             GetEntColFrmStorage()
                             GetDsfldsFrmSession()
-                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                             FnExecuteTask(False)
                             FnRetriveFromDs()
-                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             FnToolbarActions(ToolTxt.Value, True)
                             dsFlds = Session("Dsflds")
                             Session.Remove("Dsflds")
@@ -158,7 +158,7 @@ Partial Public Class UL_BillsPayEntry_Add
     Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim StrPrevList As String
-            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' The parent keys are read by Page_Load on the first load only.
             If Not Page.IsPostBack Then
                 If Session(StrPrevList & "PrntTlBarAXN") Is Nothing = False Then
@@ -228,29 +228,29 @@ Partial Public Class UL_BillsPayEntry_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(HdnPageQryStrValTmp, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.MENUID) & "|"
             End If
 
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.SCRID) & "|"
             End If
 
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.MENUPATH) & "|"
             End If
 
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw
@@ -296,7 +296,7 @@ Partial Public Class UL_BillsPayEntry_Add
 
     Private Function FnGetItAction()
         Try
-            Dim strScrName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrName & "PrntTlBarAXN") Is Nothing _
                     AndAlso Not Session(strScrName & "CALLED") Is Nothing Then
                 FnChangeColValues("evOprtnTag", Session(strScrName & "PrntTlBarAXN"), False)

@@ -70,7 +70,7 @@ Partial Public Class UL_BillsPayEntry_View
             Session("UNQID") = Session.SessionID
             ' Index 0 is "-1" when the menu is allowed. Otherwise index 1 carries the message
             ' shown below.
-            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
 
             If Not strchk(0) = "-1" Then
                 ' The first refused request only sets the flag and shows the message. A refused
@@ -156,7 +156,7 @@ Partial Public Class UL_BillsPayEntry_View
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, DateFormat), "PageLoad")
 
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     ProcViewPgOpenAction()
@@ -173,20 +173,20 @@ Partial Public Class UL_BillsPayEntry_View
                         ' Keys built from the caller's prefix carry the toolbar action and dataset
                         ' that the parent left for this page. With no action there is nothing to
                         ' replay, and the method stops before the write-back.
-                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         If SessPTBarAction = "" Then
                             Exit Sub
                         End If
                         FnChangeColValues("evOprtnTag", SessPTBarAction, False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                         ' The dataset is refreshed once before the toolbar action and once after
                         ' dsFlds is restored from the copy in Session("Dsflds"). The copy is
                         ' removed straight after use.
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -253,7 +253,7 @@ Partial Public Class UL_BillsPayEntry_View
         Dim SessCaller As String
 
         Try
-            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not IsPostBack Then
                 ' Page_Load has already read these caller-prefixed keys. Removing them here on
                 ' first load keeps them from being reused.

@@ -150,14 +150,14 @@ Partial Class UL_BillsPayEntry_View
             i = 4
             ColnEntVar(i) = New Collection
 
-            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(i).Add("evMnuId", "NAME")
 
             'Screen ID
             i = 5
             ColnEntVar(i) = New Collection
 
-            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(i).Add("evScrId", "NAME")
 
             'Operation Tag
@@ -219,7 +219,7 @@ Partial Class UL_BillsPayEntry_View
             i = 14
             ColnEntVar(i) = New Collection
 
-            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(i).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(i).Add("evAccessRights", "NAME")
 
             'Processing Date + Time
@@ -302,7 +302,7 @@ Partial Class UL_BillsPayEntry_View
             Dim objDs As New DataSet
             Dim strLink As String, strLink2 As String, strMnuType As String, strJs As String
             Dim strOrgHdnPageQryString As String
-            objDs = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            objDs = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If objDs.Tables.Count > 0 AndAlso objDs.Tables(0).Rows.Count > 0 Then
                 With objDs.Tables(0).Rows(0)
                     strOrgHdnPageQryString = HdnPageQryStrVal.Value
@@ -318,7 +318,7 @@ Partial Class UL_BillsPayEntry_View
                     If strMnuType = "M" Then
                         strLink = strLink2
                     Else
-                        strLink = strLink2 & "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLink = strLink2 & "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                     End If
                     HdnPageQryStrVal.Value = strOrgHdnPageQryString
 
@@ -342,7 +342,7 @@ Partial Class UL_BillsPayEntry_View
             Dim objDs As New DataSet
             Dim strLink As String, strLink2 As String, strMnuType As String, strJs As String
             Dim strOrgHdnPageQryString As String
-            objDs = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            objDs = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If objDs.Tables.Count > 0 AndAlso objDs.Tables(0).Rows.Count > 0 Then
                 With objDs.Tables(0).Rows(0)
                     strOrgHdnPageQryString = HdnPageQryStrVal.Value
@@ -358,7 +358,7 @@ Partial Class UL_BillsPayEntry_View
                     If strMnuType = "M" Then
                         strLink = strLink2
                     Else
-                        strLink = strLink2 & "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLink = strLink2 & "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                     End If
                     HdnPageQryStrVal.Value = strOrgHdnPageQryString
 
@@ -378,7 +378,7 @@ Partial Class UL_BillsPayEntry_View
     Private Sub AsgnEntColintoStorage()
         Try
             Dim strTmp As String
-            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strTmp & "EntColl") Is Nothing Then
                 Session.Add(strTmp & "EntColl", ColnEntVar)
             Else
@@ -393,7 +393,7 @@ Partial Class UL_BillsPayEntry_View
     Private Sub GetEntColFrmStorage()
         Try
             Dim strTmp As String
-            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not (Session(strTmp & "EntColl") Is Nothing) Then
                 ColnEntVar = Session(strTmp & "EntColl")
             Else
@@ -410,7 +410,7 @@ Partial Class UL_BillsPayEntry_View
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim strTmp As String
-            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strTmp & "Dsflds") Is Nothing Then
                 Session.Add(strTmp & "Dsflds", dsFlds)
             Else
@@ -423,7 +423,7 @@ Partial Class UL_BillsPayEntry_View
     Private Sub GetDsfldsFrmSession()
         Try
             Dim strTmp As String
-            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strTmp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not (Session(strTmp & "Dsflds") Is Nothing) Then
                 dsFlds = Session(strTmp & "Dsflds")
             End If
@@ -463,9 +463,9 @@ Partial Class UL_BillsPayEntry_View
     Private Sub ProcAsgnEntValues()
         Try
             'HDnId for MenuId and ScreenId
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             'Bank Name
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
 

@@ -135,7 +135,7 @@ Partial Class UL_BillsPayEntry_View
     Private Function FnGetItAction()
         Try
             Dim QryStrVal As String
-            QryStrVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            QryStrVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' Both session keys carry the QryStrVal prefix and both must be present. The operation
             ' tag is set before the key fields are loaded, because loading them also drives the
             ' toolbar.

@@ -51,7 +51,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                     Session("BtnTriggered") = "BtnUp"
                 End If
                 ViewState("IsFromPostBack") = "False"
-                Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(strScrId & "EntColl") = Nothing
                 Session(strScrId & "Dsflds") = Nothing
                 Exit Sub
@@ -170,11 +170,11 @@ Partial Public Class UL_BillsReceivableEntry_View
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -210,7 +210,7 @@ Partial Public Class UL_BillsReceivableEntry_View
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME", Nothing, Nothing)
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -269,8 +269,8 @@ Partial Public Class UL_BillsReceivableEntry_View
         Dim strParams() As String
         Try
             DsUp = New DataSet
-            DsUp = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, _
-                                            FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            DsUp = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, _
+                                            FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If DsUp.Tables.Count > 0 AndAlso DsUp.Tables(0).Rows.Count > 0 Then
                 drUp = DsUp.Tables(0).Rows(0)
                 strOldQryString = HdnPageQryStrVal.Value
@@ -285,7 +285,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                 If StrMnuType = "M" Then
                     strMnuPat = StrBtnUpPath
                 Else
-                    strParams = {StrBtnUpPath, "?ACR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "&MID=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "&SCR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "&MPT=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)}
+                    strParams = {StrBtnUpPath, "?ACR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "&MID=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "&SCR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "&MPT=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)}
                     strMnuPat = String.Concat(strParams)
                 End If
 
@@ -310,8 +310,8 @@ Partial Public Class UL_BillsReceivableEntry_View
         Dim strParams() As String
         Try
             DsUp = New DataSet
-            DsUp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, _
-                                            FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            DsUp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, _
+                                            FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If DsUp.Tables.Count > 0 AndAlso DsUp.Tables(0).Rows.Count > 0 Then
                 drUp = DsUp.Tables(0).Rows(0)
                 strOldQryString = HdnPageQryStrVal.Value
@@ -326,7 +326,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                 If StrMnuType = "M" Then
                     strMnuPat = StrBtnUpPath
                 Else
-                    strParams = {StrBtnUpPath, "?ACR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "&MID=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "&SCR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "&MPT=", FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)}
+                    strParams = {StrBtnUpPath, "?ACR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "&MID=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "&SCR=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "&MPT=", FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)}
                     strMnuPat = String.Concat(strParams)
                 End If
 
@@ -344,7 +344,7 @@ Partial Public Class UL_BillsReceivableEntry_View
     End Sub
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrId & "EntColl") Is Nothing Then
                 Session.Add(strScrId & "EntColl", ColnEntVar)
             Else
@@ -356,7 +356,7 @@ Partial Public Class UL_BillsReceivableEntry_View
     End Sub
     Private Sub GetEntColFrmStorage()
         Try
-            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrId & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strScrId & "EntColl")
             Else
@@ -368,7 +368,7 @@ Partial Public Class UL_BillsReceivableEntry_View
     End Sub
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrId & "Dsflds") Is Nothing Then
                 Session.Add(strScrId & "Dsflds", dsFlds)
             Else
@@ -380,7 +380,7 @@ Partial Public Class UL_BillsReceivableEntry_View
     End Sub
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrId & "Dsflds") Is Nothing Then
                 dsFlds = Session(strScrId & "Dsflds")
             End If
@@ -405,9 +405,9 @@ Partial Public Class UL_BillsReceivableEntry_View
     End Sub
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
 
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")

@@ -275,7 +275,7 @@ Partial Public Class UL_BillsReceivableEntry_View
             ViewState("FocusToCtrl") = Nothing
             ' The session key is the screen ID plus "PrntTlBarAXN". For example, screen "S1" gives
             ' "S1PrntTlBarAXN".
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
 
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
@@ -384,10 +384,10 @@ Partial Public Class UL_BillsReceivableEntry_View
         Try
             ' Fields 1 to 4 of the hidden page value are module, screen, MPT parameter and task
             ' ID.
-            StrModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            MPTPRm = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrTaskId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            StrScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            MPTPRm = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            StrTaskId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             ErrMsg = FnRetValues()
             If ErrMsg <> "-1" Then
@@ -569,13 +569,13 @@ Partial Public Class UL_BillsReceivableEntry_View
             If Request.QueryString("MID") <> "" Then
                 ModID = Request.QueryString("MID")
             Else
-                ModID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                ModID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             ' The first argument joins user ID, screen ID, today's date in Global_asax.DateFormat,
             ' two spaces and the time of day. For example "U1" + "S1" + date + "  " +
             ' "10:15:30.1234567".
-            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), ModID, Session("evJobRole"))
+            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), ModID, Session("evJobRole"))
             ds.DataSetName = "menubars"
             If ds.Tables.Count > 0 Then
                 ds.Tables(0).TableName = "menus"
@@ -662,7 +662,7 @@ Partial Public Class UL_BillsReceivableEntry_View
 
         Try
 
-            StrModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' Resource keys are the module ID, "_" and the control name. For example, module "M1"
             ' gives "M1_InstrNo", read for the language in strlang.
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "Bills Receivable Entry", "PGCaption", objTdll.FNReadResource(StrModId & "_PGCaption", strlang, "CAPTION"))

@@ -17,16 +17,16 @@ Partial Public Class UL_BillsReceivableEntry_View
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
 
         Try
-            Dim strSubMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) 'Sub Menu Id
-            Dim strScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) 'Screen Id
-            Dim strMenupath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3) 'Menu path
-            Dim strAccRgts As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) 'Acess rights
+            Dim strSubMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) 'Sub Menu Id
+            Dim strScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) 'Screen Id
+            Dim strMenupath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH) 'Menu path
+            Dim strAccRgts As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) 'Acess rights
             ' Only "G", "H" and "U" are handled. Any other toolbar value does nothing here.
             If ToolTxt.Value.Trim = "G" Then
                 ' blnFrmShowMsg is True when the action is replayed from the message box. The
                 ' audit row was already written on the first call.
                 If blnFrmShowMsg = False Then '----- To eleminate duplicate during SHowMsgbox
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 ' In view mode the action is not run here. The tag is changed and the entry values
                 ' and dataset fields are stored first, because the add page takes up the action
@@ -53,7 +53,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                 End If
             ElseIf ToolTxt.Value.Trim = "H" Then
                 If blnFrmShowMsg = False Then '----- To eleminate duplicate during SHowMsgbox
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(strScreenID + "CALLED", "H")
@@ -73,7 +73,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                 End If
             ElseIf ToolTxt.Value.Trim = "U" Then
                 If blnFrmShowMsg = False Then '----- To eleminate duplicate during SHowMsgbox
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(strScreenID + "CALLED", "U")
@@ -105,7 +105,7 @@ Partial Public Class UL_BillsReceivableEntry_View
             Dim clnGetIt As Collection
             strGetIt = Request.Form("txtGetIt").ToUpper
             clnGetIt = New Collection
-            clnGetIt = objUIFunctions.FnGetItCommon(strGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            clnGetIt = objUIFunctions.FnGetItCommon(strGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             ' Nothing means no match. Focus returns to the box and nothing else changes.
             If IsNothing(clnGetIt) = True Then
                 SetFocus("txtGetIt")

@@ -19,31 +19,31 @@ Partial Public Class UL_BillsReceivableEntry_View
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(ses_PageQry, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(ses_PageQry, EnumHdrEntities.MENUID) & "|"
             End If
 
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(ses_PageQry, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(ses_PageQry, EnumHdrEntities.SCRID) & "|"
             End If
 
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(ses_PageQry, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(ses_PageQry, EnumHdrEntities.MENUPATH) & "|"
             End If
 
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(ses_PageQry, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(ses_PageQry, EnumHdrEntities.ACCESSRIGHTS)
             End If
 
             ' HdnStrTag changes only when the ACR slot has a value, so an earlier tag survives an
             ' empty slot.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch ex As Exception
             Throw
@@ -114,7 +114,7 @@ Partial Public Class UL_BillsReceivableEntry_View
     End Function
     Private Function FnGetItAction() As Object
         Try
-            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' Both keys carry the screen id from slot 2 so screens don't read each other's values.
             ' Both must exist, and the operation tag is set before the key fields are restored,
             ' because that restore runs a toolbar action.

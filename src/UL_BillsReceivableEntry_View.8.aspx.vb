@@ -49,7 +49,7 @@ Partial Public Class UL_BillsReceivableEntry_View
             End If
 
             Session("UNQID") = Session.SessionID
-            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            strchk = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
 
             ' Menu refused: the first time shows the message, a second refused request goes up.
             If Not strchk(0) = "-1" Then
@@ -105,7 +105,7 @@ Partial Public Class UL_BillsReceivableEntry_View
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     ProcViewPgOpenAction()
@@ -119,17 +119,17 @@ Partial Public Class UL_BillsReceivableEntry_View
                         Session.Remove("BtnTriggered")
                         Session.Remove("PrntIDs")
                         ' Replays the toolbar action the parent left for this screen; none: stop here.
-                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        Dim SessPTBarAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         If SessPTBarAction = "" Then
                             Exit Sub
                         End If
                         FnChangeColValues("evOprtnTag", SessPTBarAction, False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -184,7 +184,7 @@ Partial Public Class UL_BillsReceivableEntry_View
         Dim SessCaller As String
 
         Try
-            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            SessCaller = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not IsPostBack Then
                 ' Page_Load has read these keys; they act once.
                 If Not Session(SessCaller & "PrntTlBarAXN") Is Nothing Then Session.Remove(SessCaller & "PrntTlBarAXN")

@@ -60,7 +60,7 @@ Partial Public Class UL_ECSPrcs_Add
             Session("UNQID") = Session.SessionID
 
             Dim arrValSec() As String
-            arrValSec = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            arrValSec = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' Any first element other than "-1" is a failed rights check, and the second element
             ' then holds the message to show.
             If Not arrValSec(0) = "-1" Then
@@ -110,7 +110,7 @@ Partial Public Class UL_ECSPrcs_Add
                 StrDetXmlSchema = dsFlds.GetXmlSchema
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 Dim strDate As String
 
                 strDate = TTDValueDate.Text
@@ -130,7 +130,7 @@ Partial Public Class UL_ECSPrcs_Add
                         Session.Remove("BtnTriggered")
                         Session.Remove("PrntIDs")
                         Dim strParentTlBarOpn As String
-                        strParentTlBarOpn = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        strParentTlBarOpn = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         ' With no parent toolbar action, Exit Try leaves the block, and the
                         ' storage and dataset saves at the end of this method do not run.
                         If strParentTlBarOpn = "" Then Exit Try
@@ -140,11 +140,11 @@ Partial Public Class UL_ECSPrcs_Add
                         GetDsfldsFrmSession()
                         ' The parent's dataset is parked under "Dsflds" only until the toolbar
                         ' action has run, then read back into dsFlds and removed.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
 
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
 
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
@@ -203,7 +203,7 @@ Partial Public Class UL_ECSPrcs_Add
         Try
             ' Despite its name, this holds the page key prefix taken from the hidden query-string
             ' value, not a toolbar action.
-            strParentTlBarOpn = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strParentTlBarOpn = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' This clearing happens only on a first render, after Page_Load has already read the
             ' parent toolbar action.
             If Not Page.IsPostBack Then

@@ -35,8 +35,8 @@ Partial Public Class UL_ECSPrcs_Add
                         Session("BtnTriggered") = "BtnUp"
                     End If
                     ViewState("IsFromPostBack") = "False"
-                    Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "EntColl") = Nothing
-                    Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds") = Nothing
+                    Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "EntColl") = Nothing
+                    Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds") = Nothing
                     Exit Sub
                 ElseIf Not IsNothing(ViewState("IsFromEvent")) Then      ''Process From Postback Events Exceptions
                     Dim ArrCol() As String = ViewState("IsFromEvent").Split("#")
@@ -75,10 +75,10 @@ Partial Public Class UL_ECSPrcs_Add
                     FnChangeToPreTBAction()
                     ViewState("PreTBAction") = Right((FnRtnColValue("evOprtnTag")), 1)
 
-                    Dim StrMId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-                    Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    Dim StrMPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-                    Dim StrDtlAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+                    Dim StrMId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+                    Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+                    Dim StrMPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+                    Dim StrDtlAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
                     Response.Redirect(StrAddPageName & "?ACR=" & StrDtlAcr & "&MID=" & StrMId & "&SCR=" & StrScrId & "&MPT=" & StrMPath & "&SCRTYP=" & StrScrType, False)
                 Else
                     ViewState("IsFromEvent") = "False"
@@ -160,12 +160,12 @@ Partial Public Class UL_ECSPrcs_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -202,7 +202,7 @@ Partial Public Class UL_ECSPrcs_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -251,7 +251,7 @@ Partial Public Class UL_ECSPrcs_Add
     Private Sub ProcBtnUp()
         Try
             Dim dtblUpMenu As New System.Data.DataSet
-            dtblUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dtblUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             Dim drwMenuDetl As DataRow
             If dtblUpMenu.Tables.Count > 0 AndAlso dtblUpMenu.Tables(0).Rows.Count > 0 Then
                 Dim StrSaveQuery As String
@@ -268,7 +268,7 @@ Partial Public Class UL_ECSPrcs_Add
                 If StrUpMenuType = "M" Then
                     StrActURL = StrSrc
                 Else
-                    StrActURL = StrSrc & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrActURL = StrSrc & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrSaveQuery
                 drwMenuDetl = Nothing
@@ -283,7 +283,7 @@ Partial Public Class UL_ECSPrcs_Add
     Private Sub ProcBtnClose()
         Try
             Dim dtblTopMenu As New System.Data.DataSet
-            dtblTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dtblTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             Dim drwMenuDetl As DataRow
             If dtblTopMenu.Tables.Count > 0 AndAlso dtblTopMenu.Tables(0).Rows.Count > 0 Then
                 Dim StrSaveQuery As String
@@ -300,7 +300,7 @@ Partial Public Class UL_ECSPrcs_Add
                 If StrTopMenuType = "M" Then
                     StrActURL = StrSrc
                 Else
-                    StrActURL = StrSrc & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    StrActURL = StrSrc & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = StrSaveQuery
                 drwMenuDetl = Nothing
@@ -316,7 +316,7 @@ Partial Public Class UL_ECSPrcs_Add
 #Region "Enities Collection"
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strKey & "EntColl") Is Nothing Then
                 Session.Add(strKey & "EntColl", ColnEntVar)
             Else
@@ -328,7 +328,7 @@ Partial Public Class UL_ECSPrcs_Add
     End Sub
     Private Sub GetEntColFrmStorage()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strKey & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strKey & "EntColl")
             Else
@@ -343,7 +343,7 @@ Partial Public Class UL_ECSPrcs_Add
 #Region "Fields Collection"
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strKey & "Dsflds") Is Nothing Then
                 Session.Add(strKey & "Dsflds", dsFlds)
             Else
@@ -355,7 +355,7 @@ Partial Public Class UL_ECSPrcs_Add
     End Sub
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strKey & "Dsflds") Is Nothing Then
                 dsFlds = Session(strKey & "Dsflds")
             End If

@@ -17,9 +17,9 @@ Partial Public Class UL_ECSPrcs_Add
 
             ' The hidden value holds positions 1 to 3 as the menu ID, the screen ID and the menu
             ' path text.
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -259,7 +259,7 @@ Partial Public Class UL_ECSPrcs_Add
 
             ' The parent toolbar action is kept per screen under the screen ID followed by
             ' PrntTlBarAXN, so only this screen's entry is removed.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
 
             'Clearing the OM Task Values from the Session Storage
@@ -351,10 +351,10 @@ Partial Public Class UL_ECSPrcs_Add
         Try
             Dim strMnuId, strScrId, strMnuItmTxt, strTBtnId As String
             Dim objResponse
-            strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMnuItmTxt = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strTBtnId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strMnuItmTxt = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            strTBtnId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             objResponse = FnRetValues()
             ' When the fetch fails, DoLdCMenu is set to N so that the child menu is not loaded.
@@ -478,7 +478,7 @@ Partial Public Class UL_ECSPrcs_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPreFix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strPreFix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Dim intLoop As Integer
         Dim xmnode As XmlNode
         Dim strXpath As String
@@ -521,7 +521,7 @@ Partial Public Class UL_ECSPrcs_Add
             If Not Request.QueryString("MID") = "" Then
                 strMnuId = Request.QueryString("MID")
             Else
-                strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
 
@@ -530,7 +530,7 @@ Partial Public Class UL_ECSPrcs_Add
 
             ' The key is the user ID, the screen ID, the date, two spaces and the time of day, for
             ' example the date followed by "  10:15:30.1234567".
-            Dim strGenStr As String = Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + ("  ") + Now.TimeOfDay.ToString
+            Dim strGenStr As String = Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + ("  ") + Now.TimeOfDay.ToString
             Dset = ObjMngr.FnGetChildMnuDetl(strGenStr, StrToolTxt, CType(Session("evUsrId"), String), CType(strMnuId, String), CType(Session("evJobRole"), String))
             Dset.DataSetName = "menubars"
             If Dset.Tables.Count > 0 Then
@@ -611,7 +611,7 @@ Partial Public Class UL_ECSPrcs_Add
         Try
             ' Captions are looked up by the menu ID from position 1 of the hidden value, combined
             ' with a suffix such as _BrID.
-            strCapTnID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strCapTnID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             strLbltext = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(strCapTnID & "_PGCaption", strlang, "CAPTION"))
             ' When neither the XML nor the resource gives a page caption, the product name for
             ' this ID is used.

@@ -20,12 +20,12 @@ Partial Class UL_ECSPrcs_Add
         Try
             'Get - GetDraft  H-GetHistory  U-GetUnAuthorize..creating audit for getdraft & gethistory & GetUnAuthorize button
             Dim mid, scr, mpt, rights As String
-            mid = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            scr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            mpt = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            rights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            mid = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            scr = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            mpt = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            rights = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If ToolTxt.Value.Trim = "G" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(scr & "CALLED", "G")
                     FnChangeColValues("evOprtnTag", "G") : AsgnEntColintoStorage() : AsgnDsfldsintoSession()
@@ -38,7 +38,7 @@ Partial Class UL_ECSPrcs_Add
                     FnChangeColValues("evOprtnTag", "G") : ProcGetDraftAction() : AsgnEntColintoStorage() : AsgnDsfldsintoSession()
                 End If
             ElseIf ToolTxt.Value.Trim = "H" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(scr & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H") : AsgnEntColintoStorage() : AsgnDsfldsintoSession()
@@ -51,7 +51,7 @@ Partial Class UL_ECSPrcs_Add
                     FnChangeColValues("evOprtnTag", "H") : ProcGetHistoryAction() : AsgnEntColintoStorage() : AsgnDsfldsintoSession()
                 End If
             ElseIf ToolTxt.Value.Trim = "U" Then
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CStr(Session("evUsrId")), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(scr & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U") : AsgnEntColintoStorage() : AsgnDsfldsintoSession()
@@ -72,7 +72,7 @@ Partial Class UL_ECSPrcs_Add
         Try
             Dim strItToAct As String = Request.Form("txtGetIt").ToUpper()
             Dim Coll As New Collection
-            Coll = objUIFunctions.FnGetItCommon(strItToAct, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            Coll = objUIFunctions.FnGetItCommon(strItToAct, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(Coll) Then
                 SetFocus("txtGetIt") : Exit Function
             End If

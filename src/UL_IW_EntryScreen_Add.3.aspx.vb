@@ -45,11 +45,11 @@ Partial Public Class UL_IW_EntryScreen_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -85,7 +85,7 @@ Partial Public Class UL_IW_EntryScreen_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -144,7 +144,7 @@ Partial Public Class UL_IW_EntryScreen_Add
         Try
             dsUpMenu = New DataSet
 
-            dsUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session.Item("evUsrId")), CStr(Session.Item("evJobRole")))
+            dsUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session.Item("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), CStr(Session.Item("evUsrId")), CStr(Session.Item("evJobRole")))
 
             If dsUpMenu.Tables.Count > 0 AndAlso dsUpMenu.Tables(0).Rows.Count > 0 Then
                 dr = dsUpMenu.Tables(0).Rows(0)
@@ -158,7 +158,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 If strMenuType = "M" Then
                     strTreeView = strLink
                 Else
-                    strTreeView = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strTreeView = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = strPageQryStrVal
                 dr = Nothing
@@ -180,7 +180,7 @@ Partial Public Class UL_IW_EntryScreen_Add
         Try
             dsUpMenu = New DataSet
 
-            dsUpMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session.Item("evUsrId")), CStr(Session.Item("evJobRole")))
+            dsUpMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session.Item("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), CStr(Session.Item("evUsrId")), CStr(Session.Item("evJobRole")))
 
             If dsUpMenu.Tables.Count > 0 AndAlso dsUpMenu.Tables(0).Rows.Count > 0 Then
                 dr = dsUpMenu.Tables(0).Rows(0)
@@ -194,7 +194,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 If strMenuType = "M" Then
                     strTreeView = strLink
                 Else
-                    strTreeView = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strTreeView = strLink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = strPageQryStrVal
                 dr = Nothing
@@ -212,7 +212,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     Private Sub AsgnEntColintoStorage()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "EntColl") Is Nothing Then
                 Session.Add(strScrID & "EntColl", ColnEntVar)
             Else
@@ -225,7 +225,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     Private Sub GetEntColFrmStorage()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "EntColl") IsNot Nothing Then
                 ColnEntVar = Session(strScrID & "EntColl")
             Else
@@ -238,7 +238,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "Dsflds") Is Nothing Then
                 Session.Add(strScrID & "Dsflds", dsFlds)
             Else
@@ -251,7 +251,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     Private Sub GetDsfldsFrmSession()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "Dsflds") IsNot Nothing Then
                 dsFlds = Session(strScrID & "Dsflds")
             End If
@@ -298,13 +298,13 @@ Partial Public Class UL_IW_EntryScreen_Add
         Try
 
             'Menu ID
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             'screen ID
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             'Menu Path
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
 
             'Bank Branch
             tdBankName.InnerText = Session.Item("evBnkName") & "-" & Session.Item("evBrName")

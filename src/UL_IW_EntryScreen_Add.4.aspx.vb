@@ -49,7 +49,7 @@ Partial Public Class UL_IW_EntryScreen_Add
             ViewState("FocusToCtrl") = Nothing
 
             'Reset the Dyn TlBr singleTon while Pressing Cancel Button.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
 
             'Reset the Dyn TlBr while Pressing Cancel Button.
             ViewState("OMTaskGroup") = Nothing
@@ -197,12 +197,12 @@ Partial Public Class UL_IW_EntryScreen_Add
 
     Private Sub ProcMainPgOpenAction()
         Try
-            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             Dim ACTCODE As String
-            Dim StrScrDesc As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMPTCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrScrDesc As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim StrMPTCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
 
-            ACTCODE = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            ACTCODE = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Dim objRes As Object = FnRetValues()
             ' On failure, DoLdCMenu is set to "N" before returning, so the child menu is not
@@ -378,7 +378,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     ''' 
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strGetNode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strGetNode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intCount, i As Integer
             Dim strXPath As String
@@ -422,13 +422,13 @@ Partial Public Class UL_IW_EntryScreen_Add
             If Not Request.QueryString("MID") = "" Then
                 ScrId = Request.QueryString("MID")
             Else
-                ScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                ScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             With ObjOmMgr
                 ' The first argument joins the user id, the screen description, today's date in
                 ' Global_asax.DateFormat, two spaces and the time of day.
-                ds = .FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), ScrId, Session("evJobRole"))
+                ds = .FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), ScrId, Session("evJobRole"))
 
             End With
 
@@ -517,7 +517,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As XmlDocument)
         Try
-            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' Each resource key is the screen id, "_", and the same suffix as the third argument.
             ' Screen id S1 with InstrNo reads "S1_InstrNo".
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "Inward Entry Screen", "PGCaption", objTdll.FNReadResource(strScrId & "_PGCaption", strlang, "CAPTION"))

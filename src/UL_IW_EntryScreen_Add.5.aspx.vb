@@ -44,7 +44,7 @@ Partial Public Class UL_IW_EntryScreen_Add
             Session("UNQID") = Session.SessionID
             Dim strNxtScreen() As String
             strNxtScreen = objSecurity.FuncisMnuValid(Session("UNQID"), _
-                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
+                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
                             Session("evJobRole"), StrErrMsg)
             If strNxtScreen(0) <> "-1" Then
                 If ViewState("IsFromPostBack") = "True" Then
@@ -87,7 +87,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                     StrDetXmlSchema = dsFlds.GetXmlSchema()
                     objOMan.ScrXmlSchema = StrDetXmlSchema
                     ViewState("StrDetXmlSchema") = StrDetXmlSchema
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                     If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                         ProcViewPgOpenAction()
                     End If
@@ -99,15 +99,15 @@ Partial Public Class UL_IW_EntryScreen_Add
                             Dim prevScreen As String
                             Session.Remove("BtnTriggered")
                             Session.Remove("PrntIDs")
-                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             If prevScreen = "" Then Exit Sub
                             FnChangeColValues("evOprtnTag", prevScreen, False)
                             GetEntColFrmStorage()
                             GetDsfldsFrmSession()
-                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                             FnExecuteTask(False)
                             FnRetriveFromDs()
-                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             FnToolbarActions(ToolTxt.Value, True)
                             dsFlds = Session("Dsflds")
                             Session.Remove("Dsflds")
@@ -159,7 +159,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim StrPrevList As String
-            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Page.IsPostBack Then
                 If Session(StrPrevList & "PrntTlBarAXN") Is Nothing = False Then
                     Session.Remove(StrPrevList & "PrntTlBarAXN")
@@ -302,7 +302,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 End If
                 ViewState("IsFromPostBack") = "False"
                 Dim strScrID As String
-                strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(strScrID & "EntColl") = Nothing
                 Session(strScrID & "Dsflds") = Nothing
                 Exit Sub
@@ -363,10 +363,10 @@ Partial Public Class UL_IW_EntryScreen_Add
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim PageMenu As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim Mpt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim ScrAction As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim PageMenu As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim Mpt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim ScrAction As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             Dim StrLabel As String
 
             Select Case ToolTxt.Value.Trim()
@@ -380,7 +380,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                     Exit Function
             End Select
             If Not blnFrmShowMsg Then
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), StrLabel)
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), StrLabel)
             End If
 
             ' In view mode the action is handed to the Add page.
@@ -420,7 +420,7 @@ Partial Public Class UL_IW_EntryScreen_Add
         Try
             Dim StrGetItDischarge As String = UCase(Request.Form("txtGetIt"))
             Dim ColGetItVal As Collection
-            ColGetItVal = objUIFunctions.FnGetItCommon(StrGetItDischarge, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            ColGetItVal = objUIFunctions.FnGetItCommon(StrGetItDischarge, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(ColGetItVal) Then
                 SetFocus("txtGetIt")
             Else
@@ -459,7 +459,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
     Private Function FnGetItAction()
         Try
-            Dim strScrName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrName & "PrntTlBarAXN") Is Nothing _
                     AndAlso Not Session(strScrName & "CALLED") Is Nothing Then
                 FnChangeColValues("evOprtnTag", Session(strScrName & "PrntTlBarAXN"), False)
@@ -497,25 +497,25 @@ Partial Public Class UL_IW_EntryScreen_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(HdnPageQryStrValTmp, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.MENUID) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.SCRID) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.MENUPATH) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(HdnPageQryStrValTmp, EnumHdrEntities.ACCESSRIGHTS)
             End If
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch
             Throw

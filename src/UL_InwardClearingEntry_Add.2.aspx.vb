@@ -74,7 +74,7 @@ Partial Public Class UL_InwardClearingEntry_Add
             Dim strVal() As String
             strVal = objSecurity.FuncisMnuValid(Session("UNQID"), _
                                                 Session("evUsrId"), _
-                                                FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), _
+                                                FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), _
                                                 Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, _
                                                 Session("evBrId"), _
                                                 Session("evJobRole"), _
@@ -138,7 +138,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 Format(TTDBusnsDt.Text, Global_asax.DateFormat)
 
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
@@ -156,7 +156,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                         Dim PrntTlBarAXN As String
                         ' Session keys saved for the parent page are prefixed with the second part
                         ' of the hidden query value.
-                        PrntTlBarAXN = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        PrntTlBarAXN = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         ' Without a saved parent action, Exit Sub also skips the state saving at
                         ' the end of Page_Load.
                         If PrntTlBarAXN = "" Then Exit Sub
@@ -165,10 +165,10 @@ Partial Public Class UL_InwardClearingEntry_Add
                         GetDsfldsFrmSession()
                         ' The parent's dataset is placed under "Dsflds" for the task and toolbar
                         ' steps, then read back into dsFlds and removed. Keep this order.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -230,7 +230,7 @@ Partial Public Class UL_InwardClearingEntry_Add
         Try
             Dim strTitle As String
             Dim strParent As String
-            strParent = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strParent = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not (Page.IsPostBack) Then
                 ' These parent-prefixed keys are removed after the first load has read them, so
                 ' they serve one page open only.

@@ -108,7 +108,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                     Session("BtnTriggered") = "BtnUp"
                 End If
                 ViewState("IsFromPostBack") = "False"
-                strRes = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
+                strRes = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
                 Session(strRes & "EntColl") = Nothing
                 Session(strRes & "Dsflds") = Nothing
             Else
@@ -217,11 +217,11 @@ Partial Public Class UL_InwardClearingEntry_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
@@ -257,7 +257,7 @@ Partial Public Class UL_InwardClearingEntry_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
@@ -302,7 +302,7 @@ Partial Public Class UL_InwardClearingEntry_Add
     Private Sub ProcBtnUp()
         Try
             Dim dsMenuChildPage As New DataSet
-            dsMenuChildPage = ObjOmMgr.FnGetUpMenuDetl(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMenuChildPage = ObjOmMgr.FnGetUpMenuDetl(Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMenuChildPage.Tables.Count > 0 AndAlso dsMenuChildPage.Tables(0).Rows.Count > 0 Then
                 Dim drCurMenu As DataRow = dsMenuChildPage.Tables(0).Rows(0), strTmpQryStr As String
                 strTmpQryStr = Me.HdnPageQryStrVal.Value
@@ -316,7 +316,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                 If strMnuType = "M" Then
                     strTmpLnk = strLink
                 Else
-                    strTmpLnk = strLink + "?ACR=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) + "&MID=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1) + "&SCR=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + "&MPT=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+                    strTmpLnk = strLink + "?ACR=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) + "&MID=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 Me.HdnPageQryStrVal.Value = strTmpQryStr

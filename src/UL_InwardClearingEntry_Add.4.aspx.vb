@@ -24,7 +24,7 @@ Partial Public Class UL_InwardClearingEntry_Add
             Dim StrBrws As String
             ' The first argument joins screen id, user id and the current time of day, so it
             ' differs on every call.
-            ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             ' With no table returned, no redirect script is registered and the page stays as it
             ' is.
             If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
@@ -44,7 +44,7 @@ Partial Public Class UL_InwardClearingEntry_Add
                 If strMnuTyp = "M" Then
                     strRedirect = StrLnk
                 Else
-                    strRedirect = StrLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strRedirect = StrLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 ' Restores this page's own values, so later reads of fields 1 to 4 still describe
                 ' the current screen.
@@ -67,7 +67,7 @@ Partial Public Class UL_InwardClearingEntry_Add
         Try
             Dim StorageId As String
 
-            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             ' Session keys begin with the screen id, so several screens open in one session each
             ' keep their own entry collection.
@@ -87,7 +87,7 @@ Partial Public Class UL_InwardClearingEntry_Add
         Try
             Dim StorageId As String
 
-            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Not Session(StorageId & "EntColl") Is Nothing Then
                 ColnEntVar = Session(StorageId & "EntColl")
@@ -106,7 +106,7 @@ Partial Public Class UL_InwardClearingEntry_Add
         Try
             Dim StorageId As String
 
-            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             If Session(StorageId & "Dsflds") Is Nothing Then
                 Session.Add(StorageId & "Dsflds", dsFlds)
@@ -124,7 +124,7 @@ Partial Public Class UL_InwardClearingEntry_Add
         Try
             Dim StorageId As String
 
-            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StorageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
             ' When nothing is stored, dsFlds keeps whatever value it already has.
             If Not Session(StorageId & "Dsflds") Is Nothing Then
@@ -160,9 +160,9 @@ Partial Public Class UL_InwardClearingEntry_Add
 #Region " Process Set Entitlement Values "
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")  'OM/New Comp sel
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -429,7 +429,7 @@ Partial Public Class UL_InwardClearingEntry_Add
             ViewState("ClrNonKeyFlds") = True
             ViewState("FocusToCtrl") = Nothing
             ' Clears the parent toolbar action kept in session under this screen's id.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -543,10 +543,10 @@ Partial Public Class UL_InwardClearingEntry_Add
 #Region " Process MainPgOpen Action "
     Private Sub ProcMainPgOpenAction()
         Try
-            Dim StrMId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim StrSId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim Mpt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim Access As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim StrSId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim Mpt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim Access As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             Dim strResult As Object
 
             strResult = FnRetValues()
@@ -683,7 +683,7 @@ Partial Public Class UL_InwardClearingEntry_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)      'may16
-        Dim CtlIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim CtlIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
 
             Dim strMStr As String

@@ -28,13 +28,13 @@ Partial Class UL_InwardClearingEntry_Add
     ''' </summary>
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim StrScrAcronymQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim SrScrCodeQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMnuPathQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim StrMnuAccRightsQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrScrAcronymQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim SrScrCodeQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim StrMnuPathQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim StrMnuAccRightsQSVal As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If Me.ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 ' In view mode (V), the action is recorded under the screen code plus "CALLED" and
                 ' the page reloads. In any other mode the action runs in place.
@@ -61,7 +61,7 @@ Partial Class UL_InwardClearingEntry_Add
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(SrScrCodeQSVal & "CALLED", "H")
@@ -81,7 +81,7 @@ Partial Class UL_InwardClearingEntry_Add
                 End If
             ElseIf Me.ToolTxt.Value.Trim = "U" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(SrScrCodeQSVal & "CALLED", "U")
@@ -120,7 +120,7 @@ Partial Class UL_InwardClearingEntry_Add
             ' way.
             txtGetIt = Request.Form("txtGetIt").ToUpper
             objColnGetIt = New Collection
-            objColnGetIt = objUIFunctions.FnGetItCommon(txtGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            objColnGetIt = objUIFunctions.FnGetItCommon(txtGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
             ' Nothing means the code did not resolve. Focus returns to the box, and BtnTriggered
             ' is set only on success.
             If IsNothing(objColnGetIt) Then

@@ -31,27 +31,27 @@ Partial Public Class UL_InwardClearingEntry_Add
             If Not Request.QueryString("MID") = "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHdnPageQryStrVal, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrHdnPageQryStrVal, EnumHdrEntities.MENUID) & "|"
             End If
             If Not Request.QueryString("SCR") = "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrHdnPageQryStrVal, 2) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrHdnPageQryStrVal, EnumHdrEntities.SCRID) & "|"
             End If
             If Not Request.QueryString("MPT") = "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrHdnPageQryStrVal, 3) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrHdnPageQryStrVal, EnumHdrEntities.MENUPATH) & "|"
             End If
             If Not Request.QueryString("ACR") = "" Then
                 ' The fourth part has no trailing separator.
                 HdnPageQryStrVal.Value += Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrHdnPageQryStrVal, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrHdnPageQryStrVal, EnumHdrEntities.ACCESSRIGHTS)
             End If
             ' HdnStrTag changes only when the ACR part is non-empty, so an empty ACR keeps the
             ' earlier tag.
-            If Not FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) = "" Then HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If Not FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) = "" Then HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
         Catch
             Throw
         End Try
@@ -138,7 +138,7 @@ Partial Public Class UL_InwardClearingEntry_Add
     Private Function FnGetItAction()
         Try
             Dim StrPgMode As String
-            StrPgMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPgMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(StrPgMode & "PrntTlBarAXN") Is Nothing Then
                 If Not Session(StrPgMode & "CALLED") Is Nothing Then
                     FnChangeColValues("evOprtnTag", CStr(Session(StrPgMode & "PrntTlBarAXN")), False)

@@ -52,7 +52,7 @@ Partial Public Class UL_OWClrEntry_Add
             Session("UNQID") = Session.SessionID
             Dim strNxtScreen() As String
             strNxtScreen = objSecurity.FuncisMnuValid(Session("UNQID"), _
-                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
+                            Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, Session("evBrId"), _
                             Session("evJobRole"), StrErrMsg)
             ' Element 0 is "-1" only when the menu is allowed. Any other value means element 1
             ' holds the message to show.
@@ -106,7 +106,7 @@ Partial Public Class UL_OWClrEntry_Add
                     objOMan.ScrXmlSchema = StrDetXmlSchema
                     ViewState("StrDetXmlSchema") = StrDetXmlSchema
                     ' The audit entry is written only on the first load, never on postbacks.
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                     Dim LodgeDate As String = Format(TTDLodgementdate.Text, Global_asax.DateFormat)
                     FnFillcombo(CBOType, "CLRTYPE")
                     FnFillcombo(CBOInstrType, "INTTYP")
@@ -124,7 +124,7 @@ Partial Public Class UL_OWClrEntry_Add
                             Dim prevScreen As String
                             Session.Remove("BtnTriggered")
                             Session.Remove("PrntIDs")
-                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            prevScreen = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             ' Exit Sub here also skips writing the storage and dataset back at the
                             ' end of this method.
                             If prevScreen = "" Then Exit Sub
@@ -134,10 +134,10 @@ Partial Public Class UL_OWClrEntry_Add
                             ' The parent's saved dataset is parked under "Dsflds" while the task
                             ' and toolbar action replay. It is then taken back into dsFlds and the
                             ' key is removed.
-                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "Dsflds")
                             FnExecuteTask(False)
                             FnRetriveFromDs()
-                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN")
                             FnToolbarActions(ToolTxt.Value, True)
                             dsFlds = Session("Dsflds")
                             Session.Remove("Dsflds")
@@ -205,7 +205,7 @@ Partial Public Class UL_OWClrEntry_Add
         Try
 
             Dim StrPrevList As String
-            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPrevList = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' Page_Load reads these parent keys during the first load. They are removed here
             ' afterwards so a later visit does not replay them.
             If Not Page.IsPostBack Then

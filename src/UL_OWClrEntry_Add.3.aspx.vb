@@ -62,7 +62,7 @@ Partial Public Class UL_OWClrEntry_Add
                 ViewState("IsFromPostBack") = "False"
                 Dim strScrID As String
 
-                strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
 
 
                 Session(strScrID & "EntColl") = Nothing
@@ -186,11 +186,11 @@ Partial Public Class UL_OWClrEntry_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME")
 
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection()
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME")
 
             ColnEntVar(enumColnEntVar.evScrId) = New Collection()
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME")
 
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection()
@@ -226,7 +226,7 @@ Partial Public Class UL_OWClrEntry_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection() 'AccessRights
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT")
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME")
 
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection() 'Date Time
@@ -280,7 +280,7 @@ Partial Public Class UL_OWClrEntry_Add
             Dim strTmp As String
             Dim StrLnkcaption As String
             Dim strOMPath As String
-            dsMen = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMen = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMen.Tables.Count > 0 AndAlso dsMen.Tables(0).Rows.Count > 0 Then
                 dtr = dsMen.Tables(0).Rows(0)
                 strTmp = HdnPageQryStrVal.Value
@@ -295,7 +295,7 @@ Partial Public Class UL_OWClrEntry_Add
                 If StrLnkcaption = "M" Then
                     strPath = strOMPath
                 Else
-                    strPath = (strOMPath + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strPath = (strOMPath + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
 
@@ -318,7 +318,7 @@ Partial Public Class UL_OWClrEntry_Add
             Dim strTmp As String
             Dim StrLnkcaption As String
             Dim strOMPath As String
-            dsMen = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsMen = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If dsMen.Tables.Count > 0 AndAlso dsMen.Tables(0).Rows.Count > 0 Then
                 dtr = dsMen.Tables(0).Rows(0)
                 strTmp = HdnPageQryStrVal.Value
@@ -332,7 +332,7 @@ Partial Public Class UL_OWClrEntry_Add
                 If StrLnkcaption = "M" Then
                     strPath = strOMPath
                 Else
-                    strPath = (strOMPath + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strPath = (strOMPath + "?ACR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)) + "&MID=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) + "&SCR=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "&MPT=" + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
 
                 HdnPageQryStrVal.Value = strTmp
@@ -349,7 +349,7 @@ Partial Public Class UL_OWClrEntry_Add
     Private Sub AsgnEntColintoStorage()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "EntColl") Is Nothing Then
                 Session.Add(strScrID & "EntColl", ColnEntVar)
             Else
@@ -363,7 +363,7 @@ Partial Public Class UL_OWClrEntry_Add
     Private Sub GetEntColFrmStorage()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrID & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strScrID & "EntColl")
             Else
@@ -377,7 +377,7 @@ Partial Public Class UL_OWClrEntry_Add
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "Dsflds") Is Nothing Then
                 Session.Add(strScrID & "Dsflds", dsFlds)
             Else
@@ -392,7 +392,7 @@ Partial Public Class UL_OWClrEntry_Add
     Private Sub GetDsfldsFrmSession()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrID & "Dsflds") Is Nothing Then
                 dsFlds = Session(strScrID & "Dsflds")
             End If

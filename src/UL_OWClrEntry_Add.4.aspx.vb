@@ -24,9 +24,9 @@ Partial Public Class UL_OWClrEntry_Add
             ' Slots of the hidden query-string value are 1 for the menu id, 2 for the screen id
             ' and 3 for the menu path. ProcMainPgOpenAction also reads slot 4 as the ACR
             ' parameter.
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")
@@ -261,7 +261,7 @@ Partial Public Class UL_OWClrEntry_Add
             ViewState("FocusToCtrl") = Nothing
             ' The parent toolbar action is kept in session per screen, keyed by screen id plus
             ' "PrntTlBarAXN", so cancelling here leaves other screens' entries untouched.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
 
@@ -366,10 +366,10 @@ Partial Public Class UL_OWClrEntry_Add
 
     Private Sub ProcMainPgOpenAction()
         Try
-            Dim StrMenuID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim StrScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMenuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim StrACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMenuID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim StrScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim StrMenuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim StrACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Select Case FnRetValues()
                 Case "-1"
@@ -501,7 +501,7 @@ Partial Public Class UL_OWClrEntry_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim StrPrnt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim StrPrnt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intRow As Integer
             Dim StrCtlName As String
@@ -539,13 +539,13 @@ Partial Public Class UL_OWClrEntry_Add
             ' query-string field.
             If Request.QueryString.Item("MID") <> "" Then
                 strScrID = Request.QueryString.Item("MID")
-            Else : strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Else : strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
 
             objOM = ObjOmMgr
             ' The first argument joins the user id, the screen id, today's date in the application
             ' format, two spaces and the time of day.
-            dsMenuDtls = objOM.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), strScrID, Session("evJobRole"))
+            dsMenuDtls = objOM.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), strScrID, Session("evJobRole"))
 
             dsMenuDtls.DataSetName = "menubars"                         '** Dataset name is customized for ChildMenu.
             '*********************************************************************************************************
@@ -628,7 +628,7 @@ Partial Public Class UL_OWClrEntry_Add
         Try
             ' Each caption resource key is the menu id, an underscore and the control key, so for
             ' menu id "M12" the product caption key is "M12_PrdID".
-            Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             '* Register Your Caption which are set manually here **** START
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "OutwardClearEntry", "PGCaption", objTdll.FNReadResource(strMenuId + "_" + "PGCaption", strlang, "CAPTION"))
 

@@ -16,14 +16,14 @@ Partial Public Class UL_OWClrEntry_Add
         Try
             ' The hidden value is pipe-separated as FnGetIt writes it:
             ' MnuId|ScreenId|MenuPath|AccessRights. Positions 1 to 4 are read in that order.
-            Dim PageMenu As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            Dim ScrId As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            Dim Mpt As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            Dim ScrAction As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            Dim PageMenu As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim ScrId As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            Dim Mpt As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            Dim ScrAction As String = Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             If Me.ToolTxt.Value.Trim() = "G" Then
                 ' The audit row is written only when the call does not come from the message path.
                 If Not blnFrmShowMsg Then
-                    Me.objAudTrl.FnCallFrmUIInsertAudit(Me.Session("UNQID"), "Screen", Me.Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    Me.objAudTrl.FnCallFrmUIInsertAudit(Me.Session("UNQID"), "Screen", Me.Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
                 ' In view mode ("V") the action is recorded in the session under ScrId & "CALLED".
@@ -52,7 +52,7 @@ Partial Public Class UL_OWClrEntry_Add
 
             ElseIf Me.ToolTxt.Value.Trim() = "H" Then
                 If Not blnFrmShowMsg Then
-                    Me.objAudTrl.FnCallFrmUIInsertAudit(Me.Session("UNQID"), "Screen", Me.Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    Me.objAudTrl.FnCallFrmUIInsertAudit(Me.Session("UNQID"), "Screen", Me.Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
 
                 If Me.FnRtnColValue("evOprtnTag") = "V" Then
@@ -74,7 +74,7 @@ Partial Public Class UL_OWClrEntry_Add
 
             ElseIf Me.ToolTxt.Value.Trim() = "U" Then
                 If Not blnFrmShowMsg Then
-                    Me.objAudTrl.FnCallFrmUIInsertAudit(Me.Session("UNQID"), "Screen", Me.Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    Me.objAudTrl.FnCallFrmUIInsertAudit(Me.Session("UNQID"), "Screen", Me.Session("evUsrId"), Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
                 If Me.FnRtnColValue("evOprtnTag") = "V" Then
@@ -152,7 +152,7 @@ Partial Public Class UL_OWClrEntry_Add
             ' The quick-jump code is matched in upper case.
             Dim StrGetItDischarge As String = Request.Form("txtGetIt").ToUpper()
             Dim ColGetItVal As Collection = New Collection
-            ColGetItVal = objUIFunctions.FnGetItCommon(StrGetItDischarge, Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2), Me.Session("evUsrId"), Me.Session("evJobRole"))
+            ColGetItVal = objUIFunctions.FnGetItCommon(StrGetItDischarge, Me.FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Me.Session("evUsrId"), Me.Session("evJobRole"))
             ' No match leaves the user on this page with focus back in the code box.
             If IsNothing(ColGetItVal) Then
                 Me.SetFocus("txtGetIt")

@@ -298,7 +298,7 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
             ViewState("FocusToCtrl") = Nothing
             ' The session key is the screen code plus "PrntTlBarAXN", so each screen keeps its own
             ' stored parent toolbar action.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) & "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = ViewState("DefaultOMTask")
             ' The late-bound comparison with Nothing also treats an empty string as Nothing. A
             ' missing or an empty default task therefore registers no script.
@@ -455,10 +455,10 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
         Try
             ' The four hidden values are passed back unchanged as the MID, SCR, MPT and ACR query
             ' string parameters.
-            MenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            ScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            MnPt = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            MenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            ScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            MnPt = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             Dim RetVal
             RetVal = FnRetValues()
@@ -676,7 +676,7 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
         Try
 
             Dim i As Int32
-            Dim strLen As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strLen As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             Dim Objnodes As XmlNodeList
             Dim CheckNode As XmlNode
             Dim SearchString As String
@@ -741,7 +741,7 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
         Try
 
             Dim strMenuId As String
-            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             ' Each label gets an English default, a control key, and a resource text read under
             ' "<menu ID>_<key>" in the current language. For example, menu "M1" with key "Remarks"
             ' reads "M1_Remarks". The two Branch ID and two BRS ID labels share a default but use

@@ -70,10 +70,10 @@ Partial Public Class UL_clrRetnMark_Add
             ColnEntVar(enumColnEntVar.evLogTime).Add(Session("evLogTime"), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evLogTime).Add("evLogTime", "NAME", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evMnuId) = New Collection
-            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evMnuId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evMnuId).Add("evMnuId", "NAME", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evScrId) = New Collection
-            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evScrId).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evScrId).Add("evScrId", "NAME", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evOprtnTag) = New Collection
             ColnEntVar(enumColnEntVar.evOprtnTag).Add("Z", "INNERTEXT", Nothing, Nothing)
@@ -100,7 +100,7 @@ Partial Public Class UL_clrRetnMark_Add
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add(Session("evBrDefLangId"), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evBrDefLangId).Add("evBrDefLangId", "NAME", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evAccessRights) = New Collection
-            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(enumColnEntVar.evAccessRights).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evAccessRights).Add("evAccessRights", "NAME", Nothing, Nothing)
             ColnEntVar(enumColnEntVar.evDateTime) = New Collection
             ColnEntVar(enumColnEntVar.evDateTime).Add(Session("evDateTime"), "INNERTEXT", Nothing, Nothing)
@@ -146,7 +146,7 @@ Partial Public Class UL_clrRetnMark_Add
             Dim strMenuType As String
             Dim strMenuScript As String
             Dim strPageQueryString As String
-            UpMenudetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            UpMenudetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If UpMenudetl.Tables.Count > 0 AndAlso UpMenudetl.Tables(0).Rows.Count > 0 Then
                 drMenu = UpMenudetl.Tables(0).Rows(0)
                 strPageQueryString = HdnPageQryStrVal.Value
@@ -159,10 +159,10 @@ Partial Public Class UL_clrRetnMark_Add
                 If strMenuType = "M" Then
                     strNextMenu = strUpMenu
                 Else
-                    strNextMenu = strUpMenu & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) &
-                                "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) &
-                                "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) &
-                                "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strNextMenu = strUpMenu & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) &
+                                "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) &
+                                "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) &
+                                "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = strPageQueryString
                 drMenu = Nothing
@@ -186,7 +186,7 @@ Partial Public Class UL_clrRetnMark_Add
             Dim strMenuType As String
             Dim strMenuScript As String
             Dim strPageQueryString As String
-            Menudetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            Menudetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Session("evUsrId"), Session("evJobRole"))
             If Menudetl.Tables.Count > 0 AndAlso Menudetl.Tables(0).Rows.Count > 0 Then
                 drMenu = Menudetl.Tables(0).Rows(0)
                 strPageQueryString = HdnPageQryStrVal.Value
@@ -199,10 +199,10 @@ Partial Public Class UL_clrRetnMark_Add
                 If strMenuType = "M" Then
                     strNextMenu = strUpMenu
                 Else
-                    strNextMenu = strUpMenu & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) &
-                                "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) &
-                                "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) &
-                                "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    strNextMenu = strUpMenu & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) &
+                                "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID) &
+                                "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) &
+                                "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
                 End If
                 HdnPageQryStrVal.Value = strPageQueryString
                 drMenu = Nothing
@@ -217,7 +217,7 @@ Partial Public Class UL_clrRetnMark_Add
     Private Sub AsgnEntColintoStorage()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "EntColl") Is Nothing Then
                 Session.Add(strScrID & "EntColl", ColnEntVar)
             Else
@@ -231,7 +231,7 @@ Partial Public Class UL_clrRetnMark_Add
     Private Sub GetEntColFrmStorage()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrID & "EntColl") Is Nothing Then
                 ColnEntVar = Session(strScrID & "EntColl")
             Else
@@ -245,7 +245,7 @@ Partial Public Class UL_clrRetnMark_Add
     Private Sub AsgnDsfldsintoSession()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Session(strScrID & "Dsflds") Is Nothing Then
                 Session.Add(strScrID & "Dsflds", dsFlds)
             Else
@@ -260,7 +260,7 @@ Partial Public Class UL_clrRetnMark_Add
     Private Sub GetDsfldsFrmSession()
         Try
             Dim strScrID As String
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             If Not Session(strScrID & "Dsflds") Is Nothing Then
                 dsFlds = Session(strScrID & "Dsflds")
             End If
@@ -298,9 +298,9 @@ Partial Public Class UL_clrRetnMark_Add
     ''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

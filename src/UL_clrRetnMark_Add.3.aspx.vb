@@ -88,7 +88,7 @@ Partial Public Class UL_clrRetnMark_Add
             ViewState("FocusToCtrl") = Nothing
 
             ' This session entry is kept per screen code (field 2) with the suffix PrntTlBarAXN.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + "PrntTlBarAXN") = Nothing
 
             ViewState("OMTaskGroup") = Nothing
             'DSFLDS> //////////Setting Dataset Fields with Initial values/////////////////
@@ -201,10 +201,10 @@ Partial Public Class UL_clrRetnMark_Add
         Try
             ' HdnPageQryStrVal fields 1 to 4 are the menu id, screen code, MPT page and action
             ' code, and they are passed on in the query string.
-            StrMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMPage = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3) 'MDUAT CR0017
-            StrActCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            StrScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            strMPage = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH) 'MDUAT CR0017
+            StrActCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             strRetVal = FnRetValues()
             If strRetVal <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim) '-->22072007
@@ -334,7 +334,7 @@ Partial Public Class UL_clrRetnMark_Add
         Dim XMLNodeList As System.Xml.XmlNodeList
 
         Try
-            strCtlScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strCtlScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             intCount = DView.Count - 1
             For intLoop = 0 To intCount
                 strXMLNodeName = "DETAIL/Table[PageCtlName='" & Mid(DView(intLoop)("Name"), strCtlScrType.Length + 2) & "']/PageCtlName"
@@ -367,11 +367,11 @@ Partial Public Class UL_clrRetnMark_Add
             If Request.QueryString("MID") <> "" Then
                 strMenuID = Request.QueryString("MID")
             Else
-                strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             End If
             ' The first argument joins the user id, the screen code, today's date, two spaces and
             ' the current time of day, so it differs on each call.
-            dar = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), strMenuID, Session("evJobRole"))
+            dar = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), strMenuID, Session("evJobRole"))
 
             dar.DataSetName = "menubars"
             If dar.Tables.Count > 0 Then
@@ -456,7 +456,7 @@ Partial Public Class UL_clrRetnMark_Add
 
             ' Resource keys are built from field 1 of the hidden page value, the same field read
             ' as the menu id elsewhere, as "<field>_<control>" in the user's language.
-            strScrName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strScrName = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
 
             ' Each caption is given a default text, a control key and the resource text for this

@@ -14,17 +14,17 @@ Partial Public Class UL_clrRetnMark_Add
 
         Try
 
-            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             Dim strScrId, StrMode, StaccRights As String
 
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StaccRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
+            StrMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUPATH)
+            StaccRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
 
             If ToolTxt.Value.Trim = "G" Then
 
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
                 'getDraft common function
@@ -50,7 +50,7 @@ Partial Public Class UL_clrRetnMark_Add
             ElseIf ToolTxt.Value.Trim = "H" Then
                 'history common function
 
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "History")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(strScrId & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H")
@@ -74,7 +74,7 @@ Partial Public Class UL_clrRetnMark_Add
                 End If
             ElseIf ToolTxt.Value.Trim = "U" Then
 
-                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 'GetUnauthorised common function
                 If FnRtnColValue("evOprtnTag") = "V" Then
 
@@ -109,7 +109,7 @@ Partial Public Class UL_clrRetnMark_Add
             Dim ReturnPrm As Collection
             ReturnPrm = New Collection
             'Starting point of GetIt
-            ReturnPrm = objUIFunctions.FnGetItCommon(strGetitstring, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            ReturnPrm = objUIFunctions.FnGetItCommon(strGetitstring, FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID), Session("evUsrId"), Session("evJobRole"))
 
             If IsNothing(ReturnPrm) Then
                 SetFocus("txtGetIt")

@@ -28,26 +28,26 @@ Partial Public Class UL_clrRetnMark_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = Me.FnRetPageHdnVal(strLCQryStrVal, 1) & "|"
+                HdnPageQryStrVal.Value = Me.FnRetPageHdnVal(strLCQryStrVal, EnumHdrEntities.MENUID) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Me.FnRetPageHdnVal(strLCQryStrVal, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Me.FnRetPageHdnVal(strLCQryStrVal, EnumHdrEntities.SCRID) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Me.FnRetPageHdnVal(strLCQryStrVal, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Me.FnRetPageHdnVal(strLCQryStrVal, EnumHdrEntities.MENUPATH) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Me.FnRetPageHdnVal(strLCQryStrVal, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Me.FnRetPageHdnVal(strLCQryStrVal, EnumHdrEntities.ACCESSRIGHTS)
             End If
             ' HdnStrTag keeps its old value when the fourth part is empty.
-            If Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS) <> "" Then
+                HdnStrTag.Value = Me.FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.ACCESSRIGHTS)
             End If
         Catch ex As Exception
             Throw
@@ -142,7 +142,7 @@ Partial Public Class UL_clrRetnMark_Add
     Private Function FnGetItAction()
         Try
             Dim strCalled As String
-            strCalled = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strCalled = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.SCRID)
             ' Both session entries are keyed by the screen code from the second part of
             ' HdnPageQryStrVal. Nothing is restored unless both exist.
             If Not Session(strCalled & "PrntTlBarAXN") Is Nothing Then
