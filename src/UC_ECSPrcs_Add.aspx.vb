@@ -116,7 +116,7 @@ Partial Class UL_ECSPrcs_Add
                 Case "M"
                     ' The grid setting is applied before the audit and the view-mode check. It
                     ' therefore takes effect on both the redirect and the in-place Modify paths.
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     If Not blnFrmShowMsg Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If

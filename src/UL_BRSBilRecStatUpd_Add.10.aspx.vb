@@ -209,7 +209,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     datagrid1.CurrentPageIndex = datagrid1.CurrentPageIndex - 1
                     datagrid1.Visible = True
                 End If
-                Call FnGridProperty(2)
+                Call FnGridProperty(GridOperation.Modify)
                 datagrid1.Visible = True
 
                 ds4 = objthedll.FnXMLToDS(btnHidden.Value, "")
@@ -494,7 +494,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                         End If
                     End If
                     Textbox2.Text = ""
-                    Call FnGridProperty(2)
+                    Call FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = ds5
                     datagrid1.DataBind()
                     Label3.Text = "Of " & datagrid1.PageCount
@@ -559,7 +559,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
                     End If
                     Textbox3.Text = 0
 
-                    Call FnGridProperty(2)
+                    Call FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = ds5
                     datagrid1.DataBind()
                 End If

@@ -130,7 +130,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
 
                 Case "M"
                     '! Case : Edit !
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "Modify")
                     End If

@@ -149,7 +149,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                     ' make the Datagrid Visible
                     datagrid1.Visible = True
                 End If
-                Me.FnGridProperty(2)
+                Me.FnGridProperty(GridOperation.Modify)
                 datagrid1.Visible = True
                 dsgrid3 = objthedll.FnXMLToDS(btnHidden.Value, "")
                 datagrid1.DataSource = dsgrid3
@@ -339,7 +339,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         End If
                     End If
                     Textbox2.Text = ""
-                    Me.FnGridProperty(2)
+                    Me.FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = dsgrid2
                     datagrid1.DataBind()
                     Label3.Text = "Of " & datagrid1.PageCount
@@ -395,7 +395,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
                         End If
                     End If
                     Textbox3.Text = 0
-                    Me.FnGridProperty(2)
+                    Me.FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = dsgrid2
                     datagrid1.DataBind()
                 End If

@@ -98,7 +98,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         datagrid1.Visible = True
                     End If
                 End If
-                FnGridProperty(2)
+                FnGridProperty(GridOperation.Modify)
                 datagrid1.Visible = True
                 dsmapdetail = objthedll.FnXMLToDS(btnHidden.Value, "")
                 datagrid1.DataSource = dsmapdetail
@@ -241,7 +241,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         End If
                     End If
                     Textbox2.Text = ""
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = ds
                     datagrid1.DataBind()
                     Label3.Text = "Of " & datagrid1.PageCount
@@ -295,7 +295,7 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
                         End If
                     End If
                     Textbox3.Text = 0
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = ds
                     datagrid1.DataBind()
                 End If

@@ -112,9 +112,9 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
                         ProcAddAction()
                     End If
                 Case "M"
-                    ' FnGridProperty(2) runs before the audit entry and the mode check, and it
+                    ' FnGridProperty(GridOperation.Modify) runs before the audit entry and the mode check, and it
                     ' runs even when blnFrmShowMsg is True.
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If

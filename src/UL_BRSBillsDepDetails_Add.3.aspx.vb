@@ -115,7 +115,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                 Case "M"
                     ' This runs before the audit and the view-mode check, so it also runs when the
                     ' command ends in a redirect.
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     If Not blnFrmShowMsg Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If

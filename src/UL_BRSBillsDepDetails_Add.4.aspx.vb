@@ -281,7 +281,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
 
                     End If
                     TextBox1.Text = ""
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = xmldata
 
                     datagrid1.DataBind()
@@ -319,7 +319,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                     End If
 
                     TextBox2.Text = CInt(0)
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = xmldata
                     datagrid1.DataBind()
 
@@ -405,7 +405,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add
                 Next
 
 
-                FnGridProperty(2)
+                FnGridProperty(GridOperation.Modify)
                 btnHidden.Value = xmldata.GetXml
                 datagrid1.DataSource = xmldata
 

@@ -121,7 +121,7 @@ Partial Class UL_BRSBillsDepDetails_Add_BRS
                 Case "M"
                     ' This runs before the view-mode check, so the grid property change also
                     ' happens when the request is redirected.
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     If Not blnFrmShowMsg Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If

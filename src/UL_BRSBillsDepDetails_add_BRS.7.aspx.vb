@@ -620,7 +620,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                         If TextBox1.Text > 0 Then datagrid1.PageSize = CInt(TextBox1.Text)
                     End If
                     TextBox1.Text = ""
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = dsFirst
                     datagrid1.DataBind()
                     ' Set again after DataBind because FnGridProperty read PageCount before the
@@ -649,7 +649,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                     End If
                     ' Reset to 0 whether or not the index was applied.
                     TextBox2.Text = CStr(0)
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
                     datagrid1.DataSource = dsFirst
                     datagrid1.DataBind()
                 End If
@@ -729,7 +729,7 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
                         End If
                     Next
                 Next
-                FnGridProperty(2)
+                FnGridProperty(GridOperation.Modify)
                 ' Written back so the edits survive later postbacks and paging, which rebuild the
                 ' grid from this XML.
                 btnHidden.Value = dsGridUpdt.GetXml

@@ -73,7 +73,7 @@ Partial Public Class UL_ECSPrcs_Add
                     End If
                     Textbox2.Text = ""
 
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
 
 
                     datagrid1.DataSource = dsDet
@@ -81,7 +81,7 @@ Partial Public Class UL_ECSPrcs_Add
 
 
                     ' Reads PageCount only after DataBind, so it reflects the new page size; the
-                    ' caption FnGridProperty(2) set earlier still used the previous PageCount.
+                    ' caption FnGridProperty(GridOperation.Modify) set earlier still used the previous PageCount.
                     Label3.Text = "Of " & datagrid1.PageCount()
                 End If
             End If
@@ -152,7 +152,7 @@ Partial Public Class UL_ECSPrcs_Add
                     ' Resets the box to 0, the same value that mode 3 of FnGridProperty writes.
                     Textbox3.Text = 0
 
-                    FnGridProperty(2)
+                    FnGridProperty(GridOperation.Modify)
 
                     datagrid1.DataSource = dsDet
                     datagrid1.DataBind()

@@ -475,7 +475,7 @@ Partial Public Class UL_ECSPrcs_Add
                 datagrid1.DataSource = objthedll.FnXMLToDS(btnHidden.Value, "")
                 datagrid1.DataBind()
                 ' Page_Load locks the pager controls on each postback; Modify keeps them open.
-                If ToolTxt.Value = "M" Then FnGridProperty(2)
+                If ToolTxt.Value = "M" Then FnGridProperty(GridOperation.Modify)
             End If
         Catch ex As Exception
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(ex)

@@ -389,7 +389,7 @@ Partial Public Class UL_IW_EntryScreen_Add
                 DataGrid1.Visible = True
 
             End If
-            FnGridProperty(2)
+            FnGridProperty(GridOperation.Modify)
             btnHidden.Value = dsnew.GetXml()
             DataGrid1.DataSource = dsnew
             DataGrid1.DataBind()

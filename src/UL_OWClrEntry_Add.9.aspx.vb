@@ -198,7 +198,7 @@ Partial Public Class UL_OWClrEntry_Add
             DTLpickup = objTdll.FnXMLToDS(btnHidden.Value, "")
             DSGridEng = DTLpickup
             DTOrgentityall = DTLpickup.Tables(0)
-            FnGridProperty(2)
+            FnGridProperty(GridOperation.Modify)
             ' Written back so the next postback reads the same rows that are bound here.
             btnHidden.Value = DTLpickup.GetXml()
             datagrid1.DataSource = DTLpickup
@@ -222,10 +222,10 @@ Partial Public Class UL_OWClrEntry_Add
                     datagrid1.PageSize = CInt(TextBox1.Text)
                 End If
                 TextBox1.Text = ""
-                FnGridProperty(2)
+                FnGridProperty(GridOperation.Modify)
                 datagrid1.DataSource = DTLPickup
                 datagrid1.DataBind()
-                ' Set again after DataBind because FnGridProperty(2) ran before binding and read
+                ' Set again after DataBind because FnGridProperty(GridOperation.Modify) ran before binding and read
                 ' the page count from the earlier page size. For example, 25 rows at a page size
                 ' of 10 show "Of 3".
                 Label3.Text = "Of " & datagrid1.PageCount
@@ -249,7 +249,7 @@ Partial Public Class UL_OWClrEntry_Add
                 End If
                 ' Reset to 0 so the box shows the first-page index again after every jump.
                 TextBox2.Text = 0
-                FnGridProperty(2)
+                FnGridProperty(GridOperation.Modify)
                 datagrid1.DataSource = dsold
                 datagrid1.DataBind()
             End If
@@ -314,7 +314,7 @@ Partial Public Class UL_OWClrEntry_Add
                 datagrid1.CurrentPageIndex = datagrid1.CurrentPageIndex - 1
                 datagrid1.Visible = True
             End If
-            FnGridProperty(2)
+            FnGridProperty(GridOperation.Modify)
             btnHidden.Value = DTLpickup.GetXml()
             datagrid1.DataSource = DTLpickup
             datagrid1.DataBind()
