@@ -350,16 +350,16 @@ Partial Public Class UL_BRSBilRecStatUpd_Add
             Dim nodeList As XmlNodeList
             Dim node As XmlNode
             Dim strXPath As String
-            Dim strModulePath As String
+            Dim strMenuId As String
 
-            strModulePath = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             For i = 0 To DView.Count - 1
 
-                ' Mid starts one character past the module path length, which drops the path and
-                ' one separator from the resource name. For example, a path of length 3 and a name
-                ' "ABC.BrID" give "BrID".
-                strXPath = "DETAIL/Table[PageCtlName='" & Mid(DView(i)("Name"), strModulePath.Length + 2) & "']/PageCtlName"
+                ' Mid starts one character past the menu id length, which drops the menu id and
+                ' one separator from the resource name. For example, the menu id M206 and a name
+                ' "M206_BrID" give "BrID".
+                strXPath = "DETAIL/Table[PageCtlName='" & Mid(DView(i)("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 node = xmlDoc.SelectSingleNode(strXPath)
                 If Not IsNothing(node) Then
                     nodeList = node.ParentNode.SelectNodes("PageCtlCaption")

@@ -462,14 +462,14 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim StrFirstName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intCnt As Integer
             Dim strXmlNodes As XmlNodeList
             Dim xmlNode As XmlNode
             Dim strXpath As String
             For intCnt = 0 To DView.Count - 1
-                strXpath = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(intCnt).Item("Name"), StrFirstName.Length + 2) & "']/PageCtlName"
+                strXpath = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(intCnt).Item("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 xmlNode = xmlDoc.SelectSingleNode(strXpath)
                 ' Names with no matching PageCtlName node are skipped, and only the first
                 ' PageCtlCaption under a match is replaced.

@@ -732,14 +732,14 @@ Partial Class UL_BRSBilRecStatUpd_Add_EMP
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
 
-        Dim StrDetail As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
         Try
             Dim XNodeList As XmlNodeList, XNode As XmlNode
             Dim intRow As Integer, selectString As String
 
             For intRow = 0 To DView.Count - 1
-                selectString = "DETAIL/Table[PageCtlName='" + Mid(DView.Item(intRow).Item("Name"), StrDetail.Length + 2) + "']/PageCtlName"
+                selectString = "DETAIL/Table[PageCtlName='" + Mid(DView.Item(intRow).Item("Name"), strMenuId.Length + 2) + "']/PageCtlName"
 
                 XNode = xmlDoc.SelectSingleNode(selectString)
                 If Not IsNothing(XNode) Then

@@ -616,9 +616,9 @@ Partial Public Class UL_BRSBilRecStatUpd_View
             Dim strXpth As String
             Dim NLXMLDesc As XmlNodeList
             Dim xmlNode As XmlNode
-            Dim strTblGrdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             For intCnt = 0 To DView.Count - 1
-                strXpth = "DETAIL/Table[PageCtlName='" & Mid(DView(intCnt).Item("Name"), strTblGrdPrefix.Length + 2) & "']/PageCtlName"
+                strXpth = "DETAIL/Table[PageCtlName='" & Mid(DView(intCnt).Item("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 xmlNode = xmlDoc.SelectSingleNode(strXpth)
                 If Not IsNothing(xmlNode) Then
                     NLXMLDesc = xmlNode.ParentNode.SelectNodes("PageCtlCaption")

@@ -428,14 +428,14 @@ Partial Public Class UL_BRSBillsDepDetails_Add_BRS
     End Sub
     'Replace caption from the collection
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim strPgeCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim Ictr As Integer
             Dim xmlNDPageCtl As System.Xml.XmlNode
             Dim strXPath As String
             ' An empty view leaves the document unchanged.
             For Ictr = 0 To DView.Count - 1
-                strXPath = "DETAIL/Table[PageCtlName='" + Mid(DView(Ictr)("Name"), strPgeCtlName.Length + 2) + "']/PageCtlName"
+                strXPath = "DETAIL/Table[PageCtlName='" + Mid(DView(Ictr)("Name"), strMenuId.Length + 2) + "']/PageCtlName"
                 xmlNDPageCtl = xmlDoc.SelectSingleNode(strXPath)
                 If Not IsNothing(xmlNDPageCtl) Then
                     Dim xmlList As System.Xml.XmlNodeList

@@ -286,9 +286,9 @@ Partial Public Class UL_BRSPosting_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim PGCTLNAME As String
+        Dim strMenuId As String
         Try
-            PGCTLNAME = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
 
             Dim Btn_Indx As Integer
             Dim NODELIST As XmlNodeList
@@ -296,7 +296,7 @@ Partial Public Class UL_BRSPosting_Add
             Dim PCTLVAL As String
 
             For Btn_Indx = 0 To DView.Count - 1
-                PCTLVAL = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(Btn_Indx).Item("Name"), PGCTLNAME.Length + 2) & "']/PageCtlName"
+                PCTLVAL = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(Btn_Indx).Item("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 XMLNODE = xmlDoc.SelectSingleNode(PCTLVAL)
                 ' A view row with no matching PageCtlName node is skipped. When a node matches,
                 ' only its first PageCtlCaption is overwritten.

@@ -550,12 +550,12 @@ Partial Public Class UL_BRS_BillsPayStatUpd_Add
 
     'assign the caption to the pagectl element from label table element
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim _prefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
 
             Dim PageCtlName As String
             For Count As Integer = 0 To DView.Count - 1
-                PageCtlName = "DETAIL/Table[PageCtlName='" & Mid(DView(Count)("Name"), _prefix.Length + 2) & "']/PageCtlName"
+                PageCtlName = "DETAIL/Table[PageCtlName='" & Mid(DView(Count)("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 Dim xmlCtlNode As Xml.XmlNode = xmlDoc.SelectSingleNode(PageCtlName)
                 If Not IsNothing(xmlCtlNode) Then
                     Dim NewNdLst As Xml.XmlNodeList = xmlCtlNode.ParentNode.SelectNodes("PageCtlCaption")

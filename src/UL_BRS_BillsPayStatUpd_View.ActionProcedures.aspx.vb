@@ -489,11 +489,11 @@ Partial Public Class UL_BRS_BillsPayStatUpd_View
         Dim nod As XmlNode
         Dim strXpath As String
         Dim nodesgrp As XmlNodeList
-        Dim strgrp As String
+        Dim strMenuId As String
         Try
-            strgrp = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             For idx = 0 To DView.Count - 1
-                strXpath = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView(idx)("Name")), strgrp.Length + 2) & "']/PageCtlName"
+                strXpath = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView(idx)("Name")), strMenuId.Length + 2) & "']/PageCtlName"
                 ' Names with no matching Table node are skipped. Only the first PageCtlCaption
                 ' under a match is overwritten.
                 nod = xmlDoc.SelectSingleNode(strXpath)

@@ -667,14 +667,14 @@ Partial Public Class UL_BillColnEntry_Add
 
 #Region "Fn to Assign captions to controls based on their name"
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strParTxtBox As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intCnt As Integer
             Dim xmlNodeList As XmlNodeList
             Dim xmlNode As XmlNode
             For intCnt = 0 To DView.Count - 1
                 Dim strSrchStr As String
-                strSrchStr = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(intCnt)("Name"), strParTxtBox.Length + 2) & "']/PageCtlName"
+                strSrchStr = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(intCnt)("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 xmlNode = xmlDoc.SelectSingleNode(strSrchStr)
                 If Not IsNothing(xmlNode) Then
                     ' Only the first PageCtlCaption under the matching Table node is replaced.

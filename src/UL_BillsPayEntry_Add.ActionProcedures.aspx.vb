@@ -476,9 +476,9 @@ Partial Public Class UL_BillsPayEntry_Add
             Dim xPath As String
             Dim cnt As Integer
             Dim CtlName As String
-            Dim strCName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             For cnt = 0 To DView.Count - 1
-                CtlName = Mid(DView(cnt)("Name"), strCName.Length + 2)
+                CtlName = Mid(DView(cnt)("Name"), strMenuId.Length + 2)
                 xPath = "DETAIL/Table[PageCtlName='" & CtlName & "']/PageCtlName"
                 xmlNode1 = xmlDoc.SelectSingleNode(xPath)
                 If Not IsNothing(xmlNode1) Then

@@ -676,7 +676,7 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
         Try
 
             Dim i As Int32
-            Dim strLen As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             Dim Objnodes As XmlNodeList
             Dim CheckNode As XmlNode
             Dim SearchString As String
@@ -686,7 +686,7 @@ Partial Public Class UL_BillsPayEntry_View : Inherits System.Web.UI.Page
             ' skipped.
             For i = 0 To DView.Count - 1
 
-                SearchString = "DETAIL/Table[PageCtlName='" & Mid(DView(i).Item("Name"), strLen.Length + 2) & "']/PageCtlName"
+                SearchString = "DETAIL/Table[PageCtlName='" & Mid(DView(i).Item("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 CheckNode = xmlDoc.SelectSingleNode(SearchString)
                 If Not IsNothing(CheckNode) Then
                     Objnodes = CheckNode.ParentNode.SelectNodes("PageCtlCaption")

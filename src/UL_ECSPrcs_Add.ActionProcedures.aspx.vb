@@ -478,14 +478,14 @@ Partial Public Class UL_ECSPrcs_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPreFix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Dim intLoop As Integer
         Dim xmnode As XmlNode
         Dim strXpath As String
         Dim xmlNamelist As XmlNodeList
         Try
             For intLoop = 0 To DView.Count - 1
-                strXpath = "DETAIL/Table[PageCtlName='" + Mid(DView(intLoop).Item("Name"), strPreFix.Length + 2) + "']/PageCtlName"
+                strXpath = "DETAIL/Table[PageCtlName='" + Mid(DView(intLoop).Item("Name"), strMenuId.Length + 2) + "']/PageCtlName"
                 xmnode = xmlDoc.SelectSingleNode(strXpath)
                 ' A view row with no matching PageCtlName in the XML is skipped. Only the first
                 ' PageCtlCaption under the match is overwritten.

@@ -378,7 +378,7 @@ Partial Public Class UL_IW_EntryScreen_Add
     ''' 
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strGetNode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intCount, i As Integer
             Dim strXPath As String
@@ -387,7 +387,7 @@ Partial Public Class UL_IW_EntryScreen_Add
 
             intCount = DView.Count - 1
             For i = 0 To intCount
-                strXPath = "DETAIL/Table[PageCtlName='" & Mid(DView(i).Item("Name"), strGetNode.Length + 2) & "']/PageCtlName"
+                strXPath = "DETAIL/Table[PageCtlName='" & Mid(DView(i).Item("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 Node = xmlDoc.SelectSingleNode(strXPath)
                 ' Entries with no matching PageCtlName are skipped. Only the first PageCtlCaption
                 ' under the match is overwritten.

@@ -683,7 +683,7 @@ Partial Public Class UL_InwardClearingEntry_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)      'may16
-        Dim CtlIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
 
             Dim strMStr As String
@@ -693,7 +693,7 @@ Partial Public Class UL_InwardClearingEntry_Add
             ' Each view row names a control and a caption value; rows whose control has no node,
             ' or whose node has no PageCtlCaption, are skipped.
             For intcnt As Integer = 0 To DView.Count - 1
-                strMStr = "DETAIL/Table[PageCtlName='" & Mid(DView(intcnt)("Name"), CtlIdPrefix.Length + 2) & "']/PageCtlName"
+                strMStr = "DETAIL/Table[PageCtlName='" & Mid(DView(intcnt)("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 xNd = xmlDoc.SelectSingleNode(strMStr)
                 If Not IsNothing(xNd) Then
                     xNdList = xNd.ParentNode.SelectNodes("PageCtlCaption")

@@ -501,7 +501,7 @@ Partial Public Class UL_OWClrEntry_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim StrPrnt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+        Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Try
             Dim intRow As Integer
             Dim StrCtlName As String
@@ -509,7 +509,7 @@ Partial Public Class UL_OWClrEntry_Add
             Dim objParentNode As XmlNode
 
             For intRow = 0 To DView.Count - 1
-                StrCtlName = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView(intRow).Item("Name")), StrPrnt.Length + 2) & "']/PageCtlName"
+                StrCtlName = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView(intRow).Item("Name")), strMenuId.Length + 2) & "']/PageCtlName"
                 objParentNode = xmlDoc.SelectSingleNode(StrCtlName)
                 ' Controls with no matching PageCtlName node are skipped, and only the first
                 ' PageCtlCaption under a match is overwritten.

@@ -326,7 +326,7 @@ Partial Public Class UL_clrRetnMark_Add
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Dim strInnerTxt As String
-        Dim strCtlScrType As String
+        Dim strMenuId As String
         Dim intCount As Integer
         Dim intLoop As Integer
         Dim strXMLNodeName As String
@@ -334,10 +334,10 @@ Partial Public Class UL_clrRetnMark_Add
         Dim XMLNodeList As System.Xml.XmlNodeList
 
         Try
-            strCtlScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
             intCount = DView.Count - 1
             For intLoop = 0 To intCount
-                strXMLNodeName = "DETAIL/Table[PageCtlName='" & Mid(DView(intLoop)("Name"), strCtlScrType.Length + 2) & "']/PageCtlName"
+                strXMLNodeName = "DETAIL/Table[PageCtlName='" & Mid(DView(intLoop)("Name"), strMenuId.Length + 2) & "']/PageCtlName"
                 XMLNode = xmlDoc.SelectSingleNode(strXMLNodeName)
                 ' View rows with no matching PageCtlName node are skipped, and only the first
                 ' PageCtlCaption under the node is overwritten.
