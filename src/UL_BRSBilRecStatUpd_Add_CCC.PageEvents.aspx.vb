@@ -375,9 +375,9 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_CCC
     ''' <param name="e">System.EventArgs</param>
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
-            Dim strErrFlag As String = HdnErrMsgvalue.Value
+            Dim strErrMsgVal As String = HdnErrMsgvalue.Value
             HdnErrMsgvalue.Value = "-1"
-            If strErrFlag = "1" Then
+            If strErrMsgVal = "1" Then
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
                 FnChangeToPreTBAction()

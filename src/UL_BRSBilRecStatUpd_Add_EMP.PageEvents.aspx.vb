@@ -386,11 +386,11 @@ Partial Public Class UL_BRSBilRecStatUpd_Add_EMP
 
     Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
         Try
-            Dim blnErrPosted As Boolean = (HdnErrMsgvalue.Value = "1")
+            Dim strErrMsgVal As String = HdnErrMsgvalue.Value
             HdnErrMsgvalue.Value = "-1"
 
 
-            If blnErrPosted Then
+            If strErrMsgVal = "1" Then
                 ToolTxt.Value = "Z"
                 PrevToolTxt.Value = "Z"
                 FnChangeToPreTBAction()
