@@ -523,7 +523,7 @@ Partial Public Class UL_BillsReceivableEntry_View
 
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As System.Data.DataView)
-        Dim strRowNode As String
+        Dim strRowNode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, EnumHdrEntities.MENUID)
         Dim strSearch As String
 
         Try
